@@ -1,0 +1,300 @@
+Imports System.Runtime.InteropServices.Marshal
+Imports iTextSharp.text
+Imports iTextSharp.text.pdf
+
+Partial Public Class frmBSPLink
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents wbBSPLink As System.Windows.Forms.WebBrowser
+
+    Private Sub tsbSalir_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Me.Close()
+    End Sub
+
+    Private Sub tsbCapturar_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim doc As HtmlWindow
+        Dim strTexto As String = ""
+        Dim intEstatus As Integer
+        Dim dblNumReemb, dblBoleto, dblCredito, dblContado, dblTarifa, dblTarifaUsada, dblImpuestos, _
+            dblComision, dblTotalReemb, dblPenalidad As Double
+        Dim strPeriodo As String
+        Dim strDomInt As String
+        Dim strCupones As String
+        Dim strRazonReemb As String
+        Dim strPasPagador As String
+        Dim strTC As String
+        Dim strNumTC As String
+        Dim strTemp As String
+        Dim strLugarExp, strFecha, strIATA As String
+        Dim dFechaEmision As Date
+        Dim dFechaBol As Date
+        Dim intCol As Integer
+
+        Dim oHTMLTable As mshtml.IHTMLTable
+        Dim oRow As mshtml.IHTMLTableRow
+        Dim oCell As mshtml.IHTMLTableCell
+        Dim oCellDOM As mshtml.HTMLTableCell
+        Dim vForm As HtmlElement
+
+        ' The refund record is read from the frame named "principal", not from the top document.
+        doc = Me.wbBSPLink.Document.Window.Frames("principal")
+        strTexto = doc.Document.Body.OuterHtml
+
+        ' An empty body ends the handler silently, with no message.
+        If Len(strTexto) > 0 Then
+            intEstatus = 1
+            dblNumReemb = 0
+            strFecha = ""
+            strLugarExp = ""
+            strDomInt = ""
+            strIATA = ""
+            strPasPagador = ""
+            strRazonReemb = ""
+            dblBoleto = 0
+            strTemp = ""
+            strCupones = ""
+            dblContado = 0
+            dblCredito = 0
+            strTC = ""
+            strNumTC = ""
+            dblTarifa = 0
+            dblTarifaUsada = 0
+            dblComision = 0
+            dblImpuestos = 0
+            dblPenalidad = 0
+            dblTotalReemb = 0
+            strPeriodo = ""
+
+            ' The whole parse only runs if the 10 characters 28 past "REFUND NUMBER:" are numeric.
+            ' Otherwise only the error message is shown.
+            If IsNumeric(Mid(strTexto, InStr(1, strTexto, "REFUND NUMBER:") + 28, 10)) Then
+                Dim strEstatus As String = ""
+                strEstatus = Mid(strTexto, InStr(1, strTexto, "Status: ") + 8)
+                strEstatus = Mid(strEstatus, 1, InStr(1, strEstatus, "<") - 1)
+                ' Any status not listed falls into the same value as authorised.
+                Select Case UCase(strEstatus)
+                    Case "AUTHORISED", "AUTORIZADO"
+                        intEstatus = 2
+                    Case "DRAFT", "PENDING", "PENDIENTE"
+                        intEstatus = 1
+                    Case "MODIFICADO POR EL AGENTE"
+                        intEstatus = 3
+                    Case "REJECTED", "RECHAZADO"
+                        intEstatus = 4
+                    Case "UNDER INVESTIGATION", "BAJO REVISIÓN"
+                        intEstatus = 5
+                    Case Else
+                        intEstatus = 2
+                End Select
+
+                ' The string converts implicitly to Double, so leading zeros are not kept.
+                dblNumReemb = Mid(strTexto, InStr(1, strTexto, "REFUND NUMBER:") + 28, 10)
+
+
+                ' InStr returns 0 when the label is absent, so the application date is used
+                ' instead.
+                If InStr(1, strTexto, "Date of Issue: ") Then
+                    strFecha = Mid(strTexto, InStr(1, strTexto, "Date of Issue: ") + 15, 6)
+                Else
+                    strFecha = Mid(strTexto, InStr(1, strTexto, "Date of Application: ") + 21, 6)
+                End If
+                ' Reorders the six characters as positions 5-6, 3-4, 1-2 with slashes, so "240315"
+                ' becomes "15/03/24". CDate then reads it under the current culture.
+                dFechaEmision = CDate(Mid(strFecha, 5, 2) & "/" & Mid(strFecha, 3, 2) & "/" & Mid(strFecha, 1, 2))
+
+                ' Only a status code of "D" is domestic. Any other value, including a blank one,
+                ' is treated as international.
+                If Trim(Mid(strTexto, InStr(1, strTexto, "STAT:") + 5, 2)) = "D" Then
+                    strDomInt = "DOM"
+                Else
+                    strDomInt = "INT"
+                End If
+
+                strLugarExp = Mid(strTexto, InStr(1, strTexto, "TO:") + 8, 3)
+                ' Dashes are dropped from the 8 characters, so "12-34567" becomes "1234567".
+                strIATA = Replace(Mid(strTexto, InStr(1, strTexto, "FROM:") + 21, 8), "-", "")
+
+                strPasPagador = Mid(strTexto, InStr(1, strTexto, "PASSENGER NAME:") + 48)
+                strPasPagador = Mid(strPasPagador, 1, InStr(1, strPasPagador, "<") - 1)
+
+                strRazonReemb = Mid(strTexto, InStr(1, strTexto, "REASON FOR REFUND:") + 18)
+                ' The reason text starts after the first "&nbsp;<BR>" that follows the label and
+                ' ends at the next tag.
+                strRazonReemb = Mid(strRazonReemb, InStr(1, strRazonReemb, "&nbsp;<BR>") + 10)
+                strRazonReemb = Mid(strRazonReemb, 1, InStr(1, strRazonReemb, "<") - 1)
+
+                'Pasar a la siguente sección del HTML
+                strTemp = Mid(strTexto, InStr(1, strTexto, "DOCUMENTS For REFUND:") + 21)
+                ' When the ticket number is not numeric, the ticket stays 0, the coupons stay
+                ' empty and dFechaBol keeps the default Date value.
+                If IsNumeric(Mid(strTemp, InStr(1, strTemp, "<BIG>") + 5, 10)) Then
+
+                    dblBoleto = Mid(strTemp, InStr(1, strTemp, "<BIG>") + 5, 10)
+
+                    ' Moves past "<BIG>" so the coupon and date searches start after the ticket
+                    ' number.
+                    strTemp = Mid(strTemp, InStr(1, strTemp, "<BIG>") + 5)
+                    strCupones = Mid(strTemp, InStr(1, strTemp, "<NOBR>") + 6)
+                    strCupones = Trim(Mid(strCupones, 1, InStr(1, strCupones, "<") - 1))
+
+                    strFecha = Mid(strTemp, InStr(1, strTemp, "<NOBR>") + 6)
+                    strFecha = Mid(strFecha, InStr(1, strFecha, "middle>") + 7)
+                    strFecha = Trim(Mid(strFecha, 1, InStr(1, strFecha, "<") - 1))
+                    dFechaBol = CDate(Mid(strFecha, 5, 2) & "/" & Mid(strFecha, 3, 2) & "/" & Mid(strFecha, 1, 2))
+
+                End If
+
+                'Revisa si tiene Form of Payment
+                '----------------------------
+                strTemp = Mid(strTexto, InStr(1, strTexto, "Cash Amount:") + 22)
+                ' A blank or non-numeric cash amount is taken as 0.
+                If IsNumeric(Trim(Mid(strTemp, 1, InStr(1, strTemp, "<") - 1))) Then
+                    dblContado = Trim(Mid(strTemp, 1, InStr(1, strTemp, "<") - 1))
+                Else
+                    dblContado = 0
+                End If
+
+                ' The card type is the two characters 106 past "Card Type". Only AX, CA, VI, TP
+                ' and DC count. Any other value leaves the card type and number empty and the
+                ' credit amount at 0.
+                If InStr(1, Mid(strTexto, InStr(1, strTexto, "Card Type") + 106, 2), "AX") > 0 Or InStr(1, Mid(strTexto, InStr(1, strTexto, "Card Type") + 106, 2), "CA") > 0 Or InStr(1, Mid(strTexto, InStr(1, strTexto, "Card Type") + 106, 2), "VI") > 0 Or InStr(1, Mid(strTexto, InStr(1, strTexto, "Card Type") + 106, 2), "TP") > 0 Or InStr(1, Mid(strTexto, InStr(1, strTexto, "Card Type") + 106, 2), "DC") > 0 Then
+                    strTC = Mid(strTexto, InStr(1, strTexto, "Card Type") + 106, 2)
+                    strNumTC = Mid(strTexto, InStr(1, strTexto, "Card Type") + 106)
+                    strNumTC = Mid(strNumTC, 14)
+                    ' strTemp skips a further 13 characters and is taken before strNumTC is cut at
+                    ' the next tag, so the amount search starts after the card number.
+                    strTemp = Mid(strNumTC, 14)
+                    strNumTC = Trim(Mid(strNumTC, 1, InStr(1, strNumTC, "<") - 1))
+
+                    ' The credit amount is in the second cell after that point, so "<TD>" is
+                    ' skipped twice.
+                    strTemp = Mid(strTemp, InStr(1, strTemp, "<TD>") + 4)
+                    strTemp = Mid(strTemp, InStr(1, strTemp, "<TD>") + 4)
+                    If IsNumeric(Trim(Mid(strTemp, 1, InStr(1, strTemp, "<") - 1))) Then
+                        dblCredito = Trim(Mid(strTemp, 1, InStr(1, strTemp, "<") - 1))
+                    Else
+                        dblCredito = 0
+                    End If
+
+                End If
+
+                'Revisa los montos y los asigna
+                '------------------------------
+                strTemp = Mid(strTexto, InStr(1, strTexto, "GROSS FARE") + 10)
+                strTemp = Mid(strTemp, InStr(1, strTemp, "class=money>") + 12)
+                If IsNumeric(Trim(Mid(strTemp, 1, InStr(1, strTemp, "<") - 1))) Then
+                    dblTarifa = Trim(Mid(strTemp, 1, InStr(1, strTemp, "<") - 1))
+                Else
+                    dblTarifa = 0
+                End If
+
+                strTemp = Mid(strTexto, InStr(1, strTexto, "Less Gross Fare Used") + 20)
+                strTemp = Mid(strTemp, InStr(1, strTemp, "class=money>") + 12)
+                If IsNumeric(Trim(Mid(strTemp, 1, InStr(1, strTemp, "<") - 1))) Then
+                    dblTarifaUsada = Trim(Mid(strTemp, 1, InStr(1, strTemp, "<") - 1))
+                Else
+                    dblTarifaUsada = 0
+                End If
+
+                strTemp = Mid(strTexto, InStr(1, strTexto, "Commission") + 10)
+                strTemp = Mid(strTemp, InStr(1, strTemp, "class=money>") + 12)
+                If IsNumeric(Trim(Mid(strTemp, 1, InStr(1, strTemp, "<") - 1))) Then
+                    dblComision = Trim(Mid(strTemp, 1, InStr(1, strTemp, "<") - 1))
+                Else
+                    dblComision = 0
+                End If
+
+                strTemp = Mid(strTexto, InStr(1, strTexto, "Cancellation Penalty") + 10)
+                strTemp = Mid(strTemp, InStr(1, strTemp, "class=money>") + 12)
+                If IsNumeric(Trim(Mid(strTemp, 1, InStr(1, strTemp, "<") - 1))) Then
+                    dblPenalidad = Trim(Mid(strTemp, 1, InStr(1, strTemp, "<") - 1))
+                Else
+                    dblPenalidad = 0
+                End If
+
+                strTemp = Mid(strTexto, InStr(1, strTexto, "REFUND TO PASSENGER") + 10)
+                strTemp = Mid(strTemp, InStr(1, strTemp, "class=money>") + 12)
+                If IsNumeric(Trim(Mid(strTemp, 1, InStr(1, strTemp, "<") - 1))) Then
+                    dblTotalReemb = Trim(Mid(strTemp, 1, InStr(1, strTemp, "<") - 1))
+                Else
+                    dblTotalReemb = 0
+                End If
+
+                ' Taxes are not read from the page but derived: refund plus penalty minus net
+                ' fare. For example, 800 + 50 - (1000 - 300) = 150.
+                dblImpuestos = Math.Round(dblTotalReemb + dblPenalidad - (dblTarifa - dblTarifaUsada), 2)
+
+                ' Rejected refunds carry no period, so the table is not read for them.
+                If intEstatus = 4 Then
+
+                    strPeriodo = ""
+
+                Else
+                    vForm = doc.Document.GetElementById("tblx")
+
+                    'si fue re-autorizado el periodo que se toma en cuenta es el de la ultima autorizacion
+                    oHTMLTable = vForm.DomElement
+
+                    For Each oRow In oHTMLTable.rows
+                        ' rowIndex is zero based, so this is the fifth row of the table "tblx".
+                        If oRow.rowIndex = 4 Then
+                            For Each oCell In oRow.cells
+
+                                oCellDOM = oCell
+                                intCol = CType(oCellDOM, mshtml.DispHTMLTableCell).cellIndex
+                                If intCol = 0 Then
+                                    ' Keeps the last 8 characters of the trimmed first cell. A
+                                    ' 20-character text gives positions 13 to 20.
+                                    strPeriodo = Mid(Trim(CType(oCellDOM, mshtml.DispHTMLTableCell).outerText), (Len(Trim(CType(oCellDOM, mshtml.DispHTMLTableCell).outerText)) - 7), 8)
+                                End If
+
+                            Next
+                        End If
+                    Next
+
+                End If
+
+
+                ' Without option access the parsed values are discarded and no form opens.
+                If modTalviVo.bPermiteAccesoOpciones Then
+                    Dim oManual As frmManual
+
+                    oManual = New frmManual
+                    oManual.Estatus = intEstatus
+                    oManual.NumReemb = dblNumReemb
+                    oManual.FechaEmision = dFechaEmision
+                    oManual.DomInt = strDomInt
+                    oManual.Iata = strIATA
+                    oManual.La = strLugarExp
+                    oManual.Pax = strPasPagador
+                    oManual.Razon = strRazonReemb
+                    oManual.Boleto = dblBoleto
+                    oManual.Cupones = strCupones
+                    oManual.FecEmiBol = dFechaBol
+                    oManual.Contado = dblContado
+                    oManual.TipoTc = strTC
+                    oManual.NumTc = strNumTC
+                    oManual.Credito = dblCredito
+                    oManual.Tarifa = dblTarifa
+                    oManual.TarifaUsada = dblTarifaUsada
+                    oManual.Comision = dblComision
+                    oManual.Penalidad = dblPenalidad
+                    oManual.TotalReemb = dblTotalReemb
+                    oManual.Impuesto = dblImpuestos
+                    oManual.Origen = 2
+                    oManual.Periodo = strPeriodo
+
+                    oManual.Show()
+
+                End If
+
+
+            Else
+                MessageBox.Show("No se pudo descargar el reembolso.", "IMPOSIBLE DESCARGAR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End If
+        End If
+
+    End Sub
+
+
+End Class
