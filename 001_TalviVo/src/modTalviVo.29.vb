@@ -343,4 +343,40 @@ Partial Module modTalviVo
         PeriodoBSP = strPeriodoBSP
     End Function
 
+    '****************************************************************
+    '****    FUNCIÓN PARA CONECTARSE AL BACK OFFICE EN SQL SERVER  ****
+    '****************************************************************
+    ' Back-office documents (documento, documento_servicio, contacto) read by frmReembolsos
+    ' when bAnt is set; they live on the same server as DbAntBOF.
+    Public Function DbSoldaRix() As SqlClient.SqlConnection
+        If Len(strServidor) Then
+            Dim cn As New SqlClient.SqlConnection("data source=" & strServidor & ";initial catalog=ant;password=YOUR_PASSWORD;persist security info=True;user id=ant;packet size=4096")
+            Try
+                cn.Open()
+            Catch ex As SqlClient.SqlException
+                MessageBox.Show("No se puede conectar a la base de datos debido a la siguiente causa: " & ex.Message, "Error de conexión", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return Nothing
+            End Try
+            Return cn
+        Else
+            MessageBox.Show("Imposible conectarse a la base de datos", "Error de conexión", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return Nothing
+        End If
+    End Function
+
+    'Navegación BSPLink (frmBSPLink / frmListado)
+    Public intCapturaBSPLink As Integer 'Tipo de captura en BSPLink ( 1-Reembolso, 2-ADM, 3-ACM )
+    Public bDentroBSPLink As Boolean 'Se esta navegando dentro de BSPLink
+    Public bNoNavegar As Boolean 'La siguiente pagina es un detalle
+    Public bActualizandoEst As Boolean 'Actualizando estatus desde el listado
+    Public bReembolsosDisp As Boolean 'Captura de reembolsos disponibles
+    Public bAdmDisp As Boolean 'Captura de ADMs disponibles
+    Public bAcmDisp As Boolean 'Captura de ACMs disponibles
+    Public bReembPer As Boolean 'Captura de reembolsos por periodo
+    Public bAdmPer As Boolean 'Captura de ADMs por periodo
+    Public bAcmPer As Boolean 'Captura de ACMs por periodo
+    Public strUrlAnt As String = "" 'URL anterior dentro de BSPLink
+    Public strUsrBSPLink As String = "" 'Usuario BSPLink
+    Public strPwdBSPLink As String = "" 'Contraseña BSPLink
+
 End Module
