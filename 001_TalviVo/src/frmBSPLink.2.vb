@@ -7,11 +7,11 @@ Partial Public Class frmBSPLink
 
     Friend WithEvents wbBSPLink As System.Windows.Forms.WebBrowser
 
-    Private Sub tsbSalir_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tsbSalir_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbSalir.Click
         Me.Close()
     End Sub
 
-    Private Sub tsbCapturar_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tsbCapturar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbCapturar.Click
         Dim doc As HtmlWindow
         Dim strTexto As String = ""
         Dim intEstatus As Integer

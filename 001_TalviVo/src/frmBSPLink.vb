@@ -17,7 +17,7 @@ Partial Public Class frmBSPLink
     ''' Every portal URL is checked under both bsplink14 and bsplink14b, and each branch keeps the
     ''' run on the path it arrived on.
     ''' </summary>
-    Private Sub wbBSPLink_DocumentCompleted(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs)
+    Private Sub wbBSPLink_DocumentCompleted(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles wbBSPLink.DocumentCompleted
         Try
             Dim h As HtmlElement
             ' bNoNavegar splits the handler. When it is False, login, query and result-list pages
