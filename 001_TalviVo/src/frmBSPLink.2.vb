@@ -7,6 +7,119 @@ Partial Public Class frmBSPLink
 
     Friend WithEvents wbBSPLink As System.Windows.Forms.WebBrowser
 
+    ' Origen: 1 Reembolsos, 2 ADM's, 3 ACM's. TipoCaptura: 1 navegación libre, 2 disponibles,
+    ' 3 ADM/ACM por periodos, 4 reembolsos por periodos.
+    Public Origen As Integer = 1
+    Public TipoCaptura As Integer = 1
+
+    Dim dtDocumentos As New DataTable
+    Dim dblAdmId As Double
+    Dim intReembDisp, intReembDispTot, intReembProc As Integer
+    Dim intAdmDisp, intAdmDispTot, intAdmProc As Integer
+    Dim intAcmDisp, intAcmDispTot, intAcmProc As Integer
+    Dim dblFolioConsultado As Double
+    Dim strFolioConsultado As String = ""
+    Dim strFoliosConsultados As String = ""
+    Dim bQueryButtonClicked As Boolean
+    Dim intPagina As Integer = 1
+    Dim intPaginas As Integer = 1
+    Dim strPaginas As String = ""
+
+    ''' <summary>
+    ''' Loads strUsrBSPLink/strPwdBSPLink from the IATA directory (tsr_iata). With an empty IATA
+    ''' the first IATA that has a BSPLink user is taken. False, after a message, when none has one.
+    ''' </summary>
+    Friend Shared Function CargaCredencialesBSPLink(ByVal strIata As String) As Boolean
+        Dim cnn As SqlClient.SqlConnection = DbConn()
+        Dim bOk As Boolean = False
+        If Not cnn Is Nothing Then
+            Dim cmd As New SqlClient.SqlCommand("SELECT TOP 1 iata_usr_bsplink, iata_pwd_bsplink FROM tsr_iata WHERE (@iata = '' OR iata = @iata) AND ISNULL(iata_usr_bsplink, '') <> '' ORDER BY iata", cnn)
+            cmd.Parameters.AddWithValue("@iata", Trim(strIata & ""))
+            Try
+                Dim rd As SqlClient.SqlDataReader = cmd.ExecuteReader()
+                If rd.Read() Then
+                    strUsrBSPLink = rd.Item("iata_usr_bsplink") & ""
+                    strPwdBSPLink = rd.Item("iata_pwd_bsplink") & ""
+                    bOk = True
+                End If
+                rd.Close()
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Try
+            cnn.Close()
+            If Not bOk Then
+                Select Case intIdioma
+                    Case 1
+                        MessageBox.Show("Capture el usuario y password de BSPLink en el directorio de IATAs.", "BSPLINK", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    Case 2
+                        MessageBox.Show("Enter the BSPLink user and password in the IATA directory.", "BSPLINK", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    Case 3
+                        MessageBox.Show("Digite o usuário e a senha do BSPLink no diretório de IATAs.", "BSPLINK", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                End Select
+            End If
+        End If
+        Return bOk
+    End Function
+
+    ''' <summary>
+    ''' Puts the shared BSPLink run flags in their resting state.
+    ''' </summary>
+    Friend Shared Sub LimpiaBanderasBSPLink()
+        bReembolsosDisp = False : bAdmDisp = False : bAcmDisp = False
+        bReembPer = False : bAdmPer = False : bAcmPer = False
+        bActualizandoEst = False : bNoNavegar = False : bDentroBSPLink = False
+        strUrlAnt = ""
+    End Sub
+
+    Private Sub frmBSPLink_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        dtDocumentos.Columns.Add("numdocto", GetType(Double))
+        LimpiaBanderasBSPLink()
+        intCapturaBSPLink = Origen
+        Select Case TipoCaptura
+            Case 2
+                bReembolsosDisp = (Origen = 1)
+                bAdmDisp = (Origen = 2)
+                bAcmDisp = (Origen = 3)
+            Case 3
+                bAdmPer = (Origen = 2)
+                bAcmPer = (Origen = 3)
+            Case 4
+                bReembPer = True
+                intCapturaBSPLink = 4
+        End Select
+        Select Case Origen
+            Case 1 : Me.tslTitulo.Text = "BSPLink - Reembolsos"
+            Case 2 : Me.tslTitulo.Text = "BSPLink - ADM's"
+            Case 3 : Me.tslTitulo.Text = "BSPLink - ACM's"
+        End Select
+        Me.Text = Me.tslTitulo.Text
+        ' Capturar parses refund detail pages only, during a free navigation.
+        Me.tsbCapturar.Visible = (TipoCaptura = 1 And Origen = 1)
+
+        If Not CargaCredencialesBSPLink("") Then Exit Sub
+        If TipoCaptura <> 1 Then
+            Me.tsbDetener.Visible = True
+            bNavegando = True
+            Dim frmNav As New frmNavegando
+            frmNav.Leyenda = "Descargando información de BSPLink..."
+            frmNav.Nota = "Espere un momento por favor."
+            frmNav.Show()
+        End If
+        Me.wbBSPLink.Navigate("https://www.bsplink.iata.org/bsplink14/Default.asp")
+    End Sub
+
+    Private Sub tsbDetener_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbDetener.Click
+        Me.wbBSPLink.Stop()
+        LimpiaBanderasBSPLink()
+        Me.tsbDetener.Visible = False
+        bNavegando = False
+    End Sub
+
+    Private Sub frmBSPLink_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        LimpiaBanderasBSPLink()
+        bNavegando = False
+    End Sub
+
     Private Sub tsbSalir_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbSalir.Click
         Me.Close()
     End Sub
