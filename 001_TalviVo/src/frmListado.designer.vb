@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmListado
     Inherits System.Windows.Forms.Form
 
@@ -422,4 +423,27 @@ Partial Class frmListado
     Friend WithEvents cmbLA As System.Windows.Forms.ComboBox
     Friend WithEvents lblLA As System.Windows.Forms.Label
     Friend WithEvents cmbIata As System.Windows.Forms.ComboBox
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents bgwNavegando As System.ComponentModel.BackgroundWorker
+    Friend WithEvents chbDom As System.Windows.Forms.CheckBox
+    Friend WithEvents chbInt As System.Windows.Forms.CheckBox
+    Friend WithEvents cmbFiltrar As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbPeriodos As System.Windows.Forms.ComboBox
+    Friend WithEvents lblFiltrarPor As System.Windows.Forms.Label
+    Friend WithEvents lblIata As System.Windows.Forms.Label
+    Friend WithEvents rbPeriodos As System.Windows.Forms.RadioButton
+    Friend WithEvents rbRangoFechas As System.Windows.Forms.RadioButton
+    Friend WithEvents sfdExcel As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents tsFiltros As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsbActEstatus As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbEliminar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbLisDetalles As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbOpciones As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbSalir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbVerRep As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tslFiltros As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents tslTitulo As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents tssDos As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tssUno As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents wbBSPLink As System.Windows.Forms.WebBrowser
 End Class

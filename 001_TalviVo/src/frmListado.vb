@@ -9,6 +9,100 @@ Imports C1.Win.C1FlexGrid
 Partial Public Class frmListado
     Inherits System.Windows.Forms.Form
 
+    ' Origen: 1 Reembolsos, 2 ADM's (débitos), 3 ACM's (créditos); intListadoDe takes it on load.
+    Public Origen As Integer = 1
+    Dim intListadoDe As Integer
+
+    Dim dtDocumentos As New DataTable
+    Dim dblAdmId As Double
+    Dim intReembDisp, intReembDispTot, intReembProc As Integer
+    Dim intAdmDisp, intAdmDispTot, intAdmProc As Integer
+    Dim intAcmDisp, intAcmDispTot, intAcmProc As Integer
+    Dim dblFolioConsultado As Double
+    Dim strFolioConsultado As String = ""
+    Dim strFoliosConsultados As String = ""
+    Dim bQueryButtonClicked As Boolean
+    Dim intPagina As Integer = 1
+    Dim intPaginas As Integer = 1
+    Dim strPaginas As String = ""
+
+    Private Sub frmListado_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        intListadoDe = Origen
+        dtDocumentos.Columns.Add("numdocto", GetType(Double))
+        Select Case intListadoDe
+            Case 1 : tslTitulo.Text = "Listado de Reembolsos"
+            Case 2 : tslTitulo.Text = "Listado de ADM's"
+            Case 3 : tslTitulo.Text = "Listado de ACM's"
+        End Select
+        Me.Text = tslTitulo.Text
+    End Sub
+
+    Private Sub tsbOpciones_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbOpciones.Click
+        SplitContainer1.Panel1Collapsed = Not SplitContainer1.Panel1Collapsed
+    End Sub
+
+    Private Sub tsbSalir_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbSalir.Click
+        Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Actualizar Estatus: logs in to BSPLink with the user of the IATA filtered (or the first one
+    ''' that has a user) and lets wbBSPLink_DocumentCompleted walk the records listed in fgLis.
+    ''' </summary>
+    Private Sub tsbActEstatus_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbActEstatus.Click
+        If fgLis.Rows.Count <= 1 Or bNavegando Then Exit Sub
+        If Not frmBSPLink.CargaCredencialesBSPLink(IIf(IsNumeric(cmbIata.Text), cmbIata.Text, "")) Then Exit Sub
+        frmBSPLink.LimpiaBanderasBSPLink()
+        bActualizandoEst = True
+        strFoliosConsultados = ""
+        intPagina = 1
+        intPaginas = 1
+        bNavegando = True
+        wbBSPLink.Navigate("https://www.bsplink.iata.org/bsplink14/Default.asp")
+        If Not bgwNavegando.IsBusy Then bgwNavegando.RunWorkerAsync()
+    End Sub
+
+    ' Shows the progress window while the page-by-page run goes on in the UI thread; the window
+    ' closes itself once bNavegando is cleared.
+    Private Sub bgwNavegando_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bgwNavegando.DoWork
+        Dim frmNav As New frmNavegando
+        frmNav.Leyenda = "Actualizando estatus desde BSPLink..."
+        frmNav.Nota = "Espere un momento por favor."
+        frmNav.ShowDialog()
+    End Sub
+
+    Private Sub tsbExcel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbExcel.Click
+        sfdExcel.RestoreDirectory = True
+        sfdExcel.FilterIndex = 1
+        Select Case intIdioma
+            Case 2
+                sfdExcel.Filter = "Excel files (*.xls)|*.xls|All files (*.*)|*.*"
+            Case Else
+                sfdExcel.Filter = "Archivos de excel (*.xls)|*.xls|Todos los archivos (*.*)|*.*"
+        End Select
+        sfdExcel.AddExtension = True
+        sfdExcel.FileName = ""
+        sfdExcel.ShowDialog()
+        If Len(sfdExcel.FileName) > 0 Then
+            fgLis.SaveExcel(sfdExcel.FileName, tslTitulo.Text, C1.Win.C1FlexGrid.FileFlags.IncludeFixedCells)
+            Select Case intIdioma
+                Case 1
+                    MessageBox.Show("El archivo se guardó correctamente!", "ARCHIVO GUARDADO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Case 2
+                    MessageBox.Show("The file was correctly saved!", "FILE SAVED", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Case 3
+                    MessageBox.Show("O arquivo foi salvo corretamente!", "ARQUIVO SALVO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            End Select
+        End If
+    End Sub
+
+    Private Sub frmListado_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        If bActualizandoEst Then
+            frmBSPLink.LimpiaBanderasBSPLink()
+            bNavegando = False
+        End If
+    End Sub
+
     ''' <summary>
     ''' Drives the whole BSPLink run as a page-by-page state machine. Each finished document decides
     ''' the next navigation from the mode flags (bActualizandoEst, bReembolsosDisp, bAdmDisp,
@@ -16,7 +110,7 @@ Partial Public Class frmListado
     ''' just loaded. The WebBrowser control raises this event for every frame as well as the top
     ''' page, so e.Url names the document that finished, which is often a frame.
     ''' </summary>
-    Private Sub wbBSPLink_DocumentCompleted(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs)
+    Private Sub wbBSPLink_DocumentCompleted(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles wbBSPLink.DocumentCompleted
         Try
             ' bNoNavegar splits the handler in two. While it is False, login, query and result
             ' pages are handled here. Once a result page sets it True, the next document, a detail
