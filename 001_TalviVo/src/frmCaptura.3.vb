@@ -175,7 +175,7 @@ Partial Public Class frmCaptura
                                         ' date on day 1 to 8 starts on 1 January of the same year,
                                         ' e.g. end 6 Jan 2010 gives start 1 Jan 2010.
                                         If Month(dtFecFin.Value) = 1 Then
-                                            If Day(dtFecFin.Value) <= 8 Then
+                                            If DateAndTime.Day(dtFecFin.Value) <= 8 Then
                                                 dtFecIni.Value = "01/01/" & Year(dtFecFin.Value)
                                             Else
                                                 blnEncontro = False
@@ -197,7 +197,7 @@ Partial Public Class frmCaptura
                                                 ' on day 15 or earlier unlocks dtFecIni, marks its
                                                 ' label red and asks the user to set the start by
                                                 ' hand.
-                                                If Day(dtFecIni.Value) <= 15 Then
+                                                If DateAndTime.Day(dtFecIni.Value) <= 15 Then
                                                     dtFecIni.Enabled = True
                                                     lblFecIni.BackColor = Color.Red
                                                     lblFecIni.ForeColor = Color.White
@@ -281,7 +281,7 @@ Partial Public Class frmCaptura
                             strAnio = Mid$(dtmFechaTmp, 1, 4)
                             dtFecFin.Value = CDate(strDia & "/" & strMes & "/" & strAnio)
                             If Month(dtFecFin.Value) = 1 Then
-                                If Day(dtFecFin.Value) <= 8 Then
+                                If DateAndTime.Day(dtFecFin.Value) <= 8 Then
                                     dtFecIni.Value = "01/01/" & Year(dtFecFin.Value)
                                 Else
                                     blnEncontro = False
@@ -298,7 +298,7 @@ Partial Public Class frmCaptura
                                 ' This check also follows the 1 January case, where the start day
                                 ' is 1, so every Peru period ending in January on day 8 or earlier
                                 ' raises the prompt.
-                                If Day(dtFecIni.Value) <= 15 Then
+                                If DateAndTime.Day(dtFecIni.Value) <= 15 Then
                                     dtFecIni.Enabled = True
                                     lblFecIni.BackColor = Color.Red
                                     lblFecIni.ForeColor = Color.White
@@ -361,7 +361,7 @@ Partial Public Class frmCaptura
                             strAnio = Mid$(dtmFechaTmp, 1, 4)
                             dtFecFin.Value = CDate(strDia & "/" & strMes & "/" & strAnio)
                             If Month(dtFecFin.Value) = 1 Then
-                                If Day(dtFecFin.Value) <= 8 Then
+                                If DateAndTime.Day(dtFecFin.Value) <= 8 Then
                                     dtFecIni.Value = "01/01/" & Year(dtFecFin.Value)
                                 Else
                                     blnEncontro = False
@@ -375,7 +375,7 @@ Partial Public Class frmCaptura
                                         End If
                                     Loop
                                 End If
-                                If Day(dtFecIni.Value) <= 15 Then
+                                If DateAndTime.Day(dtFecIni.Value) <= 15 Then
                                     dtFecIni.Enabled = True
                                     lblFecIni.BackColor = Color.Red
                                     lblFecIni.ForeColor = Color.White

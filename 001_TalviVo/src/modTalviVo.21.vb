@@ -7,7 +7,7 @@ Imports System.Data.OleDb
 Imports VB = Microsoft.VisualBasic
 Imports System.Drawing.Printing
 
-Module modTalviVo
+Partial Module modTalviVo
 
     ''' <summary>
     ''' InfoBONetECU has parameters with these same names, so inside it they hide these module

@@ -19,7 +19,7 @@ Partial Module modTalviVo
     ''' from the end means one decimal; in any other place it counts as a thousands mark. With
     ''' strSepDecimales "," the input "-1.234,56" gives "1234,56-", and "1.234" gives "1234".
     ''' </summary>
-    Private Function NormalizarCantidad(ByVal strCantidad As String) As String
+    Public Function NormalizarCantidad(ByVal strCantidad As String) As String
         Dim bNeg As Boolean
         Dim strValor As String
         Try

@@ -3,15 +3,12 @@ Option Explicit On
 
 Imports System.Data.SqlClient
 
-Module modTalviVo
+Partial Module modTalviVo
 
-    Public dtFecIniVal As Date
-    Public dtFecFinVal As Date
     ''' <summary>
     ''' Chooses the language of the error messages shown by this module.
     ''' </summary>
     Public intIdioma As Integer
-    Public bIATAFree As Boolean
 
 #Region "PDF-BOX"
     ''' <summary>
