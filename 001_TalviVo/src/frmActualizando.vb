@@ -4,11 +4,11 @@
 Public Class frmActualizando
     Private Sub frmActualizando_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Select Case intIdioma
-            Case Idioma.Castellano
+            Case enumIdioma.Español
                 lblLeyenda.Text = "Buscando actualizaciones de base de datos..."
-            Case Idioma.Ingles
+            Case enumIdioma.Inglés
                 lblLeyenda.Text = "Searching for data base updates..."
-            Case Idioma.Portugues
+            Case enumIdioma.Portugués
                 lblLeyenda.Text = "Buscando actualizaciones de base de dados..."
         End Select
 
@@ -33,11 +33,11 @@ Public Class frmActualizando
         ' bDescargando is set.
         If bDescargando = True Then
             Select Case intIdioma
-                Case Idioma.Castellano
+                Case enumIdioma.Español
                     lblLeyenda.Text = "Actualizando la base de datos..."
-                Case Idioma.Ingles
+                Case enumIdioma.Inglés
                     lblLeyenda.Text = "Updating data base..."
-                Case Idioma.Portugues
+                Case enumIdioma.Portugués
                     lblLeyenda.Text = "Actualizando base de dados..."
             End Select
         End If

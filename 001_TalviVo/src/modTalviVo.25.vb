@@ -20,6 +20,27 @@ Imports iTextSharp.text.pdf
 
 Partial Module modTalviVo
 
+    ''' <summary>
+    ''' Language of the interface, the values intIdioma takes (1 Spanish, 2 English, 3 Portuguese).
+    ''' </summary>
+    Public Enum enumIdioma
+        Español = 1
+        Inglés = 2
+        Portugués = 3
+    End Enum
+
+    ''' <summary>
+    ''' Back-office systems InfoBONetPAN tells apart. intBO is the intSist code frmCaptura gives the
+    ''' chosen cmbBO item; PanAmerican is the ALLEGRO workbook (28), whose captions InfoBONetPAN
+    ''' skips. The other three have no loader yet and lie outside the cmbBO codes (0 to 30).
+    ''' </summary>
+    Public Enum enumBO
+        PanAmerican = 28
+        Sabre = 31
+        Lufthansa = 32
+        KLM = 33
+    End Enum
+
 
     ''' <summary>
     ''' Imports the BO sheet of a back-office workbook into tsr_conciliacion_backoffice under

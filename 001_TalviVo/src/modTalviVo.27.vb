@@ -6,6 +6,23 @@ Imports System.Math
 Partial Module modTalviVo
 
     ''' <summary>
+    ''' The intIdioma values under the names this file uses; the same scale as enumIdioma.
+    ''' </summary>
+    Public Enum eIdioma
+        Español = enumIdioma.Español
+        Ingles = enumIdioma.Inglés
+        Portugues = enumIdioma.Portugués
+    End Enum
+
+    ''' <summary>
+    ''' Back-office system codes (frmCaptura's intSist) that InfoBONetURG reads. URG is the fixed-width
+    ''' text export, the COBOL item of cmbBO (25), which frmCaptura opens as a .txt file.
+    ''' </summary>
+    Public Enum eBO
+        URG = 25
+    End Enum
+
+    ''' <summary>
     ''' Inside this function dtFecIniVal and dtFecFinVal refer to the parameters, which hide the
     ''' module fields of the same name.
     ''' </summary>
