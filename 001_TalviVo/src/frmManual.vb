@@ -88,10 +88,10 @@ Public Class frmManual
         Return 0
     End Function
 
-    Private Sub Mensaje(ByVal strEsp As String, ByVal strIng As String, ByVal strPor As String)
+    Private Sub Mensaje(ByVal strEsp As String, ByVal strEng As String, ByVal strPor As String)
         Select Case intIdioma
             Case 2
-                MessageBox.Show(strIng, "ANT TSR", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                MessageBox.Show(strEng, "ANT TSR", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Case 3
                 MessageBox.Show(strPor, "ANT TSR", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Case Else
