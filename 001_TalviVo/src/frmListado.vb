@@ -37,6 +37,72 @@ Partial Public Class frmListado
         Me.Text = tslTitulo.Text
     End Sub
 
+    ''' <summary>
+    ''' Refunds (1), ADMs (2) or ACMs (3) between two dates, as the listings show them. Column 1
+    ''' is "IATA/folio BSPLink" and column 3 the status text, which the status update reads back.
+    ''' strBD is the table prefix ("" for ant, "bsp.dbo." for the legacy module). Filters follow
+    ''' the "Filtrar por" list: 1 manual, 2 BSPLink, 3 pending, 4 applied, 5 letter, 6 rejected,
+    ''' 7 under investigation.
+    ''' </summary>
+    Friend Shared Function ConsultaListado(ByVal intTipo As Integer, ByVal strBD As String, ByVal dtIni As Date, ByVal dtFin As Date, ByVal bDom As Boolean, ByVal bInt As Boolean, ByVal strIata As String, ByVal strLa As String, ByVal intFiltro As Integer) As DataTable
+        Dim p As String = Choose(intTipo, "reemb", "adm", "acm")
+        Dim strTabla As String = strBD & "tsr_" & Choose(intTipo, "reembolso", "adm", "acm")
+        Dim strMonto As String = Choose(intTipo, "a.reemb_monto_cash + a.reemb_monto_tc_uno + a.reemb_monto_tc_dos", "(a.adm_tarifa_la + a.adm_impuestos_la - a.adm_comision_la - a.adm_iva_comision_la) - (a.adm_tarifa_ag + a.adm_impuestos_ag - a.adm_comision_ag - a.adm_iva_comision_ag)", "(a.acm_tarifa_ag + a.acm_impuestos_ag - a.acm_comision_ag - a.acm_iva_comision_ag) - (a.acm_tarifa_la + a.acm_impuestos_la - a.acm_comision_la - a.acm_iva_comision_la)")
+        Dim strSQL As String = "SELECT a." & p & "_id AS id, a.iata + '/' + CAST(CAST(a." & p & "_folio_bsplink AS BIGINT) AS VARCHAR(20)) AS folio, a." & p & "_fecha_emision AS fecha, " & _
+            "CASE a." & p & "_estatus WHEN 1 THEN 'PENDIENTE' WHEN 2 THEN 'APLICADO' WHEN 3 THEN 'MODIFICADO POR AGENTE' WHEN 4 THEN 'RECHAZADO' WHEN 5 THEN 'BAJO REVISIÓN' ELSE '' END AS estatus, " & _
+            "a." & p & "_codigo AS linea_aerea, a." & p & "_domint AS domint, a." & p & "_pasajero AS pasajero, a." & p & "_periodo AS periodo, " & strMonto & " AS monto, a." & p & "_descripcion_razon AS razon, a.iata " & _
+            "FROM " & strTabla & " a WHERE a." & p & "_fecha_emision BETWEEN @fec_ini AND @fec_fin "
+        If Not bDom Then strSQL &= "AND a." & p & "_domint <> 'DOM' "
+        If Not bInt Then strSQL &= "AND a." & p & "_domint <> 'INT' "
+        If Len(Trim(strIata)) > 0 Then strSQL &= "AND a.iata = @iata "
+        If Len(Trim(strLa)) > 0 Then strSQL &= "AND a." & p & "_codigo = @la "
+        Select Case intFiltro
+            Case 1 : strSQL &= "AND ISNULL(a." & p & "_folio_bsplink, 0) = 0 "
+            Case 2 : strSQL &= "AND ISNULL(a." & p & "_folio_bsplink, 0) <> 0 "
+            Case 3 : strSQL &= "AND a." & p & "_estatus = 1 "
+            Case 4 : strSQL &= "AND a." & p & "_estatus = 2 "
+            Case 5 : strSQL &= IIf(intTipo = 1, "AND a.reemb_enviado_carta = 1 ", "AND 1 = 0 ")
+            Case 6 : strSQL &= "AND a." & p & "_estatus = 4 "
+            Case 7 : strSQL &= "AND a." & p & "_estatus = 5 "
+        End Select
+        strSQL &= "ORDER BY a." & p & "_fecha_emision, a." & p & "_id"
+
+        Dim dt As New DataTable
+        Dim cnn As SqlConnection = DbConn()
+        If Not cnn Is Nothing Then
+            Dim cmd As New SqlCommand(strSQL, cnn)
+            cmd.Parameters.AddWithValue("@fec_ini", Format(dtIni, "yyyyMMdd"))
+            cmd.Parameters.AddWithValue("@fec_fin", Format(dtFin, "yyyyMMdd"))
+            cmd.Parameters.AddWithValue("@iata", Trim(strIata))
+            cmd.Parameters.AddWithValue("@la", Trim(strLa))
+            Try
+                Dim da As New SqlDataAdapter(cmd)
+                da.Fill(dt)
+            Catch ex As Exception
+                MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Try
+            cnn.Close()
+        End If
+        Return dt
+    End Function
+
+    Private Sub tsbVerRep_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbVerRep.Click
+        Dim dtIni As Date = dtFecIni.Value.Date, dtFin As Date = dtFecFin.Value.Date
+        If rbPeriodos.Checked And IsNumeric(cmbPeriodos.Text) Then
+            ' A period is typed as yyyymmdd of its first day; it runs for the days up to the next one.
+            Dim strPer As String = Trim(cmbPeriodos.Text)
+            If Len(strPer) = 8 Then
+                dtIni = New Date(CInt(Mid(strPer, 1, 4)), CInt(Mid(strPer, 5, 2)), CInt(Mid(strPer, 7, 2)))
+                dtFin = dtIni.AddDays(6)
+            End If
+        End If
+        Me.Cursor = Cursors.WaitCursor
+        fgLis.DataSource = ConsultaListado(intListadoDe, "", dtIni, dtFin, chbDom.Checked, chbInt.Checked, IIf(cmbIata.Text = "TODAS" Or cmbIata.Text = "TODOS", "", cmbIata.Text), IIf(cmbLA.Text = "TODAS", "", cmbLA.Text), cmbFiltrar.SelectedIndex)
+        If fgLis.Cols.Count > 0 Then fgLis.Cols(0).Visible = False
+        fgLis.AutoSizeCols()
+        Me.Cursor = Cursors.Default
+    End Sub
+
     Private Sub tsbOpciones_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbOpciones.Click
         SplitContainer1.Panel1Collapsed = Not SplitContainer1.Panel1Collapsed
     End Sub
