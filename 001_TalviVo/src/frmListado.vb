@@ -38,8 +38,8 @@ Partial Public Class frmListado
     End Sub
 
     ''' <summary>
-    ''' Refunds (1), ADMs (2) or ACMs (3) between two dates, as the listings show them. Column 1
-    ''' is "IATA/folio BSPLink" and column 3 the status text, which the status update reads back.
+    ''' Refunds (1), ADMs (2) or ACMs (3) between two dates, as the listings show them. Bound after
+    ''' the fixed column, grid column 1 is "IATA/folio BSPLink" and column 3 the status text, which the status update reads back.
     ''' strBD is the table prefix ("" for ant, "bsp.dbo." for the legacy module). Filters follow
     ''' the "Filtrar por" list: 1 manual, 2 BSPLink, 3 pending, 4 applied, 5 letter, 6 rejected,
     ''' 7 under investigation.
@@ -48,9 +48,9 @@ Partial Public Class frmListado
         Dim p As String = Choose(intTipo, "reemb", "adm", "acm")
         Dim strTabla As String = strBD & "tsr_" & Choose(intTipo, "reembolso", "adm", "acm")
         Dim strMonto As String = Choose(intTipo, "a.reemb_monto_cash + a.reemb_monto_tc_uno + a.reemb_monto_tc_dos", "(a.adm_tarifa_la + a.adm_impuestos_la - a.adm_comision_la - a.adm_iva_comision_la) - (a.adm_tarifa_ag + a.adm_impuestos_ag - a.adm_comision_ag - a.adm_iva_comision_ag)", "(a.acm_tarifa_ag + a.acm_impuestos_ag - a.acm_comision_ag - a.acm_iva_comision_ag) - (a.acm_tarifa_la + a.acm_impuestos_la - a.acm_comision_la - a.acm_iva_comision_la)")
-        Dim strSQL As String = "SELECT a." & p & "_id AS id, a.iata + '/' + CAST(CAST(a." & p & "_folio_bsplink AS BIGINT) AS VARCHAR(20)) AS folio, a." & p & "_fecha_emision AS fecha, " & _
+        Dim strSQL As String = "SELECT a.iata + '/' + CAST(CAST(a." & p & "_folio_bsplink AS BIGINT) AS VARCHAR(20)) AS folio, a." & p & "_fecha_emision AS fecha, " & _
             "CASE a." & p & "_estatus WHEN 1 THEN 'PENDIENTE' WHEN 2 THEN 'APLICADO' WHEN 3 THEN 'MODIFICADO POR AGENTE' WHEN 4 THEN 'RECHAZADO' WHEN 5 THEN 'BAJO REVISIÓN' ELSE '' END AS estatus, " & _
-            "a." & p & "_codigo AS linea_aerea, a." & p & "_domint AS domint, a." & p & "_pasajero AS pasajero, a." & p & "_periodo AS periodo, " & strMonto & " AS monto, a." & p & "_descripcion_razon AS razon, a.iata " & _
+            "a." & p & "_codigo AS linea_aerea, a." & p & "_domint AS domint, a." & p & "_pasajero AS pasajero, a." & p & "_periodo AS periodo, " & strMonto & " AS monto, a." & p & "_descripcion_razon AS razon, a.iata, a." & p & "_id AS id " & _
             "FROM " & strTabla & " a WHERE a." & p & "_fecha_emision BETWEEN @fec_ini AND @fec_fin "
         If Not bDom Then strSQL &= "AND a." & p & "_domint <> 'DOM' "
         If Not bInt Then strSQL &= "AND a." & p & "_domint <> 'INT' "
@@ -98,7 +98,6 @@ Partial Public Class frmListado
         End If
         Me.Cursor = Cursors.WaitCursor
         fgLis.DataSource = ConsultaListado(intListadoDe, "", dtIni, dtFin, chbDom.Checked, chbInt.Checked, IIf(cmbIata.Text = "TODAS" Or cmbIata.Text = "TODOS", "", cmbIata.Text), IIf(cmbLA.Text = "TODAS", "", cmbLA.Text), cmbFiltrar.SelectedIndex)
-        If fgLis.Cols.Count > 0 Then fgLis.Cols(0).Visible = False
         fgLis.AutoSizeCols()
         Me.Cursor = Cursors.Default
     End Sub
