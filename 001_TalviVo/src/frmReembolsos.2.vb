@@ -17,6 +17,30 @@ Partial Public Class frmReembolsos
         dtDocumentos = New DataTable
         dtDocumentos.Columns.Add("numdocto", GetType(Double))
         intListadoDe = 1
+        ' Airline and IATA lists of the capture and listing screens.
+        LineasAereas(1)
+        If TypeOf cmbLA.DataSource Is DataTable Then
+            For Each cmb As ComboBox In New ComboBox() {cmbCMLa, cmbADLa, cmbACLa}
+                cmb.ValueMember = "codbsp_codigo"
+                cmb.DisplayMember = "descripcion"
+                cmb.DataSource = CType(cmbLA.DataSource, DataTable).Copy()
+            Next
+        End If
+        Dim cnn As SqlConnection = DbConn()
+        If Not cnn Is Nothing Then
+            Try
+                Dim rd As SqlDataReader = New SqlCommand("SELECT iata FROM tsr_iata ORDER BY iata", cnn).ExecuteReader()
+                While rd.Read()
+                    For Each cmb As ComboBox In New ComboBox() {cmbCMIata, cmbADIata, cmbACIata, cmbLisIata}
+                        cmb.Items.Add(rd.Item("iata") & "")
+                    Next
+                End While
+                rd.Close()
+            Catch ex As Exception
+                MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Try
+            cnn.Close()
+        End If
     End Sub
 
     ' Shows one of the module's screens and hides the others.
@@ -240,6 +264,140 @@ Partial Public Class frmReembolsos
             MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         Conexion.Close()
+    End Sub
+
+    ' Status codes as the BSPLink capture stores them: 1 pending, 2 applied, 3 modified,
+    ' 4 rejected, 5 under investigation.
+    Private Function EstatusCM(ByVal strEstatus As String) As Integer
+        Select Case strEstatus
+            Case "APLICADO" : Return 2
+            Case "MODIFICADO" : Return 3
+            Case "RECHAZADO" : Return 4
+            Case "BAJO INVESTIGACION", "BAJO REVISIÓN" : Return 5
+            Case Else : Return 1
+        End Select
+    End Function
+
+    ''' <summary>
+    ''' Saves the capture on screen (refund, ADM or ACM) into the bsp tables with the columns the
+    ''' BSPLink capture writes, then closes the capture screen.
+    ''' </summary>
+    Private Sub tsbGuardarCerrar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbGuardarCerrar.Click
+        Dim intTipo As Integer = IIf(pnlMADM.Visible, 2, IIf(pnlMACM.Visible, 3, 1))
+        Dim fgBol As C1.Win.C1FlexGrid.C1FlexGrid = Choose(intTipo, fgCMBol, fgADBol, fgACBol)
+        Dim intColBol As Integer = IIf(intTipo = 1, 1, 0)
+        Dim strIata As String = Trim(Choose(intTipo, cmbCMIata.Text, cmbADIata.Text, cmbACIata.Text))
+        Dim cmbLaCap As ComboBox = Choose(intTipo, cmbCMLa, cmbADLa, cmbACLa)
+        Dim strPax As String = Trim(Choose(intTipo, txtCMPax.Text, txtADPax.Text, txtACPax.Text))
+        If Len(strIata) = 0 Or cmbLaCap.SelectedValue Is Nothing Or Len(strPax) = 0 Or fgBol.Rows.Count < 2 OrElse Not IsNumeric(fgBol.GetData(1, intColBol)) Then
+            MessageBox.Show("Capture IATA, línea aérea, pasajero y boleto.", "DATOS INCOMPLETOS", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Exit Sub
+        End If
+        Dim p As String = Choose(intTipo, "reemb", "adm", "acm")
+        Dim strTabla As String = "bsp.dbo.tsr_" & Choose(intTipo, "reembolso", "adm", "acm")
+        Dim cnn As SqlConnection = DbConn()
+        If cnn Is Nothing Then Exit Sub
+        Dim trn As SqlTransaction = cnn.BeginTransaction()
+        Dim cmd As New SqlCommand("SELECT ISNULL(MAX(" & p & "_id), 0) + 1 FROM " & strTabla, cnn, trn)
+        Try
+            Dim dblId As Double = cmd.ExecuteScalar()
+            cmd.Parameters.AddWithValue("@id", dblId)
+            cmd.Parameters.AddWithValue("@iata", strIata)
+            cmd.Parameters.AddWithValue("@codigo", CStr(cmbLaCap.SelectedValue))
+            cmd.Parameters.AddWithValue("@pasajero", strPax)
+            If intTipo = 1 Then
+                Dim dblTarifa As Double = MontoCM(txtCMTarifa.Text), dblUsada As Double = MontoCM(txtCMTarifaUsada.Text), dblComision As Double = MontoCM(txtCMMontoCom.Text)
+                Dim dtFecha As Date = IIf(IsDate(lblCMFechaEmi.Text), lblCMFechaEmi.Text, Today)
+                cmd.CommandText = "INSERT INTO " & strTabla & "(reemb_id, iata, reemb_fecha_emision, reemb_folio_bsplink, reemb_domint, reemb_codigo, reemb_id_cliente, reemb_pasajero, reemb_descripcion_razon, reemb_solicita, reemb_periodo, reemb_pago_cash, reemb_monto_cash, reemb_pago_tc, reemb_tipo_tc_uno, reemb_numero_tc_uno, reemb_monto_tc_uno, reemb_tipo_tc_dos, reemb_numero_tc_dos, reemb_monto_tc_dos, reemb_tipo, reemb_tarifa, reemb_tarifa_usada, reemb_pct_comision, reemb_comision, reemb_impuestos, reemb_penalidad, reemb_impuesto_penalidad, reemb_estatus, reemb_iva_comision) " & _
+                    "VALUES(@id, @iata, @fecha, @folio, @domint, @codigo, @cliente, @pasajero, @razon, @solicita, @periodo, @pago_cash, @monto_cash, @pago_tc, @tipo_tc_uno, @numero_tc_uno, @monto_tc_uno, @tipo_tc_dos, @numero_tc_dos, @monto_tc_dos, @tipo, @tarifa, @tarifa_usada, @pct_comision, @comision, @impuestos, @penalidad, 0, @estatus, 0)"
+                cmd.Parameters.AddWithValue("@fecha", Format(dtFecha, "yyyyMMdd"))
+                cmd.Parameters.AddWithValue("@folio", Val(lblCMFolioBSPLink.Text))
+                cmd.Parameters.AddWithValue("@domint", cmbCMDomInt.Text)
+                cmd.Parameters.AddWithValue("@cliente", Trim(txtCMIdCte.Text))
+                cmd.Parameters.AddWithValue("@razon", Replace(Trim(txtCMOtroMotivo.Text), "'", ""))
+                cmd.Parameters.AddWithValue("@solicita", Trim(txtCMSolicita.Text))
+                cmd.Parameters.AddWithValue("@periodo", Trim(lblCMPeriodo.Text))
+                cmd.Parameters.AddWithValue("@pago_cash", IIf(chbCMContado.Checked, 1, 0))
+                cmd.Parameters.AddWithValue("@monto_cash", MontoCM(txtCMContado.Text))
+                cmd.Parameters.AddWithValue("@pago_tc", IIf(chbCMTc.Checked, 1, 0))
+                cmd.Parameters.AddWithValue("@tipo_tc_uno", cmbCMTipoTcUno.Text)
+                cmd.Parameters.AddWithValue("@numero_tc_uno", Trim(txtCMNumTcUno.Text))
+                cmd.Parameters.AddWithValue("@monto_tc_uno", MontoCM(txtCMCredUno.Text))
+                cmd.Parameters.AddWithValue("@tipo_tc_dos", cmbCMTipoTcDos.Text)
+                cmd.Parameters.AddWithValue("@numero_tc_dos", Trim(txtCMNumTcDos.Text))
+                cmd.Parameters.AddWithValue("@monto_tc_dos", MontoCM(txtCMCredDos.Text))
+                cmd.Parameters.AddWithValue("@tipo", IIf(cmbCMTipReemb.Text = "PARCIAL", "P", "T"))
+                cmd.Parameters.AddWithValue("@tarifa", dblTarifa)
+                cmd.Parameters.AddWithValue("@tarifa_usada", dblUsada)
+                cmd.Parameters.AddWithValue("@pct_comision", IIf(dblTarifa - dblUsada <> 0, dblComision / (dblTarifa - dblUsada) * 100, 0))
+                cmd.Parameters.AddWithValue("@comision", dblComision)
+                cmd.Parameters.AddWithValue("@impuestos", MontoCM(txtCMImpuestos.Text))
+                cmd.Parameters.AddWithValue("@penalidad", MontoCM(txtCMPenalidad.Text))
+                cmd.Parameters.AddWithValue("@estatus", EstatusCM(cmbCMEstatus.Text))
+                cmd.ExecuteNonQuery()
+                cmd.Parameters.Clear()
+                cmd.CommandText = "INSERT INTO " & strTabla & "_boleto(reemb_id, iata, reembol_boleto, reembol_tipo_boleto, reembol_cuno, reembol_cdos, reembol_ctres, reembol_ccuatro, reembol_fecha_emision, reembol_tipdoc_id, reembol_doc_folio) VALUES(@id, @iata, @boleto, 'B', @c1, @c2, @c3, @c4, @fecha, '', 0)"
+                cmd.Parameters.AddWithValue("@id", dblId)
+                cmd.Parameters.AddWithValue("@iata", strIata)
+                cmd.Parameters.AddWithValue("@boleto", CDbl(fgCMBol.GetData(1, 1)))
+                For intCup As Integer = 1 To 4
+                    cmd.Parameters.AddWithValue("@c" & intCup, IIf(CBool(IIf(IsDBNull(fgCMBol.GetData(1, intCup + 1)) Or fgCMBol.GetData(1, intCup + 1) Is Nothing, False, fgCMBol.GetData(1, intCup + 1))), 1, 0))
+                Next
+                cmd.Parameters.AddWithValue("@fecha", Format(IIf(IsDate(fgCMBol.GetData(1, 6)), fgCMBol.GetData(1, 6), dtFecha), "yyyyMMdd"))
+                cmd.ExecuteNonQuery()
+            Else
+                ' Row 1 of the calculation grid holds the airline amounts, row 2 the agency ones;
+                ' columns 1 to 4 are fare, taxes, commission and VAT on commission.
+                Dim fgCalc As C1.Win.C1FlexGrid.C1FlexGrid = IIf(intTipo = 2, fgADCalc, fgACCalc)
+                Dim lblEst As Label = IIf(intTipo = 2, lblADEstatus, lblACEstatus)
+                Dim cmbDI As ComboBox = IIf(intTipo = 2, cmbADDomInt, cmbACDomInt)
+                cmd.CommandText = "INSERT INTO " & strTabla & "(" & p & "_id, iata, " & p & "_fecha_emision, " & p & "_folio_bsplink, " & p & "_domint, " & p & "_codigo, " & p & "_id_cliente, " & p & "_pasajero, " & p & "_descripcion_razon, " & IIf(intTipo = 2, "adm_debita", "acm_acredita") & ", " & p & "_periodo, " & _
+                    p & "_tarifa_la, " & p & "_tarifa_ag, " & p & "_impuestos_la, " & p & "_impuestos_ag, " & p & "_comision_la, " & p & "_comision_ag, " & p & "_iva_comision_la, " & p & "_iva_comision_ag, " & p & "_estatus) " & _
+                    "VALUES(@id, @iata, @fecha, 0, @domint, @codigo, @cliente, @pasajero, @razon, @agente, '', @t1, @t2, @i1, @i2, @c1, @c2, @v1, @v2, @estatus)"
+                cmd.Parameters.AddWithValue("@fecha", Format(Today, "yyyyMMdd"))
+                cmd.Parameters.AddWithValue("@domint", cmbDI.Text)
+                cmd.Parameters.AddWithValue("@cliente", Trim(IIf(intTipo = 2, txtADIdCte.Text, txtACIdCte.Text)))
+                cmd.Parameters.AddWithValue("@razon", Replace(Trim(IIf(intTipo = 2, txtADRazon.Text, txtACRazon.Text)), "'", ""))
+                cmd.Parameters.AddWithValue("@agente", Trim(IIf(intTipo = 2, txtADAgente.Text, txtACAgente.Text)))
+                Dim strNom() As String = {"t", "i", "c", "v"}
+                For intCol As Integer = 1 To 4
+                    For intRow As Integer = 1 To 2
+                        cmd.Parameters.AddWithValue("@" & strNom(intCol - 1) & intRow, MontoCM(CStr(fgCalc.GetData(intRow, intCol)) & ""))
+                    Next
+                Next
+                cmd.Parameters.AddWithValue("@estatus", EstatusCM(lblEst.Text))
+                cmd.ExecuteNonQuery()
+                For Each dr As DataRow In dtDocumentos.Rows
+                    cmd.Parameters.Clear()
+                    cmd.CommandText = "INSERT INTO " & strTabla & "_boleto(" & p & "_id, iata, " & p & "_boleto) VALUES(@id, @iata, @boleto)"
+                    cmd.Parameters.AddWithValue("@id", dblId)
+                    cmd.Parameters.AddWithValue("@iata", strIata)
+                    cmd.Parameters.AddWithValue("@boleto", dr("numdocto"))
+                    cmd.ExecuteNonQuery()
+                Next
+            End If
+            trn.Commit()
+        Catch ex As Exception
+            trn.Rollback()
+            cnn.Close()
+            MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End Try
+        cnn.Close()
+        MessageBox.Show("La captura se guardó correctamente!", "CAPTURA GUARDADA", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+        MuestraPanel(Nothing)
+    End Sub
+
+    ' The reconciliation worker is done: the grid is bound and formatted, the indicator hidden.
+    Private Sub bgwCR_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgwCR.RunWorkerCompleted
+        pbCRCargando.Visible = False
+        Me.Cursor = Cursors.Default
+        If e.Error Is Nothing AndAlso TypeOf e.Result Is DataTable Then
+            fgCR.DataSource = e.Result
+            ConfiguraCR(False)
+        ElseIf Not e.Error Is Nothing Then
+            MessageBox.Show("Ocurrió el siguiente error: '" & e.Error.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End If
     End Sub
 
     Private Sub tsbNuevo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbNuevo.Click
