@@ -127,7 +127,7 @@ Public Class frmPersonalizacion
                 dbC_Sql += "VALUES("
                 dbC_Sql += "@per_razon_social, "
                 dbC_Sql += "@per_usuario_tech)"
-                dbC_Cmd.Parameters.AddWithValue("@per_usuario_tech", Trim(txtUsuarioTech.Text))
+                dbC_Cmd.Parameters.AddWithValue("@per_usuario_tech", CInt(Val(txtUsuarioTech.Text)))
             End If
             dbC_Cmd.Parameters.AddWithValue("@per_razon_social", Trim(txtRazonSocial.Text))
             dbC_Cmd.CommandText = dbC_Sql
