@@ -31,6 +31,8 @@ CREATE TABLE documento (
     doc_folio                        integer,
     doc_iata                         varchar(255),
     doc_record                       varchar(255),
+    doc_fecha                        timestamp,
+    doc_tipo_cambio                  numeric(18,4) DEFAULT 1,
     suc_id                           varchar(15),
     tipdoc_id                        integer
 );
