@@ -171,7 +171,7 @@ CREATE TABLE pais_estado (
 
 CREATE TABLE personalizacion (
     per_razon_social                 varchar(255),
-    per_usuario_tech                 varchar(255)
+    per_usuario_tech                 integer
 );
 
 CREATE TABLE proveedor (

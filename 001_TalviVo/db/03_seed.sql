@@ -1,0 +1,152 @@
+-- Rows the program needs to start and be used on an empty database `ant`:
+--   * user ADMIN (password ADMIN; at the first login mdiTalviVo asks to change it) with role 1, which
+--     may see every module and option;
+--   * the menu tree of product 2 (intProducto = 2 in mdiTalviVo): modulo = a panel of nbMenu (its Tag),
+--     modulo_opcion = an item of the panel's menu msOp<Tag> (its Tag), _nivel_uno = an item of that
+--     item's drop-down, _nivel_dos = the buttons that frmAlertas, frmPerfiles, frmDotBol, frmCodigosBSP
+--     and frmDirIatas show or hide (mond_id 10 New/Save, 20 Edit, 30 Delete); frmPerfilesMod lists the
+--     same tree to edit a role's permissions, which go to rol_modulo* with *_mostrar = 1;
+--   * one office, the agency's name (personalizacion), the countries of the office form, the filter
+--     fields of frmInfoBoletos, the version row read by frmAcercaDe and the document type of the
+--     commission invoices written by GeneraFacturaComisionBSP.
+
+-- Modules and menu options of product 2 -------------------------------------------------------------
+INSERT INTO modulo (prod_id, mod_id, mod_nombre) VALUES
+    (2, 1, 'Configuración'),
+    (2, 8, 'Reportes'),
+    (2, 9, 'Utilerías'),
+    (2, 20, 'Conciliación'),
+    (2, 21, 'Reembolsos'),
+    (2, 22, 'Débitos'),
+    (2, 23, 'Créditos');
+
+INSERT INTO modulo_opcion (prod_id, mod_id, op_id, op_descripcion) VALUES
+    (2, 1, 10, 'Sistema'),
+    (2, 1, 20, 'Seguridad'),
+    (2, 1, 30, 'Catálogos'),
+    (2, 8, 10, 'Reportes'),
+    (2, 9, 10, 'Buscar'),
+    (2, 9, 20, 'Sitios Web'),
+    (2, 9, 50, 'Soporte Remoto'),
+    (2, 9, 60, 'Buscar Actualizaciones'),
+    (2, 9, 70, 'Cambiar Razón Social'),
+    (2, 9, 80, 'Cambiar Oficina'),
+    (2, 9, 90, 'Activar licencia'),
+    (2, 9, 100, 'Configuración'),
+    (2, 9, 110, 'Cambiar Idioma'),
+    (2, 9, 120, 'Licenciamiento'),
+    (2, 20, 10, 'Conciliación'),
+    (2, 21, 10, 'Listado'),
+    (2, 21, 20, 'Captura Manual'),
+    (2, 21, 30, 'BSPLink'),
+    (2, 21, 40, 'Disponibles en BSPLink'),
+    (2, 21, 50, 'Por Periodos'),
+    (2, 22, 10, 'Listado'),
+    (2, 22, 20, 'BSPLink'),
+    (2, 22, 30, 'Disponibles en BSPLink'),
+    (2, 22, 40, 'Por Periodos'),
+    (2, 23, 10, 'Listado'),
+    (2, 23, 20, 'BSPLink'),
+    (2, 23, 30, 'Disponibles en BSPLink'),
+    (2, 23, 40, 'Por Periodos');
+
+INSERT INTO modulo_opcion_nivel_uno (prod_id, mod_id, op_id, monu_id, monu_descripcion) VALUES
+    (2, 1, 10, 10, 'Base de datos'),
+    (2, 1, 10, 20, 'Personalización'),
+    (2, 1, 10, 30, 'Alertas'),
+    (2, 1, 20, 10, 'Perfiles'),
+    (2, 1, 20, 20, 'Usuarios'),
+    (2, 1, 30, 10, 'Dotación de boletos'),
+    (2, 1, 30, 20, 'Directorio código IATA'),
+    (2, 1, 30, 30, 'Directorio IATAS');
+
+INSERT INTO modulo_opcion_nivel_dos (prod_id, mod_id, op_id, monu_id, mond_id, mond_descripcion) VALUES
+    (2, 1, 10, 30, 10, 'Guardar'),
+    (2, 1, 20, 10, 10, 'Nuevo'),
+    (2, 1, 20, 10, 20, 'Modificar'),
+    (2, 1, 20, 10, 30, 'Eliminar'),
+    (2, 1, 30, 10, 10, 'Nuevo'),
+    (2, 1, 30, 10, 20, 'Modificar'),
+    (2, 1, 30, 10, 30, 'Eliminar'),
+    (2, 1, 30, 20, 10, 'Nuevo'),
+    (2, 1, 30, 20, 20, 'Modificar'),
+    (2, 1, 30, 20, 30, 'Eliminar'),
+    (2, 1, 30, 30, 10, 'Modificar');
+
+-- Role 1 sees everything ----------------------------------------------------------------------------
+INSERT INTO rol (rol_id, rol_descripcion, rol_estatus) VALUES (1, 'ADMINISTRADOR', 1);
+
+INSERT INTO rol_modulo (rol_id, prod_id, mod_id, rm_mostrar)
+SELECT 1, prod_id, mod_id, 1 FROM modulo;
+INSERT INTO rol_modulo_opcion (rol_id, prod_id, mod_id, op_id, rmo_mostrar)
+SELECT 1, prod_id, mod_id, op_id, 1 FROM modulo_opcion;
+INSERT INTO rol_modulo_opcion_nivel_uno (rol_id, prod_id, mod_id, op_id, monu_id, rmonu_mostrar)
+SELECT 1, prod_id, mod_id, op_id, monu_id, 1 FROM modulo_opcion_nivel_uno;
+INSERT INTO rol_modulo_opcion_nivel_dos (rol_id, prod_id, mod_id, op_id, monu_id, mond_id, rmond_mostrar)
+SELECT 1, prod_id, mod_id, op_id, monu_id, mond_id, 1 FROM modulo_opcion_nivel_dos;
+INSERT INTO rol_modulo_opcion_nivel_tres (rol_id, prod_id, mod_id, op_id, monu_id, mond_id, mont_id, rmont_mostrar)
+SELECT 1, prod_id, mod_id, op_id, monu_id, mond_id, mont_id, 1 FROM modulo_opcion_nivel_tres;
+
+-- Countries of the office form (frmOficinasMod), the one office and the administrator ------------------
+INSERT INTO pais (pais_id, pais_nombre) VALUES
+    ('AR', 'ARGENTINA'),
+    ('BO', 'BOLIVIA'),
+    ('CO', 'COLOMBIA'),
+    ('CR', 'COSTA RICA'),
+    ('EC', 'ECUADOR'),
+    ('SV', 'EL SALVADOR'),
+    ('HN', 'HONDURAS'),
+    ('JM', 'JAMAICA'),
+    ('MX', 'MEXICO'),
+    ('PA', 'PANAMA'),
+    ('PE', 'PERU'),
+    ('UY', 'URUGUAY'),
+    ('VE', 'VENEZUELA');
+
+INSERT INTO pais_estado (pais_id, edo_id, edo_nombre) VALUES ('MX', 'CMX', 'CIUDAD DE MEXICO');
+INSERT INTO estado_ciudad (pais_id, edo_id, cd_id, cd_nombre) VALUES ('MX', 'CMX', '1', 'CIUDAD DE MEXICO');
+
+INSERT INTO sucursal (suc_id, rs_id, suc_nombre_comercial, suc_callenum, suc_colonia, suc_cp, suc_delegacion,
+                      pais_id, edo_id, cd_id, suc_tel_uno, suc_tel_dos, suc_tel_tres, suc_email,
+                      suc_fecha_captura, usr_id, suc_estatus, suc_fecha_actualizacion, suc_usr_id_actualizacion)
+VALUES ('1', 1, 'MATRIZ', '', '', '', '', 'MX', 'CMX', '1', '', '', '', '',
+        now(), 'ADMIN', 1, now(), 'ADMIN');
+
+INSERT INTO usuario (usr_id, suc_id, usr_password, usr_acceso_oficinas, usr_nombre, usr_paterno, usr_materno,
+                     usr_telefono, usr_email, rol_id, usr_activo)
+VALUES ('ADMIN', '1', 'ADMIN', 1, 'ADMINISTRADOR', '', '', '', '', 1, 1);
+
+INSERT INTO personalizacion (per_razon_social, per_usuario_tech) VALUES ('AGENCIA DE VIAJES', 0);
+
+-- Version row of the self-updater (frmAcercaDe reads it for product 2) ----------------------------------
+INSERT INTO update_info (ui_id, prod_id, ui_fecha, usr_id) VALUES (0, 2, now(), 'ADMIN');
+
+-- Document type of the commission invoices (GeneraFacturaComisionBSP) -----------------------------------
+INSERT INTO tipo_documento (tipdoc_id, tipdoc_nombre, tipdoc_tipo) VALUES (1, 'FACTURA DE COMISION BSP', 1);
+
+-- Filter fields of frmInfoBoletos (Tag 6), per language (1 Spanish, 2 English, 3 Portuguese). The SQL
+-- column is of the BSP side `a` or the back-office side `b` of its query; the type code (DBL, INT, STR,
+-- BLN, DTT) decides how the value is bound. "Serie Documento" and "Número Documento" are also the names
+-- the form matches to narrow the back-office join.
+INSERT INTO tsr_campo_filtro (cf_modulo, cf_idioma, cf_nombre_campo, cf_campo_sql, cf_tipo_dato) VALUES
+    (6, 1, 'Boleto', 'a.conbsp_boleto', 'DBL'),
+    (6, 1, 'Línea aérea', 'a.conbsp_codigo', 'STR'),
+    (6, 1, 'Tipo de boleto', 'a.conbsp_tipo_boleto', 'STR'),
+    (6, 1, 'Fecha de emisión', 'a.conbsp_fecha_emision', 'DTT'),
+    (6, 1, 'Conciliación', 'a.concil_id', 'INT'),
+    (6, 1, 'Serie Documento', 'b.conbo_seriefac', 'STR'),
+    (6, 1, 'Número Documento', 'b.conbo_numfac', 'DBL'),
+    (6, 2, 'Ticket', 'a.conbsp_boleto', 'DBL'),
+    (6, 2, 'Airline', 'a.conbsp_codigo', 'STR'),
+    (6, 2, 'Ticket type', 'a.conbsp_tipo_boleto', 'STR'),
+    (6, 2, 'Issue date', 'a.conbsp_fecha_emision', 'DTT'),
+    (6, 2, 'Reconciliation', 'a.concil_id', 'INT'),
+    (6, 2, 'Document series', 'b.conbo_seriefac', 'STR'),
+    (6, 2, 'Document number', 'b.conbo_numfac', 'DBL'),
+    (6, 3, 'Bilhete', 'a.conbsp_boleto', 'DBL'),
+    (6, 3, 'Companhia aérea', 'a.conbsp_codigo', 'STR'),
+    (6, 3, 'Tipo de bilhete', 'a.conbsp_tipo_boleto', 'STR'),
+    (6, 3, 'Data de emissão', 'a.conbsp_fecha_emision', 'DTT'),
+    (6, 3, 'Conciliação', 'a.concil_id', 'INT'),
+    (6, 3, 'Série do documento', 'b.conbo_seriefac', 'STR'),
+    (6, 3, 'Número do documento', 'b.conbo_numfac', 'DBL');
