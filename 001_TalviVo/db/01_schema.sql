@@ -34,7 +34,7 @@ CREATE TABLE documento (
     doc_fecha                        timestamp,
     doc_tipo_cambio                  numeric(18,4) DEFAULT 1,
     suc_id                           varchar(15),
-    tipdoc_id                        integer
+    tipdoc_id                        varchar(10)
 );
 
 CREATE TABLE documento_forma_pago (
@@ -43,7 +43,7 @@ CREATE TABLE documento_forma_pago (
     docfp_monto                      numeric(18,2) DEFAULT 0,
     fp_id                            integer,
     suc_id                           varchar(15),
-    tipdoc_id                        integer
+    tipdoc_id                        varchar(10)
 );
 
 CREATE TABLE documento_impuesto (
@@ -52,7 +52,7 @@ CREATE TABLE documento_impuesto (
     docserv_id                       integer,
     imp_id                           integer,
     suc_id                           varchar(15),
-    tipdoc_id                        integer
+    tipdoc_id                        varchar(10)
 );
 
 CREATE TABLE documento_servicio (
@@ -69,7 +69,7 @@ CREATE TABLE documento_servicio (
     fv_numero                        numeric(18,0),
     prov_id                          integer,
     suc_id                           varchar(15),
-    tipdoc_id                        integer
+    tipdoc_id                        varchar(10)
 );
 
 CREATE TABLE dotacion_boleto (
@@ -260,7 +260,7 @@ CREATE TABLE sucursal (
 );
 
 CREATE TABLE tipo_documento (
-    tipdoc_id                        integer,
+    tipdoc_id                        varchar(10),
     tipdoc_nombre                    varchar(255),
     tipdoc_tipo                      integer DEFAULT 0
 );
@@ -605,7 +605,7 @@ CREATE TABLE tsr_reembolso_boleto (
     reembol_cuno                     integer DEFAULT 0,
     reembol_doc_folio                integer DEFAULT 0,
     reembol_fecha_emision            timestamp,
-    reembol_tipdoc_id                integer,
+    reembol_tipdoc_id                varchar(10),
     reembol_tipo_boleto              varchar(10)
 );
 

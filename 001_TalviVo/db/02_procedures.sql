@@ -410,7 +410,7 @@ CREATE FUNCTION generafacturacomisionbsp(
     tipocambio numeric DEFAULT 1
 ) RETURNS integer LANGUAGE plpgsql AS $$
 DECLARE
-    v_tipdoc integer;
+    v_tipdoc varchar(10);
     v_folio integer;
 BEGIN
     SELECT tipdoc_id INTO v_tipdoc FROM tipo_documento

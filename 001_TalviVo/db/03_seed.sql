@@ -122,7 +122,7 @@ INSERT INTO personalizacion (per_razon_social, per_usuario_tech) VALUES ('AGENCI
 INSERT INTO update_info (ui_id, prod_id, ui_fecha, usr_id) VALUES (0, 2, now(), 'ADMIN');
 
 -- Document type of the commission invoices (GeneraFacturaComisionBSP) -----------------------------------
-INSERT INTO tipo_documento (tipdoc_id, tipdoc_nombre, tipdoc_tipo) VALUES (1, 'FACTURA DE COMISION BSP', 1);
+INSERT INTO tipo_documento (tipdoc_id, tipdoc_nombre, tipdoc_tipo) VALUES ('FCB', 'FACTURA DE COMISION BSP', 1);
 
 -- Filter fields of frmInfoBoletos (Tag 6), per language (1 Spanish, 2 English, 3 Portuguese). The SQL
 -- column is of the BSP side `a` or the back-office side `b` of its query; the type code (DBL, INT, STR,
