@@ -288,7 +288,6 @@ Public Class frmLogin
             intIdioma = CInt(GetSetting("ANT", strLlave, "IDIOMA", ""))
         End If
         intNumIatas = CInt(Val(GetSetting("ANT", strLlave, "NI", "0")))
-        PeriodoLicencia()
 
         strUsrId = strId
         strUsrNombre = strNombre
@@ -300,30 +299,6 @@ Public Class frmLogin
 
         Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
-
-    'Periodo de la licencia (PI/PP) de la razón social elegida, leído como en mdiTalviVo_Load
-    Private Sub PeriodoLicencia()
-        Try
-            dtFecIniVal = FechaLlave(GetSetting("ANT", strLlave, "PI", ""))
-            dtFecFinVal = FechaLlave(GetSetting("ANT", strLlave, "PP", ""))
-        Catch ex As Exception
-            'Sin fechas legibles se conservan las que cargó mdiTalviVo_Load
-        End Try
-    End Sub
-
-    Private Function FechaLlave(ByVal strFecha As String) As Date
-        strFecha = Replace(strFecha, "!", "1")
-        strFecha = Replace(strFecha, "@", "2")
-        strFecha = Replace(strFecha, "#", "3")
-        strFecha = Replace(strFecha, "$", "4")
-        strFecha = Replace(strFecha, "%", "5")
-        strFecha = Replace(strFecha, "^", "6")
-        strFecha = Replace(strFecha, "&", "7")
-        strFecha = Replace(strFecha, "*", "8")
-        strFecha = Replace(strFecha, "(", "9")
-        strFecha = Replace(strFecha, ")", "0")
-        Return CDate(Mid(strFecha, 1, 2) & "/" & Mid(strFecha, 3, 2) & "/" & Mid(strFecha, 5, 4))
-    End Function
 
     Private Sub btnCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancelar.Click
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
