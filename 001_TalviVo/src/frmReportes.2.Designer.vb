@@ -1,5 +1,21 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmReportes
     Inherits System.Windows.Forms.Form
+
+    'Form reemplaza a Dispose para limpiar la lista de componentes.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Requerido por el Diseñador de Windows Forms
+    Private components As System.ComponentModel.IContainer
 
     Friend WithEvents tsOpciones As System.Windows.Forms.ToolStrip
     Friend WithEvents tsbCerrar As System.Windows.Forms.ToolStripButton
@@ -62,4 +78,20 @@ Partial Class frmReportes
     Friend WithEvents tslRepNom As System.Windows.Forms.ToolStripLabel
     Friend WithEvents tsbExcel As System.Windows.Forms.ToolStripButton
     Friend WithEvents sfdExcel As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbBuscar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents lbMoneda As System.Windows.Forms.Label
+    Friend WithEvents cmbMoneda As System.Windows.Forms.ComboBox
+    Friend WithEvents crvRep As CrystalDecisions.Windows.Forms.CrystalReportViewer
+    Friend WithEvents tsbGuardar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tslBoleto As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents tstxtBoleto As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents tsbBoleto As System.Windows.Forms.ToolStripButton
+    Friend WithEvents chtRep1 As Dundas.Charting.WinControl.Chart
+    Friend WithEvents separador As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbSave As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbSave1 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cmbTipBol As System.Windows.Forms.ComboBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
 End Class
