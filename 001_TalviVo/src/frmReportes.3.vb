@@ -553,9 +553,9 @@ Partial Public Class frmReportes
             Do While dr.Read
                 i = fgRep.Rows.Count
                 fgRep.Rows.Count = i + 1
-                dblContado = Val(CStr(If(IsDBNull(dr("contado")), 0, dr("contado"))))
-                dblCredito = Val(CStr(If(IsDBNull(dr("credito")), 0, dr("credito"))))
-                dblImpuestos = Val(CStr(If(IsDBNull(dr("impuestos")), 0, dr("impuestos"))))
+                dblContado = CDbl(If(IsDBNull(dr("contado")), 0, dr("contado")))
+                dblCredito = CDbl(If(IsDBNull(dr("credito")), 0, dr("credito")))
+                dblImpuestos = CDbl(If(IsDBNull(dr("impuestos")), 0, dr("impuestos")))
                 fgRep.SetData(i, 0, Format(CDate(dr("concil_fecha_inicia")), MyDTFI.ShortDatePattern) & "-" & Format(CDate(dr("concil_fecha_termina")), MyDTFI.ShortDatePattern))
                 fgRep.SetData(i, 1, dr("boleto"))
                 fgRep.SetData(i, 2, dr("ruta"))
@@ -577,7 +577,7 @@ Partial Public Class frmReportes
                 fgRep.SetData(i, 16, dblImpuestos)
                 fgRep.SetData(i, 17, dblContado + dblCredito)
                 ' The column is formatted "p", which expects a fraction.
-                fgRep.SetData(i, 18, Val(CStr(If(IsDBNull(dr("pct_comision")), 0, dr("pct_comision")))) / 100)
+                fgRep.SetData(i, 18, CDbl(If(IsDBNull(dr("pct_comision")), 0, dr("pct_comision"))) / 100)
                 fgRep.SetData(i, 19, dr("comision"))
                 fgRep.SetData(i, 20, dr("iva_comision"))
                 fgRep.SetData(i, 21, dr("gto_anulacion"))
@@ -744,6 +744,34 @@ Partial Public Class frmReportes
         Else
             intChartIngMerc = 0
             pnlVReportes.BringToFront()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Saves the chart on screen as a PNG image; tsbSave serves chtRep and tsbSave1 chtRep1.
+    ''' </summary>
+    Private Sub tsbSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbSave.Click, tsbSave1.Click
+        Dim ctlChart As Control = If(sender Is tsbSave1, CType(chtRep1, Control), CType(chtRep, Control))
+        Dim sfdImagen As New SaveFileDialog
+        sfdImagen.RestoreDirectory = True
+        sfdImagen.AddExtension = True
+        Select Case intIdioma
+            Case 2
+                sfdImagen.Filter = "PNG image (*.png)|*.png"
+            Case 3
+                sfdImagen.Filter = "Imagem PNG (*.png)|*.png"
+            Case Else
+                sfdImagen.Filter = "Imagen PNG (*.png)|*.png"
+        End Select
+        If sfdImagen.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso Len(sfdImagen.FileName) > 0 Then
+            Try
+                Using bmp As New Bitmap(ctlChart.Width, ctlChart.Height)
+                    ctlChart.DrawToBitmap(bmp, New Rectangle(0, 0, ctlChart.Width, ctlChart.Height))
+                    bmp.Save(sfdImagen.FileName, System.Drawing.Imaging.ImageFormat.Png)
+                End Using
+            Catch ex As Exception
+                MensajeError(ex.Message)
+            End Try
         End If
     End Sub
 
