@@ -492,13 +492,13 @@ Partial Public Class frmReportes
         strSQL = "SELECT a.concil_fecha_inicia, a.concil_fecha_termina, a.iata, "
         strSQL += "b." & strP & "boleto AS boleto, "
         strSQL += If(bBO, "b.conbo_ruta AS ruta, 0 AS digito, '' AS cupon, 0 AS gto_anulacion, ", "'' AS ruta, b.conbsp_digito AS digito, b.conbsp_cupon AS cupon, b.conbsp_gto_anulacion AS gto_anulacion, ")
-        strSQL += "b." & strP & "codigo AS codigo, ISNULL(c.codbsp_descripcion, '') AS aerolinea, "
+        strSQL += "b." & strP & "codigo AS codigo, c.codbsp_descripcion AS aerolinea, "
         strSQL += "b." & strP & "fecha_emision AS fecha_emision, "
         strSQL += If(bBO, "'' AS tipo_boleto, ", "b.conbsp_tipo_boleto AS tipo_boleto, ")
         strSQL += "b." & strP & "contado AS contado, b." & strP & "credito AS credito, b." & strP & "impuestos AS impuestos, "
         strSQL += "b." & strP & "pct_comision AS pct_comision, b." & strP & "comision AS comision, b." & strP & "iva_comision AS iva_comision, "
         strSQL += "b." & strP & "neto AS neto, b." & strP & "tarjeta AS tarjeta, b." & strP & "estatus AS estatus, b." & strP & "domint AS domint, "
-        strSQL += If(bBO, "'' AS clase, '' AS interlineal, '' AS tourcode, '' AS cteid ", "ISNULL(d.ia_clase, '') AS clase, ISNULL(d.ia_interlineal, '') AS interlineal, ISNULL(d.ia_tourcode, '') AS tourcode, ISNULL(d.ia_cteid, '') AS cteid ")
+        strSQL += If(bBO, "NULL AS clase, NULL AS interlineal, NULL AS tourcode, NULL AS cteid ", "d.ia_clase AS clase, d.ia_interlineal AS interlineal, d.ia_tourcode AS tourcode, d.ia_cteid AS cteid ")
         strSQL += "FROM tsr_conciliacion a "
         strSQL += If(bBO, "INNER JOIN tsr_conciliacion_backoffice b ON b.concil_id = a.concil_id ", "INNER JOIN tsr_conciliacion_bsp b ON b.concil_id = a.concil_id ")
         strSQL += "LEFT JOIN tsr_codigo_bsp c ON c.codbsp_codigo = b." & strP & "codigo "
@@ -559,13 +559,13 @@ Partial Public Class frmReportes
                 fgRep.SetData(i, 0, Format(CDate(dr("concil_fecha_inicia")), MyDTFI.ShortDatePattern) & "-" & Format(CDate(dr("concil_fecha_termina")), MyDTFI.ShortDatePattern))
                 fgRep.SetData(i, 1, dr("boleto"))
                 fgRep.SetData(i, 2, dr("ruta"))
-                fgRep.SetData(i, 3, dr("clase"))
-                fgRep.SetData(i, 4, dr("interlineal"))
-                fgRep.SetData(i, 5, dr("tourcode"))
+                fgRep.SetData(i, 3, Valor(dr("clase")))
+                fgRep.SetData(i, 4, Valor(dr("interlineal")))
+                fgRep.SetData(i, 5, Valor(dr("tourcode")))
                 fgRep.SetData(i, 6, dr("digito"))
                 fgRep.SetData(i, 7, dr("cupon"))
                 fgRep.SetData(i, 8, dr("codigo"))
-                fgRep.SetData(i, 9, dr("aerolinea"))
+                fgRep.SetData(i, 9, Valor(dr("aerolinea")))
                 If Not IsDBNull(dr("fecha_emision")) Then
                     fgRep.SetData(i, 10, Format(CDate(dr("fecha_emision")), MyDTFI.ShortDatePattern))
                     fgRep.SetData(i, 11, MonthName(Month(CDate(dr("fecha_emision")))))
@@ -586,7 +586,7 @@ Partial Public Class frmReportes
                 fgRep.SetData(i, 24, dr("estatus"))
                 fgRep.SetData(i, 25, dr("domint"))
                 fgRep.SetData(i, 26, dr("iata"))
-                fgRep.SetData(i, 27, dr("cteid"))
+                fgRep.SetData(i, 27, Valor(dr("cteid")))
                 fgRep.SetData(i, 28, "")
             Loop
             dr.Close()
@@ -600,6 +600,14 @@ Partial Public Class frmReportes
         MuestraGrid()
         Me.Cursor = Cursors.Default
     End Sub
+
+    ''' <summary>
+    ''' The value read, or "" for a NULL (columns of the optional joined tables).
+    ''' </summary>
+    Private Function Valor(ByVal objValor As Object) As Object
+        If IsDBNull(objValor) Then Return ""
+        Return objValor
+    End Function
 
     Private Sub MuestraGrid()
         crvRep.Visible = False
