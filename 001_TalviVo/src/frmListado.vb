@@ -9,6 +9,165 @@ Imports C1.Win.C1FlexGrid
 Partial Public Class frmListado
     Inherits System.Windows.Forms.Form
 
+    ' Origen: 1 Reembolsos, 2 ADM's (débitos), 3 ACM's (créditos); intListadoDe takes it on load.
+    Public Origen As Integer = 1
+    Dim intListadoDe As Integer
+
+    Dim dtDocumentos As New DataTable
+    Dim dblAdmId As Double
+    Dim intReembDisp, intReembDispTot, intReembProc As Integer
+    Dim intAdmDisp, intAdmDispTot, intAdmProc As Integer
+    Dim intAcmDisp, intAcmDispTot, intAcmProc As Integer
+    Dim dblFolioConsultado As Double
+    Dim strFolioConsultado As String = ""
+    Dim strFoliosConsultados As String = ""
+    Dim bQueryButtonClicked As Boolean
+    Dim intPagina As Integer = 1
+    Dim intPaginas As Integer = 1
+    Dim strPaginas As String = ""
+
+    Private Sub frmListado_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        intListadoDe = Origen
+        dtDocumentos.Columns.Add("numdocto", GetType(Double))
+        Select Case intListadoDe
+            Case 1 : tslTitulo.Text = "Listado de Reembolsos"
+            Case 2 : tslTitulo.Text = "Listado de ADM's"
+            Case 3 : tslTitulo.Text = "Listado de ACM's"
+        End Select
+        Me.Text = tslTitulo.Text
+    End Sub
+
+    ''' <summary>
+    ''' Refunds (1), ADMs (2) or ACMs (3) between two dates, as the listings show them. Bound after
+    ''' the fixed column, grid column 1 is "IATA/folio BSPLink" and column 3 the status text, which the status update reads back.
+    ''' strBD is the table prefix ("" for ant, "bsp.dbo." for the legacy module). Filters follow
+    ''' the "Filtrar por" list: 1 manual, 2 BSPLink, 3 pending, 4 applied, 5 letter, 6 rejected,
+    ''' 7 under investigation.
+    ''' </summary>
+    Friend Shared Function ConsultaListado(ByVal intTipo As Integer, ByVal strBD As String, ByVal dtIni As Date, ByVal dtFin As Date, ByVal bDom As Boolean, ByVal bInt As Boolean, ByVal strIata As String, ByVal strLa As String, ByVal intFiltro As Integer) As DataTable
+        Dim p As String = Choose(intTipo, "reemb", "adm", "acm")
+        Dim strTabla As String = strBD & "tsr_" & Choose(intTipo, "reembolso", "adm", "acm")
+        Dim strMonto As String = Choose(intTipo, "a.reemb_monto_cash + a.reemb_monto_tc_uno + a.reemb_monto_tc_dos", "(a.adm_tarifa_la + a.adm_impuestos_la - a.adm_comision_la - a.adm_iva_comision_la) - (a.adm_tarifa_ag + a.adm_impuestos_ag - a.adm_comision_ag - a.adm_iva_comision_ag)", "(a.acm_tarifa_ag + a.acm_impuestos_ag - a.acm_comision_ag - a.acm_iva_comision_ag) - (a.acm_tarifa_la + a.acm_impuestos_la - a.acm_comision_la - a.acm_iva_comision_la)")
+        Dim strSQL As String = "SELECT a.iata + '/' + CAST(CAST(a." & p & "_folio_bsplink AS BIGINT) AS VARCHAR(20)) AS folio, a." & p & "_fecha_emision AS fecha, " & _
+            "CASE a." & p & "_estatus WHEN 1 THEN 'PENDIENTE' WHEN 2 THEN 'APLICADO' WHEN 3 THEN 'MODIFICADO POR AGENTE' WHEN 4 THEN 'RECHAZADO' WHEN 5 THEN 'BAJO REVISIÓN' ELSE '' END AS estatus, " & _
+            "a." & p & "_codigo AS linea_aerea, a." & p & "_domint AS domint, a." & p & "_pasajero AS pasajero, a." & p & "_periodo AS periodo, " & strMonto & " AS monto, a." & p & "_descripcion_razon AS razon, a.iata, a." & p & "_id AS id " & _
+            "FROM " & strTabla & " a WHERE a." & p & "_fecha_emision BETWEEN @fec_ini AND @fec_fin "
+        If Not bDom Then strSQL &= "AND a." & p & "_domint <> 'DOM' "
+        If Not bInt Then strSQL &= "AND a." & p & "_domint <> 'INT' "
+        If Len(Trim(strIata)) > 0 Then strSQL &= "AND a.iata = @iata "
+        If Len(Trim(strLa)) > 0 Then strSQL &= "AND a." & p & "_codigo = @la "
+        Select Case intFiltro
+            Case 1 : strSQL &= "AND ISNULL(a." & p & "_folio_bsplink, 0) = 0 "
+            Case 2 : strSQL &= "AND ISNULL(a." & p & "_folio_bsplink, 0) <> 0 "
+            Case 3 : strSQL &= "AND a." & p & "_estatus = 1 "
+            Case 4 : strSQL &= "AND a." & p & "_estatus = 2 "
+            Case 5 : strSQL &= IIf(intTipo = 1, "AND a.reemb_enviado_carta = 1 ", "AND 1 = 0 ")
+            Case 6 : strSQL &= "AND a." & p & "_estatus = 4 "
+            Case 7 : strSQL &= "AND a." & p & "_estatus = 5 "
+        End Select
+        strSQL &= "ORDER BY a." & p & "_fecha_emision, a." & p & "_id"
+
+        Dim dt As New DataTable
+        Dim cnn As SqlConnection = DbConn()
+        If Not cnn Is Nothing Then
+            Dim cmd As New SqlCommand(strSQL, cnn)
+            cmd.Parameters.AddWithValue("@fec_ini", Format(dtIni, "yyyyMMdd"))
+            cmd.Parameters.AddWithValue("@fec_fin", Format(dtFin, "yyyyMMdd"))
+            cmd.Parameters.AddWithValue("@iata", Trim(strIata))
+            cmd.Parameters.AddWithValue("@la", Trim(strLa))
+            Try
+                Dim da As New SqlDataAdapter(cmd)
+                da.Fill(dt)
+            Catch ex As Exception
+                MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Try
+            cnn.Close()
+        End If
+        Return dt
+    End Function
+
+    Private Sub tsbVerRep_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbVerRep.Click
+        Dim dtIni As Date = dtFecIni.Value.Date, dtFin As Date = dtFecFin.Value.Date
+        If rbPeriodos.Checked And IsNumeric(cmbPeriodos.Text) Then
+            ' A period is typed as yyyymmdd of its first day; it runs for the days up to the next one.
+            Dim strPer As String = Trim(cmbPeriodos.Text)
+            If Len(strPer) = 8 Then
+                dtIni = New Date(CInt(Mid(strPer, 1, 4)), CInt(Mid(strPer, 5, 2)), CInt(Mid(strPer, 7, 2)))
+                dtFin = dtIni.AddDays(6)
+            End If
+        End If
+        Me.Cursor = Cursors.WaitCursor
+        fgLis.DataSource = ConsultaListado(intListadoDe, "", dtIni, dtFin, chbDom.Checked, chbInt.Checked, IIf(cmbIata.Text = "TODAS" Or cmbIata.Text = "TODOS", "", cmbIata.Text), IIf(cmbLA.Text = "TODAS", "", cmbLA.Text), cmbFiltrar.SelectedIndex)
+        fgLis.AutoSizeCols()
+        Me.Cursor = Cursors.Default
+    End Sub
+
+    Private Sub tsbOpciones_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbOpciones.Click
+        SplitContainer1.Panel1Collapsed = Not SplitContainer1.Panel1Collapsed
+    End Sub
+
+    Private Sub tsbSalir_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbSalir.Click
+        Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Actualizar Estatus: logs in to BSPLink with the user of the IATA filtered (or the first one
+    ''' that has a user) and lets wbBSPLink_DocumentCompleted walk the records listed in fgLis.
+    ''' </summary>
+    Private Sub tsbActEstatus_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbActEstatus.Click
+        If fgLis.Rows.Count <= 1 Or bNavegando Then Exit Sub
+        If Not frmBSPLink.CargaCredencialesBSPLink(IIf(IsNumeric(cmbIata.Text), cmbIata.Text, "")) Then Exit Sub
+        frmBSPLink.LimpiaBanderasBSPLink()
+        bActualizandoEst = True
+        strFoliosConsultados = ""
+        intPagina = 1
+        intPaginas = 1
+        bNavegando = True
+        wbBSPLink.Navigate("https://www.bsplink.iata.org/bsplink14/Default.asp")
+        If Not bgwNavegando.IsBusy Then bgwNavegando.RunWorkerAsync()
+    End Sub
+
+    ' Shows the progress window while the page-by-page run goes on in the UI thread; the window
+    ' closes itself once bNavegando is cleared.
+    Private Sub bgwNavegando_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bgwNavegando.DoWork
+        Dim frmNav As New frmNavegando
+        frmNav.Leyenda = "Actualizando estatus desde BSPLink..."
+        frmNav.Nota = "Espere un momento por favor."
+        frmNav.ShowDialog()
+    End Sub
+
+    Private Sub tsbExcel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbExcel.Click
+        sfdExcel.RestoreDirectory = True
+        sfdExcel.FilterIndex = 1
+        Select Case intIdioma
+            Case 2
+                sfdExcel.Filter = "Excel files (*.xls)|*.xls|All files (*.*)|*.*"
+            Case Else
+                sfdExcel.Filter = "Archivos de excel (*.xls)|*.xls|Todos los archivos (*.*)|*.*"
+        End Select
+        sfdExcel.AddExtension = True
+        sfdExcel.FileName = ""
+        sfdExcel.ShowDialog()
+        If Len(sfdExcel.FileName) > 0 Then
+            fgLis.SaveExcel(sfdExcel.FileName, tslTitulo.Text, C1.Win.C1FlexGrid.FileFlags.IncludeFixedCells)
+            Select Case intIdioma
+                Case 1
+                    MessageBox.Show("El archivo se guardó correctamente!", "ARCHIVO GUARDADO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Case 2
+                    MessageBox.Show("The file was correctly saved!", "FILE SAVED", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Case 3
+                    MessageBox.Show("O arquivo foi salvo corretamente!", "ARQUIVO SALVO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            End Select
+        End If
+    End Sub
+
+    Private Sub frmListado_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        If bActualizandoEst Then
+            frmBSPLink.LimpiaBanderasBSPLink()
+            bNavegando = False
+        End If
+    End Sub
+
     ''' <summary>
     ''' Drives the whole BSPLink run as a page-by-page state machine. Each finished document decides
     ''' the next navigation from the mode flags (bActualizandoEst, bReembolsosDisp, bAdmDisp,
@@ -16,7 +175,7 @@ Partial Public Class frmListado
     ''' just loaded. The WebBrowser control raises this event for every frame as well as the top
     ''' page, so e.Url names the document that finished, which is often a frame.
     ''' </summary>
-    Private Sub wbBSPLink_DocumentCompleted(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs)
+    Private Sub wbBSPLink_DocumentCompleted(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles wbBSPLink.DocumentCompleted
         Try
             ' bNoNavegar splits the handler in two. While it is False, login, query and result
             ' pages are handled here. Once a result page sets it True, the next document, a detail
