@@ -1,10 +1,11 @@
 ' Stand-in for Dundas.Charting.WinControl (Dundas Chart for Windows Forms), written from the program's use in
 ' frmReportes (designer and frmReportes.2.vb) and frmReembolsos (designer): a Chart control holding ChartAreas,
-' Series, Legends and Titles, series bound with Points.DataBindXY(reader, "xField", reader, "yField"), column
-' charts with value labels, axis titles and label formats, 3D areas, palette. It hands all drawing on to the
-' framework's System.Windows.Forms.DataVisualization.Charting.Chart, which sits inside the control.
+' Series, Legends and Titles; series bound with Points.DataBindXY(reader, "xField", reader, "yField"); column
+' charts with value labels, axis titles, label formats, interval, palette, colours and shadow.
+' The control draws the chart itself with System.Drawing (ChartDibujo.vb), because the framework chart of Mono
+' (System.Windows.Forms.DataVisualization) is not implemented there.
 Imports System.ComponentModel
-Imports Graf = System.Windows.Forms.DataVisualization.Charting
+Imports System.Drawing
 
 Namespace Dundas.Charting.WinControl
 
@@ -45,7 +46,6 @@ Namespace Dundas.Charting.WinControl
         Inherits System.Windows.Forms.Control
         Implements ISupportInitialize
 
-        Friend ReadOnly Interno As New Graf.Chart()
         Private ReadOnly colAreas As ChartAreaCollection
         Private ReadOnly colSeries As SeriesCollection
         Private ReadOnly colLeyendas As LegendCollection
@@ -58,8 +58,9 @@ Namespace Dundas.Charting.WinControl
             colSeries = New SeriesCollection(Me)
             colLeyendas = New LegendCollection(Me)
             colTitulos = New TitleCollection(Me)
-            Interno.Dock = System.Windows.Forms.DockStyle.Fill
-            Controls.Add(Interno)
+            SetStyle(System.Windows.Forms.ControlStyles.AllPaintingInWmPaint Or System.Windows.Forms.ControlStyles.UserPaint Or
+                     System.Windows.Forms.ControlStyles.OptimizedDoubleBuffer Or System.Windows.Forms.ControlStyles.ResizeRedraw, True)
+            BackColor = Color.White
         End Sub
 
         <DesignerSerializationVisibility(DesignerSerializationVisibility.Content)>
@@ -90,14 +91,14 @@ Namespace Dundas.Charting.WinControl
             End Get
         End Property
 
+        ''' <summary>The colour set for series that have no colour of their own.</summary>
         Public Property Palette As ChartColorPalette
             Get
                 Return enmPaleta
             End Get
             Set(ByVal value As ChartColorPalette)
                 enmPaleta = value
-                Dim p As Graf.ChartColorPalette
-                If [Enum].TryParse(value.ToString(), p) Then Interno.Palette = p
+                Invalidate()
             End Set
         End Property
 
@@ -115,375 +116,112 @@ Namespace Dundas.Charting.WinControl
             End Set
         End Property
 
-        Public Overrides Property Text As String
-            Get
-                Return MyBase.Text
-            End Get
-            Set(ByVal value As String)
-                MyBase.Text = value
-                Interno.Text = value
-            End Set
-        End Property
-
-        ''' <summary>
-        ''' Keeps every series pointing at an existing chart area and legend, as the framework chart refuses to
-        ''' draw a series whose area or legend name is unknown: a series with no (or an unknown) area goes to the
-        ''' first area, one with an unknown legend to the first legend.
-        ''' </summary>
-        Friend Sub Ajustar()
-            Dim strArea As String = If(Interno.ChartAreas.Count > 0, Interno.ChartAreas(0).Name, "")
-            Dim strLeyenda As String = If(Interno.Legends.Count > 0, Interno.Legends(0).Name, "")
-            For Each s As Graf.Series In Interno.Series
-                If Interno.ChartAreas.IndexOf(s.ChartArea) < 0 Then s.ChartArea = strArea
-                If Interno.Legends.IndexOf(s.Legend) < 0 Then s.Legend = strLeyenda
-            Next
-            Interno.Invalidate()
+        Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
+            MyBase.OnPaint(e)
+            ChartDibujo.Dibujar(Me, e.Graphics, ClientRectangle)
         End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
-            DirectCast(Interno, ISupportInitialize).BeginInit()
         End Sub
 
         Public Sub EndInit() Implements ISupportInitialize.EndInit
-            DirectCast(Interno, ISupportInitialize).EndInit()
-            Ajustar()
+            Invalidate()
         End Sub
     End Class
 
     ''' <summary>A plotting area with its two axes.</summary>
     Public Class ChartArea
-        Friend ReadOnly Interno As Graf.ChartArea
-        Private ReadOnly objEjeX As Axis
-        Private ReadOnly objEjeY As Axis
-        Private ReadOnly objEstilo3D As ChartArea3DStyle
-
-        Public Sub New()
-            Me.New(New Graf.ChartArea())
-        End Sub
-
-        Friend Sub New(ByVal area As Graf.ChartArea)
-            Interno = area
-            objEjeX = New Axis(area.AxisX)
-            objEjeY = New Axis(area.AxisY)
-            objEstilo3D = New ChartArea3DStyle(area.Area3DStyle)
-        End Sub
-
-        Public Property Name As String
-            Get
-                Return Interno.Name
-            End Get
-            Set(ByVal value As String)
-                Interno.Name = value
-            End Set
-        End Property
-
-        Public ReadOnly Property AxisX As Axis
-            Get
-                Return objEjeX
-            End Get
-        End Property
-
-        Public ReadOnly Property AxisY As Axis
-            Get
-                Return objEjeY
-            End Get
-        End Property
-
-        Public ReadOnly Property Area3DStyle As ChartArea3DStyle
-            Get
-                Return objEstilo3D
-            End Get
-        End Property
+        Public Property Name As String = ""
+        Public ReadOnly Property AxisX As New Axis()
+        Public ReadOnly Property AxisY As New Axis()
+        Public ReadOnly Property Area3DStyle As New ChartArea3DStyle()
     End Class
 
+    ''' <summary>3D look of an area (kept; the stand-in draws areas flat, with the series' shadow).</summary>
     Public Class ChartArea3DStyle
-        Private ReadOnly objInterno As Graf.ChartArea3DStyle
-
-        Friend Sub New(ByVal estilo As Graf.ChartArea3DStyle)
-            objInterno = estilo
-        End Sub
-
         Public Property Enable3D As Boolean
-            Get
-                Return objInterno.Enable3D
-            End Get
-            Set(ByVal value As Boolean)
-                objInterno.Enable3D = value
-            End Set
-        End Property
-
         Public Property Perspective As Integer
-            Get
-                Return objInterno.Perspective
-            End Get
-            Set(ByVal value As Integer)
-                objInterno.Perspective = value
-            End Set
-        End Property
     End Class
 
     ''' <summary>An axis of a chart area: title, title font, label format, interval, margin.</summary>
     Public Class Axis
-        Private ReadOnly objInterno As Graf.Axis
-        Private objEtiqueta As Label
+        Private objEtiqueta As New Label()
 
-        Friend Sub New(ByVal eje As Graf.Axis)
-            objInterno = eje
-        End Sub
+        Public Property Title As String = ""
+        Public Property TitleFont As Font = New Font("Microsoft Sans Serif", 8)
+        ''' <summary>Whether labels that do not fit side by side are turned to be drawn upright.</summary>
+        Public Property LabelsAutoFit As Boolean = True
+        ''' <summary>Whether half a category is left free at both ends of the axis.</summary>
+        Public Property Margin As Boolean = True
+        ''' <summary>Distance between labels (in categories on the X axis); 0 chooses one that fits.</summary>
+        Public Property Interval As Double
 
-        Public Property Title As String
-            Get
-                Return objInterno.Title
-            End Get
-            Set(ByVal value As String)
-                objInterno.Title = value
-            End Set
-        End Property
-
-        Public Property TitleFont As System.Drawing.Font
-            Get
-                Return objInterno.TitleFont
-            End Get
-            Set(ByVal value As System.Drawing.Font)
-                objInterno.TitleFont = value
-            End Set
-        End Property
-
-        Public Property LabelsAutoFit As Boolean
-            Get
-                Return objInterno.IsLabelAutoFit
-            End Get
-            Set(ByVal value As Boolean)
-                objInterno.IsLabelAutoFit = value
-            End Set
-        End Property
-
-        ''' <summary>The axis labels' style; later changes to the Label object reach the axis too.</summary>
         Public Property LabelStyle As Label
             Get
-                If objEtiqueta Is Nothing Then LabelStyle = New Label()
                 Return objEtiqueta
             End Get
             Set(ByVal value As Label)
-                If objEtiqueta IsNot Nothing Then objEtiqueta.Ejes.Remove(objInterno)
                 objEtiqueta = If(value, New Label())
-                objEtiqueta.Ejes.Add(objInterno)
-                objInterno.LabelStyle.Format = objEtiqueta.Format
-            End Set
-        End Property
-
-        ''' <summary>Whether a margin is left between the axis ends and the first/last points.</summary>
-        Public Property Margin As Boolean
-            Get
-                Return objInterno.IsMarginVisible
-            End Get
-            Set(ByVal value As Boolean)
-                objInterno.IsMarginVisible = value
-            End Set
-        End Property
-
-        Public Property Interval As Double
-            Get
-                Return objInterno.Interval
-            End Get
-            Set(ByVal value As Double)
-                objInterno.Interval = value
             End Set
         End Property
     End Class
 
     ''' <summary>Axis label style: the number format of the labels (e.g. "c").</summary>
     Public Class Label
-        Friend ReadOnly Ejes As New List(Of Graf.Axis)
-        Private strFormato As String = ""
-
-        Public Property Format As String
-            Get
-                Return strFormato
-            End Get
-            Set(ByVal value As String)
-                strFormato = If(value, "")
-                For Each eje As Graf.Axis In Ejes
-                    eje.LabelStyle.Format = strFormato
-                Next
-            End Set
-        End Property
+        Public Property Format As String = ""
     End Class
 
     Public Class Legend
-        Friend ReadOnly Interno As New Graf.Legend()
-
-        Public Property Name As String
-            Get
-                Return Interno.Name
-            End Get
-            Set(ByVal value As String)
-                Interno.Name = value
-            End Set
-        End Property
-
-        Public Property Title As String
-            Get
-                Return Interno.Title
-            End Get
-            Set(ByVal value As String)
-                Interno.Title = value
-            End Set
-        End Property
+        Public Property Name As String = ""
+        Public Property Title As String = ""
     End Class
 
     Public Class Title
-        Friend ReadOnly Interno As New Graf.Title()
+        Public Property Text As String = ""
+        Public Property Alignment As ContentAlignment = ContentAlignment.MiddleCenter
+        Public Property Color As Color = Color.Black
+        Public Property Font As Font = New Font("Microsoft Sans Serif", 8)
+        Public Property Docking As Docking = Docking.Top
+    End Class
 
-        Public Property Text As String
-            Get
-                Return Interno.Text
-            End Get
-            Set(ByVal value As String)
-                Interno.Text = value
-            End Set
-        End Property
-
-        Public Property Alignment As System.Drawing.ContentAlignment
-            Get
-                Return Interno.Alignment
-            End Get
-            Set(ByVal value As System.Drawing.ContentAlignment)
-                Interno.Alignment = value
-            End Set
-        End Property
-
-        Public Property Color As System.Drawing.Color
-            Get
-                Return Interno.ForeColor
-            End Get
-            Set(ByVal value As System.Drawing.Color)
-                Interno.ForeColor = value
-            End Set
-        End Property
-
-        Public Property Font As System.Drawing.Font
-            Get
-                Return Interno.Font
-            End Get
-            Set(ByVal value As System.Drawing.Font)
-                Interno.Font = value
-            End Set
-        End Property
-
-        Public Property Docking As Docking
-            Get
-                Return CType(CInt(Interno.Docking), Docking)
-            End Get
-            Set(ByVal value As Docking)
-                Interno.Docking = CType(CInt(value), Graf.Docking)
-            End Set
-        End Property
+    ''' <summary>One point of a series: its category text (or X value) and its Y value.</summary>
+    Public Class DataPoint
+        Public Property XValue As Double
+        Public Property AxisLabel As String = ""
+        Public Property YValue As Double
+        Public Property IsEmpty As Boolean
     End Class
 
     ''' <summary>A data series: its points, chart type, colours, value labels and custom attributes.</summary>
     Public Class Series
-        Friend ReadOnly Interno As New Graf.Series()
         Private ReadOnly colPuntos As DataPointCollection
-        Private enmTipo As SeriesChartType = SeriesChartType.Column
+        Private ReadOnly dicAtributos As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
         Friend Propietario As Chart
 
         Public Sub New()
             colPuntos = New DataPointCollection(Me)
-            Interno.ChartType = Graf.SeriesChartType.Column
         End Sub
 
-        Public Property Name As String
-            Get
-                Return Interno.Name
-            End Get
-            Set(ByVal value As String)
-                Interno.Name = value
-            End Set
-        End Property
+        Public Property Name As String = ""
+        ''' <summary>The name of the chart area the series is drawn in ("" = the first area).</summary>
+        Public Property ChartArea As String = ""
+        Public Property Type As SeriesChartType = SeriesChartType.Column
+        Public Property ShowLabelAsValue As Boolean
+        Public Property LabelFormat As String = ""
+        ''' <summary>Fill colour; Color.Empty takes the chart palette's colour.</summary>
+        Public Property Color As Color = Color.Empty
+        Public Property BorderColor As Color = Color.Empty
+        Public Property Font As Font = New Font("Microsoft Sans Serif", 8)
+        Public Property ShadowOffset As Integer
 
         ''' <summary>A custom attribute of the series, e.g. Series("LabelStyle") = "Top".</summary>
         Default Public Property Item(ByVal name As String) As String
             Get
-                Return Interno(name)
+                Dim v As String = Nothing
+                Return If(dicAtributos.TryGetValue(name, v), v, "")
             End Get
             Set(ByVal value As String)
-                Interno(name) = value
-            End Set
-        End Property
-
-        ''' <summary>The name of the chart area the series is drawn in.</summary>
-        Public Property ChartArea As String
-            Get
-                Return Interno.ChartArea
-            End Get
-            Set(ByVal value As String)
-                Interno.ChartArea = value
-                If Propietario IsNot Nothing Then Propietario.Ajustar()
-            End Set
-        End Property
-
-        Public Property Type As SeriesChartType
-            Get
-                Return enmTipo
-            End Get
-            Set(ByVal value As SeriesChartType)
-                enmTipo = value
-                Interno.ChartType = CType([Enum].Parse(GetType(Graf.SeriesChartType), value.ToString()), Graf.SeriesChartType)
-            End Set
-        End Property
-
-        Public Property ShowLabelAsValue As Boolean
-            Get
-                Return Interno.IsValueShownAsLabel
-            End Get
-            Set(ByVal value As Boolean)
-                Interno.IsValueShownAsLabel = value
-            End Set
-        End Property
-
-        Public Property LabelFormat As String
-            Get
-                Return Interno.LabelFormat
-            End Get
-            Set(ByVal value As String)
-                Interno.LabelFormat = value
-            End Set
-        End Property
-
-        Public Property Color As System.Drawing.Color
-            Get
-                Return Interno.Color
-            End Get
-            Set(ByVal value As System.Drawing.Color)
-                Interno.Color = value
-            End Set
-        End Property
-
-        Public Property BorderColor As System.Drawing.Color
-            Get
-                Return Interno.BorderColor
-            End Get
-            Set(ByVal value As System.Drawing.Color)
-                Interno.BorderColor = value
-            End Set
-        End Property
-
-        Public Property Font As System.Drawing.Font
-            Get
-                Return Interno.Font
-            End Get
-            Set(ByVal value As System.Drawing.Font)
-                Interno.Font = value
-            End Set
-        End Property
-
-        Public Property ShadowOffset As Integer
-            Get
-                Return Interno.ShadowOffset
-            End Get
-            Set(ByVal value As Integer)
-                Interno.ShadowOffset = value
+                dicAtributos(name) = value
             End Set
         End Property
 
@@ -496,7 +234,10 @@ Namespace Dundas.Charting.WinControl
 
     ''' <summary>The points of a series.</summary>
     Public Class DataPointCollection
+        Implements IEnumerable
+
         Private ReadOnly objSerie As Series
+        Private ReadOnly lstPuntos As New List(Of DataPoint)
 
         Friend Sub New(ByVal serie As Series)
             objSerie = serie
@@ -504,7 +245,13 @@ Namespace Dundas.Charting.WinControl
 
         Public ReadOnly Property Count As Integer
             Get
-                Return objSerie.Interno.Points.Count
+                Return lstPuntos.Count
+            End Get
+        End Property
+
+        Default Public ReadOnly Property Item(ByVal index As Integer) As DataPoint
+            Get
+                Return lstPuntos(index)
             End Get
         End Property
 
@@ -515,44 +262,43 @@ Namespace Dundas.Charting.WinControl
         ''' (the points are then numbered 1, 2, ...); a null Y gives an empty point.
         ''' </summary>
         Public Sub DataBindXY(ByVal xValue As IEnumerable, ByVal xField As String, ByVal yValue As IEnumerable, ByVal yFields As String)
-            Dim puntos As Graf.DataPointCollection = objSerie.Interno.Points
-            puntos.Clear()
-            If xValue Is Nothing OrElse yValue Is Nothing Then Throw New ArgumentNullException(If(xValue Is Nothing, NameOf(xValue), NameOf(yValue)))
-
+            If xValue Is Nothing Then Throw New ArgumentNullException(NameOf(xValue))
+            If yValue Is Nothing Then Throw New ArgumentNullException(NameOf(yValue))
+            lstPuntos.Clear()
             Dim lector As IDataReader = TryCast(xValue, IDataReader)
             If lector IsNot Nothing AndAlso xValue Is yValue Then
                 While lector.Read()
-                    AgregarPunto(puntos, lector(xField), lector(yFields))
+                    AgregarPunto(lector(xField), lector(yFields))
                 End While
             Else
                 Dim eX As IEnumerator = xValue.GetEnumerator()
                 Dim eY As IEnumerator = yValue.GetEnumerator()
                 While eX.MoveNext() And eY.MoveNext()
-                    AgregarPunto(puntos, ValorCampo(eX.Current, xField), ValorCampo(eY.Current, yFields))
+                    AgregarPunto(ValorCampo(eX.Current, xField), ValorCampo(eY.Current, yFields))
                 End While
             End If
-            If objSerie.Propietario IsNot Nothing Then objSerie.Propietario.Ajustar()
+            If objSerie.Propietario IsNot Nothing Then objSerie.Propietario.Invalidate()
         End Sub
 
-        Private Shared Sub AgregarPunto(ByVal puntos As Graf.DataPointCollection, ByVal x As Object, ByVal y As Object)
-            Dim p As New Graf.DataPoint()
+        Private Sub AgregarPunto(ByVal x As Object, ByVal y As Object)
+            Dim p As New DataPoint()
             If x Is Nothing OrElse TypeOf x Is DBNull Then
-                p.XValue = puntos.Count + 1
+                p.XValue = lstPuntos.Count + 1
             ElseIf TypeOf x Is DateTime Then
                 p.XValue = DirectCast(x, DateTime).ToOADate()
+                p.AxisLabel = DirectCast(x, DateTime).ToShortDateString()
             ElseIf TypeOf x Is String OrElse Not IsNumeric(x) Then
-                p.XValue = puntos.Count + 1
+                p.XValue = lstPuntos.Count + 1
                 p.AxisLabel = CStr(x)
             Else
                 p.XValue = CDbl(x)
             End If
             If y Is Nothing OrElse TypeOf y Is DBNull Then
-                p.YValues = New Double() {0}
                 p.IsEmpty = True
             Else
-                p.YValues = New Double() {CDbl(y)}
+                p.YValue = CDbl(y)
             End If
-            puntos.Add(p)
+            lstPuntos.Add(p)
         End Sub
 
         ''' <summary>A field of one record: a data record or row by column name, else a public property, else the item itself.</summary>
@@ -564,6 +310,10 @@ Namespace Dundas.Charting.WinControl
             Dim prop As System.Reflection.PropertyInfo = item.GetType().GetProperty(campo)
             If prop IsNot Nothing Then Return prop.GetValue(item, Nothing)
             Return item
+        End Function
+
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return lstPuntos.GetEnumerator()
         End Function
     End Class
 
@@ -605,15 +355,14 @@ Namespace Dundas.Charting.WinControl
         End Function
 
         Public Sub Add(ByVal area As ChartArea)
+            If area Is Nothing Then Throw New ArgumentNullException(NameOf(area))
             lstAreas.Add(area)
-            objChart.Interno.ChartAreas.Add(area.Interno)
-            objChart.Ajustar()
+            objChart.Invalidate()
         End Sub
 
         Public Sub Clear()
             lstAreas.Clear()
-            objChart.Interno.ChartAreas.Clear()
-            objChart.Ajustar()
+            objChart.Invalidate()
         End Sub
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
@@ -659,10 +408,10 @@ Namespace Dundas.Charting.WinControl
         End Function
 
         Public Sub Add(ByVal series As Series)
+            If series Is Nothing Then Throw New ArgumentNullException(NameOf(series))
             lstSeries.Add(series)
             series.Propietario = objChart
-            objChart.Interno.Series.Add(series.Interno)
-            objChart.Ajustar()
+            objChart.Invalidate()
         End Sub
 
         Public Sub Clear()
@@ -670,7 +419,7 @@ Namespace Dundas.Charting.WinControl
                 s.Propietario = Nothing
             Next
             lstSeries.Clear()
-            objChart.Interno.Series.Clear()
+            objChart.Invalidate()
         End Sub
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
@@ -696,6 +445,12 @@ Namespace Dundas.Charting.WinControl
             End Get
         End Property
 
+        Default Public ReadOnly Property Item(ByVal index As Integer) As Legend
+            Get
+                Return lstLeyendas(index)
+            End Get
+        End Property
+
         Public ReadOnly Property Count As Integer
             Get
                 Return lstLeyendas.Count
@@ -703,9 +458,9 @@ Namespace Dundas.Charting.WinControl
         End Property
 
         Public Sub Add(ByVal legend As Legend)
+            If legend Is Nothing Then Throw New ArgumentNullException(NameOf(legend))
             lstLeyendas.Add(legend)
-            objChart.Interno.Legends.Add(legend.Interno)
-            objChart.Ajustar()
+            objChart.Invalidate()
         End Sub
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
@@ -744,13 +499,13 @@ Namespace Dundas.Charting.WinControl
             t.Text = text
             t.Docking = docking
             lstTitulos.Add(t)
-            objChart.Interno.Titles.Add(t.Interno)
+            objChart.Invalidate()
             Return t
         End Function
 
         Public Sub Clear()
             lstTitulos.Clear()
-            objChart.Interno.Titles.Clear()
+            objChart.Invalidate()
         End Sub
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator

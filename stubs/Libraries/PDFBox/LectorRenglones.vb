@@ -1,8 +1,9 @@
 ' Shared helper of the PDF stand-ins (org.pdfbox and iTextSharp.text.pdf.parser): reads a page's text with
 ' PdfPig and lays it out in reading order, one text line per output line, because the program's PDF loaders
 ' (InfoPDF* in modTalviVo*.vb, frmCaptura*.vb) cut the text into lines at line breaks and read fields from
-' each line. Letters are grouped into lines by their baseline, lines run top to bottom, letters left to right,
-' and a single space is put where the gap between two letters shows a word break.
+' each line. Letters are grouped into lines by their baseline, lines run top to bottom, letters left to right;
+' the page's own spaces are kept, and a single space is put where only the gap between two letters shows a
+' word break.
 Imports UglyToad.PdfPig
 Imports UglyToad.PdfPig.Content
 
@@ -24,7 +25,7 @@ Namespace org.pdfbox.util
         Friend Function RenglonesPagina(ByVal pagina As Page) As List(Of String)
             Dim lstLetras As New List(Of Letter)
             For Each l As Letter In pagina.Letters
-                If Not String.IsNullOrWhiteSpace(l.Value) Then lstLetras.Add(l)
+                If Not String.IsNullOrEmpty(l.Value) Then lstLetras.Add(l)
             Next
             ' Top to bottom (PDF y grows upwards), then left to right.
             lstLetras.Sort(Function(a, b)
@@ -62,7 +63,9 @@ Namespace org.pdfbox.util
                         If l.Value = ant.Value AndAlso Math.Abs(l.StartBaseLine.X - ant.StartBaseLine.X) < 0.1 * dblAlto Then
                             Continue For
                         End If
-                        If dblHueco > 0.2 * dblAlto Then sb.Append(" "c)
+                        ' Spaces drawn in the page are kept as they are (fixed-column reports rely on them); where
+                        ' two words are only set apart by their positions, one space is put between them.
+                        If dblHueco > 0.2 * dblAlto AndAlso Not EsEspacio(ant) AndAlso Not EsEspacio(l) Then sb.Append(" "c)
                     End If
                     sb.Append(l.Value)
                     ant = l
@@ -70,6 +73,10 @@ Namespace org.pdfbox.util
                 lstTexto.Add(sb.ToString())
             Next
             Return lstTexto
+        End Function
+
+        Private Function EsEspacio(ByVal l As Letter) As Boolean
+            Return String.IsNullOrWhiteSpace(l.Value)
         End Function
 
         ''' <summary>The letter's size on the page, from its point size, else its bounding box.</summary>
