@@ -76,7 +76,8 @@ Partial Public Class frmConciliacion
     ''' view label means changing its Case here too. Under languages 2 and 3 only "Sólo BSP" is
     ''' refreshed, and every other view stays as it is.
     ''' </summary>
-    Private Sub cmbMoneda_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmbMoneda_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbMoneda.SelectedIndexChanged
+        If Len(strIata) = 0 Then Exit Sub
 
         Select Case intIdioma
             Case 1
@@ -190,7 +191,7 @@ Partial Public Class frmConciliacion
     ''' Does nothing until an IATA code is set. The filter label is shown only when the country is
     ''' ARGENTINA.
     ''' </summary>
-    Private Sub tscmbFueraPeriodo_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tscmbFueraPeriodo_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tscmbFueraPeriodo.SelectedIndexChanged
         
         If Len(strIata) > 0 Then
             tsAjustes.Visible = False

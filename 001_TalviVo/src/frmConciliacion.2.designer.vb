@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmConciliacion
     Inherits System.Windows.Forms.Form
 
@@ -62,5 +63,36 @@ Partial Class frmConciliacion
     Friend WithEvents tslImgDiferencias As System.Windows.Forms.ToolStripLabel
     Friend WithEvents tslImgConciliados As System.Windows.Forms.ToolStripLabel
     Friend WithEvents cmDiferencias As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents tslDifComisiones As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents tscmbDifComisiones As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents tslUsrIcaavWin As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents tstxtUsrIcaavWin As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents tslBolConvertidos As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents tscmbBolConvertidos As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents tssSelTodos As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbSelTodos As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tslLA As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents tsmiDiferencias As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiPersonalizarVista As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiResetearVista As System.Windows.Forms.ToolStripMenuItem
+
+    'Requerido por el Diseñador de Windows Forms
+    Private components As System.ComponentModel.IContainer
+
+    'Form reemplaza a Dispose para limpiar la lista de componentes.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
 
 End Class

@@ -349,7 +349,7 @@ Partial Public Class frmConciliacion
         Dim strNombres As String = ""
         For i As Integer = 0 To arrValores.Length - 1
             Dim strNombre As String = "@" & strPrefijo & i.ToString()
-            dbComm.Parameters.AddWithValue(strNombre, arrValores(i).Trim())
+            dbComm.Parameters.AddWithValue(strNombre, arrValores(i).Trim().Trim("'"c))
             If i > 0 Then strNombres &= ", "
             strNombres &= strNombre
         Next
