@@ -1,0 +1,56 @@
+Imports System.Data.SqlClient
+
+Partial Public Class frmOtrosAjustes
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Runs the ticked options on reconciliation IdConcil in one transaction: the "Ajustar"
+    ''' options give the back-office tickets the taxes, issue dates or status of the BSP ticket with
+    ''' the same number, and the "Contabilizar" options mark their part of the period as posted in
+    ''' tsr_contabilizacion, which is what blocks them afterwards (PeriodoContabilizado).
+    ''' </summary>
+    Private Sub bgwAjustes_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bgwAjustes.DoWork
+        Dim cn As SqlConnection = DbConn()
+        If cn Is Nothing Then Exit Sub
+        Dim tr As SqlTransaction = cn.BeginTransaction()
+        Dim cmd As New SqlCommand("", cn, tr)
+        cmd.CommandTimeout = 0
+        cmd.Parameters.AddWithValue("@concil_id", IdConcil)
+        Dim strAjuste As String = "UPDATE b SET {0} FROM tsr_conciliacion_backoffice b INNER JOIN tsr_conciliacion_bsp a " & _
+            "ON a.concil_id = b.concil_id AND a.conbsp_boleto = b.conbo_boleto WHERE b.concil_id = @concil_id"
+        Dim lstCont As New List(Of String)
+        If chbPagoBSP.Checked Then lstCont.Add("tsrcont_pago_bsp")
+        If chbComision.Checked Then lstCont.Add("tsrcont_comisiones")
+        If chbReembolsos.Checked Then lstCont.Add("tsrcont_reembolsos")
+        If chbDebitos.Checked Then lstCont.Add("tsrcont_debitos")
+        If chbCreditos.Checked Then lstCont.Add("tsrcont_creditos")
+        Try
+            If chbImpuestos.Checked Then Paso(cmd, "Ajustando impuestos..", String.Format(strAjuste, "b.conbo_impuestos = a.conbsp_impuestos"))
+            If chbFechas.Checked Then Paso(cmd, "Ajustando fechas de emisión..", String.Format(strAjuste, "b.conbo_fecha_emision = a.conbsp_fecha_emision"))
+            If chbEstatus.Checked Then Paso(cmd, "Ajustando estatus de boletos..", String.Format(strAjuste, "b.conbo_estatus = a.conbsp_estatus"))
+            If lstCont.Count > 0 Then
+                Paso(cmd, "Contabilizando..", "IF NOT EXISTS (SELECT 1 FROM tsr_contabilizacion WHERE concil_id = @concil_id) " & _
+                    "INSERT INTO tsr_contabilizacion (concil_id, tsrcont_pago_bsp, tsrcont_comisiones, tsrcont_reembolsos, tsrcont_debitos, tsrcont_creditos) " & _
+                    "VALUES (@concil_id, 0, 0, 0, 0, 0)")
+                Paso(cmd, "Contabilizando..", "UPDATE tsr_contabilizacion SET " & String.Join(" = 1, ", lstCont.ToArray()) & " = 1 WHERE concil_id = @concil_id")
+            End If
+            tr.Commit()
+            MessageBox.Show("Los ajustes se realizaron correctamente.", "REALIZAR AJUSTES", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Catch ex As Exception
+            tr.Rollback()
+            MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+        cn.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Shows strMsg through ProgressChanged and runs one statement of the adjustment.
+    ''' </summary>
+    Private Sub Paso(ByVal cmd As SqlCommand, ByVal strMsg As String, ByVal strSQL As String)
+        strMensaje = strMsg
+        bgwAjustes.ReportProgress(0)
+        cmd.CommandText = strSQL
+        cmd.ExecuteNonQuery()
+    End Sub
+
+End Class
