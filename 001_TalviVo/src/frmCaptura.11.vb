@@ -56,9 +56,9 @@ Partial Public Class frmCaptura
         If Not IsNumeric(strValor) Then Return strCantidad
         Dim intLen As Integer = Len(strCantidad)
         If intLen >= 3 AndAlso InStr(",.", Mid(strCantidad, intLen - 2, 1)) > 0 Then
-            strValor = Left(strValor, Len(strValor) - 2) & strSep & Right(strValor, 2)
+            strValor = Strings.Left(strValor, Len(strValor) - 2) & strSep & Strings.Right(strValor, 2)
         ElseIf intLen >= 2 AndAlso InStr(",.", Mid(strCantidad, intLen - 1, 1)) > 0 Then
-            strValor = Left(strValor, Len(strValor) - 1) & strSep & Right(strValor, 1)
+            strValor = Strings.Left(strValor, Len(strValor) - 1) & strSep & Strings.Right(strValor, 1)
         End If
         Return If(bNeg, "-", "") & strValor
     End Function
@@ -81,7 +81,7 @@ Partial Public Class frmCaptura
     Private Sub obtieneFechaInicialPeriodo(ByVal strFecha As String)
         Dim dtFin As Date
         Try
-            dtFin = DateSerial(CInt(Left(strFecha, 4)), CInt(Mid(strFecha, 5, Len(strFecha) - 6)), CInt(Right(strFecha, 2)))
+            dtFin = DateSerial(CInt(Strings.Left(strFecha, 4)), CInt(Mid(strFecha, 5, Len(strFecha) - 6)), CInt(Strings.Right(strFecha, 2)))
         Catch ex As Exception
             dtFin = dtFecFin.Value
         End Try

@@ -343,7 +343,7 @@ Partial Public Class frmConciliacion
         End If
         tsmiDiferencias.Enabled = False
         For c As Integer = 0 To fgCat.Cols.Count - 1
-            If Left(CStr(fgCat.Cols(c).Caption), 3) = "Dif" Then tsmiDiferencias.Enabled = True
+            If Strings.Left(CStr(fgCat.Cols(c).Caption), 3) = "Dif" Then tsmiDiferencias.Enabled = True
         Next
     End Sub
 
@@ -354,7 +354,7 @@ Partial Public Class frmConciliacion
         For i As Integer = 2 To fgCat.Rows.Count - 1
             Dim bDif As Boolean = False
             For c As Integer = 0 To fgCat.Cols.Count - 1
-                If Left(CStr(fgCat.Cols(c).Caption), 3) = "Dif" AndAlso Math.Abs(Num(fgCat.GetData(i, c))) >= 0.01 Then bDif = True
+                If Strings.Left(CStr(fgCat.Cols(c).Caption), 3) = "Dif" AndAlso Math.Abs(Num(fgCat.GetData(i, c))) >= 0.01 Then bDif = True
             Next
             fgCat.Rows(i).Visible = bDif
         Next

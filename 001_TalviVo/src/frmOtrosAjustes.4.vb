@@ -16,8 +16,8 @@ Partial Public Class frmOtrosAjustes
         Dim cmd As New SqlCommand("", cn, tr)
         cmd.CommandTimeout = 0
         cmd.Parameters.AddWithValue("@concil_id", IdConcil)
-        Dim strAjuste As String = "UPDATE b SET {0} FROM tsr_conciliacion_backoffice b INNER JOIN tsr_conciliacion_bsp a " & _
-            "ON a.concil_id = b.concil_id AND a.conbsp_boleto = b.conbo_boleto WHERE b.concil_id = @concil_id"
+        Dim strAjuste As String = "UPDATE tsr_conciliacion_backoffice SET {0} FROM tsr_conciliacion_bsp a WHERE a.concil_id = tsr_conciliacion_backoffice.concil_id " & _
+            "AND a.conbsp_boleto = tsr_conciliacion_backoffice.conbo_boleto AND tsr_conciliacion_backoffice.concil_id = @concil_id"
         Dim lstCont As New List(Of String)
         If chbPagoBSP.Checked Then lstCont.Add("tsrcont_pago_bsp")
         If chbComision.Checked Then lstCont.Add("tsrcont_comisiones")
@@ -25,13 +25,12 @@ Partial Public Class frmOtrosAjustes
         If chbDebitos.Checked Then lstCont.Add("tsrcont_debitos")
         If chbCreditos.Checked Then lstCont.Add("tsrcont_creditos")
         Try
-            If chbImpuestos.Checked Then Paso(cmd, "Ajustando impuestos..", String.Format(strAjuste, "b.conbo_impuestos = a.conbsp_impuestos"))
-            If chbFechas.Checked Then Paso(cmd, "Ajustando fechas de emisión..", String.Format(strAjuste, "b.conbo_fecha_emision = a.conbsp_fecha_emision"))
-            If chbEstatus.Checked Then Paso(cmd, "Ajustando estatus de boletos..", String.Format(strAjuste, "b.conbo_estatus = a.conbsp_estatus"))
+            If chbImpuestos.Checked Then Paso(cmd, "Ajustando impuestos..", String.Format(strAjuste, "conbo_impuestos = a.conbsp_impuestos"))
+            If chbFechas.Checked Then Paso(cmd, "Ajustando fechas de emisión..", String.Format(strAjuste, "conbo_fecha_emision = a.conbsp_fecha_emision"))
+            If chbEstatus.Checked Then Paso(cmd, "Ajustando estatus de boletos..", String.Format(strAjuste, "conbo_estatus = a.conbsp_estatus"))
             If lstCont.Count > 0 Then
-                Paso(cmd, "Contabilizando..", "IF NOT EXISTS (SELECT 1 FROM tsr_contabilizacion WHERE concil_id = @concil_id) " & _
-                    "INSERT INTO tsr_contabilizacion (concil_id, tsrcont_pago_bsp, tsrcont_comisiones, tsrcont_reembolsos, tsrcont_debitos, tsrcont_creditos) " & _
-                    "VALUES (@concil_id, 0, 0, 0, 0, 0)")
+                Paso(cmd, "Contabilizando..", "INSERT INTO tsr_contabilizacion (concil_id, tsrcont_pago_bsp, tsrcont_comisiones, tsrcont_reembolsos, tsrcont_debitos, tsrcont_creditos) " & _
+                    "SELECT @concil_id, 0, 0, 0, 0, 0 WHERE NOT EXISTS (SELECT 1 FROM tsr_contabilizacion WHERE concil_id = @concil_id)")
                 Paso(cmd, "Contabilizando..", "UPDATE tsr_contabilizacion SET " & String.Join(" = 1, ", lstCont.ToArray()) & " = 1 WHERE concil_id = @concil_id")
             End If
             tr.Commit()
