@@ -163,6 +163,72 @@ Partial Module modTalviVo
     End Function
 
     ''' <summary>
+    ''' Argentina's back office for CargarInfoNet, on the caller's connection and transaction: ANT (0)
+    ''' reads the ANT back-office tables through frmCaptura.InfoBO; PTA (ARGENTINA) (15) reads the sheet
+    ''' BO of an Excel 97-2003 book with the PTA columns also read for Peru (InfoBONetPER, 17), with the
+    ''' commission and 21% I.V.A. on it stored negative. Any other back office returns False.
+    ''' </summary>
+    Public Function InfoBONetARG(ByVal strArchBO As String, ByVal strIata As String, ByVal dtFecIni As Date, ByVal dtFecFin As Date, ByVal dblIdConcil As Double, ByVal dtFecIniVal As Date, ByVal dtFecFinVal As Date, ByVal cnOtr As SqlConnection, ByVal myTrans As SqlTransaction, ByVal intBO As Integer) As Boolean
+        Select Case intBO
+            Case 0
+                Using frmCap As New frmCaptura
+                    Return frmCap.InfoBO(strArchBO, strIata, dtFecIni, dtFecFin, dblIdConcil, cnOtr, myTrans, intBO)
+                End Using
+            Case 15
+                Dim cnExcel As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strArchBO & ";Extended Properties=""Excel 8.0;HDR=YES;IMEX=1""")
+                Try
+                    cnExcel.Open()
+                    Dim rdExcel As OleDb.OleDbDataReader = New OleDb.OleDbCommand("SELECT DISTINCT ID_transportador AS codigo_bsp, numero_de_boleto AS boleto, fecha_emision AS fecha, " & _
+                        "tarifa_cash AS contado, tarifa_uatp AS credito, (dnt + seguro + tax) AS impuestos, porc_comision AS pct_comision, " & _
+                        "comision_pesos + ROUND(comision_adic, 2) + over_adic_3 + over_adic_4 AS comision, tipo_de_ruta_i_r_c AS alcance, " & _
+                        "[_id_file] AS numfac, ruta, marca_void AS estatus, i_a_pagar_2 AS neto FROM [BO$]", cnExcel).ExecuteReader()
+                    Dim cmd As New SqlCommand("", cnOtr, myTrans)
+                    Dim i As Integer = 0
+                    Do While rdExcel.Read()
+                        If Trim(rdExcel("boleto") & "") <> "" Then
+                            i += 1
+                            cmd.Parameters.Clear()
+                            cmd.CommandText = "SELECT MAX(codbsp_codigo) FROM tsr_codigo_bsp WHERE codbsp_clave_la = @clave"
+                            cmd.Parameters.AddWithValue("@clave", rdExcel("codigo_bsp") & "")
+                            Dim strCodigo As String = cmd.ExecuteScalar() & ""
+                            Dim dblComision As Double = Val(rdExcel("comision") & "")
+                            cmd.Parameters.Clear()
+                            cmd.CommandText = "INSERT INTO tsr_conciliacion_backoffice (concil_id, conbo_id, conbo_codigo, conbo_boleto, conbo_fecha_emision, conbo_contado, " & _
+                                "conbo_credito, conbo_impuestos, conbo_pct_comision, conbo_comision, conbo_iva_comision, conbo_neto, conbo_tarjeta, conbo_estatus, conbo_seriefac, " & _
+                                "conbo_numfac, conbo_domint, conbo_observaciones, conbo_boleto_iwpro, conbo_ruta) VALUES (@concil, @id, @codigo, @boleto, @fecha, @contado, " & _
+                                "@credito, @impuestos, @pct, @comision, @ivacom, @neto, '', @estatus, '', @numfac, @domint, '', '', @ruta)"
+                            cmd.Parameters.AddWithValue("@concil", dblIdConcil)
+                            cmd.Parameters.AddWithValue("@id", i)
+                            cmd.Parameters.AddWithValue("@codigo", strCodigo)
+                            cmd.Parameters.AddWithValue("@boleto", CDbl(Trim(rdExcel("boleto") & "")))
+                            cmd.Parameters.AddWithValue("@fecha", CDate(rdExcel("fecha")))
+                            cmd.Parameters.AddWithValue("@contado", Val(rdExcel("contado") & ""))
+                            cmd.Parameters.AddWithValue("@credito", Val(rdExcel("credito") & ""))
+                            cmd.Parameters.AddWithValue("@impuestos", Val(rdExcel("impuestos") & ""))
+                            cmd.Parameters.AddWithValue("@pct", Val(rdExcel("pct_comision") & ""))
+                            cmd.Parameters.AddWithValue("@comision", dblComision * -1)
+                            cmd.Parameters.AddWithValue("@ivacom", Math.Round(dblComision * 0.21 * -1, 2, MidpointRounding.AwayFromZero))
+                            cmd.Parameters.AddWithValue("@neto", Val(rdExcel("neto") & ""))
+                            cmd.Parameters.AddWithValue("@estatus", If(Val(rdExcel("estatus") & "") = 0, "ACTIVO", "CANCELADO"))
+                            cmd.Parameters.AddWithValue("@numfac", Val(rdExcel("numfac") & ""))
+                            cmd.Parameters.AddWithValue("@domint", If(Trim(rdExcel("alcance") & "") = "C", "DOMESTICO", "INTERNACIONAL"))
+                            cmd.Parameters.AddWithValue("@ruta", Trim(rdExcel("ruta") & ""))
+                            cmd.ExecuteNonQuery()
+                        End If
+                    Loop
+                    rdExcel.Close()
+                    cnExcel.Close()
+                    Return True
+                Catch ex As Exception
+                    ' As for the other countries, the caller rolls back the rows already inserted.
+                    cnExcel.Close()
+                    Return False
+                End Try
+        End Select
+        Return False
+    End Function
+
+    ''' <summary>
     ''' Loads one reconciliation inside a single transaction and returns its id, or 0 on any
     ''' failure. A dblIdConcil of 0 creates a new header. Any other value clears that
     ''' reconciliation's detail rows and rewrites its header before the country loaders run.
