@@ -492,6 +492,28 @@ Partial Public Class frmConciliacion
     End Sub
 
     ''' <summary>
+    ''' Hides the columns the user left out of this view with Personalizar vista
+    ''' (tsr_conciliacion_vista). They are hidden, not removed, so the column numbers stay as loaded.
+    ''' </summary>
+    Private Sub AplicaVista()
+        Dim cn As SqlConnection = DbConn()
+        If cn Is Nothing Then Exit Sub
+        Dim cmd As New SqlCommand("SELECT convis_columna FROM tsr_conciliacion_vista WHERE usr_id = @usr AND convis_modulo = @modulo", cn)
+        cmd.Parameters.AddWithValue("@usr", strUsrId)
+        cmd.Parameters.AddWithValue("@modulo", intModulo)
+        Try
+            Dim rd As SqlDataReader = cmd.ExecuteReader()
+            Do While rd.Read()
+                If CInt(rd("convis_columna")) < fgCat.Cols.Count Then fgCat.Cols(CInt(rd("convis_columna"))).Visible = False
+            Loop
+            rd.Close()
+        Catch ex As Exception
+            MensajeError(ex)
+        End Try
+        cn.Close()
+    End Sub
+
+    ''' <summary>
     ''' The reconciliation scope shared by the loaders, with alias strAlias: one reconciliation
     ''' (IdConcil), a list (strIdConcil), or the chosen IATA codes with strFecha in the period.
     ''' Values go in as parameters on dbComm.

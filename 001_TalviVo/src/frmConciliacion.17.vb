@@ -167,6 +167,7 @@ Partial Public Class frmConciliacion
             MensajeError(ex)
         End Try
         cn.Close()
+        AplicaVista()
     End Sub
 
     ''' <summary>
@@ -298,6 +299,7 @@ Partial Public Class frmConciliacion
             MensajeError(ex)
         End Try
         cn.Close()
+        AplicaVista()
     End Sub
 
 #End Region

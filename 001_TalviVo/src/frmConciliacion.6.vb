@@ -7,7 +7,7 @@ Partial Public Class frmConciliacion
         ' Row 0 is the header row.
         If e.Row > 0 Then
             Select Case intModulo
-                Case 10 'Ventas
+                Case eModulosTalviVo.SConcilTodos
                     Select Case e.Col
                         Case 3
                             ' Only a cell that is unticked before the edit re-arms the duplicate
@@ -26,7 +26,7 @@ Partial Public Class frmConciliacion
         Dim iQ As Double
         If fgCat.Row > 0 Then
             Select Case intModulo
-                Case 10 'VENTAS
+                Case eModulosTalviVo.SConcilTodos
                     Select Case fgCat.Col
                         Case 3
                             If bChecked = False Then
