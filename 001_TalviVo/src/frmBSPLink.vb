@@ -17,6 +17,8 @@ Partial Public Class frmBSPLink
     ''' Every portal URL is checked under both bsplink14 and bsplink14b, and each branch keeps the
     ''' run on the path it arrived on.
     ''' </summary>
+    Private bNoNavegar As Boolean
+
     Private Sub wbBSPLink_DocumentCompleted(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles wbBSPLink.DocumentCompleted
         Try
             Dim h As HtmlElement

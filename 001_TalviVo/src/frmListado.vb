@@ -87,6 +87,10 @@ Partial Public Class frmListado
     End Function
 
     Private Sub tsbVerRep_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbVerRep.Click
+        ListadoReembolsos()
+    End Sub
+
+    Private Sub ListadoReembolsos()
         Dim dtIni As Date = dtFecIni.Value.Date, dtFin As Date = dtFecFin.Value.Date
         If rbPeriodos.Checked And IsNumeric(cmbPeriodos.Text) Then
             ' A period is typed as yyyymmdd of its first day; it runs for the days up to the next one.
