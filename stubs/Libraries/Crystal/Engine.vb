@@ -25,6 +25,7 @@ Namespace CrystalDecisions.CrystalReports.Engine
     '''   &lt;parameter name="boleto" type="Double" /&gt;          value parameter, passed to the server as a query parameter
     '''   &lt;parameter name="query" type="SqlText" /&gt;         a piece of SQL text that the program builds, put into the query as it is
     '''   &lt;query&gt;SELECT ... WHERE x = {?boleto} {?query}&lt;/query&gt;
+    '''   &lt;query when="idioma=2"&gt;the query used while parameter idioma holds 2 (e.g. other column headings)&lt;/query&gt;
     ''' &lt;/report&gt;
     ''' </code>
     ''' </summary>
@@ -34,6 +35,7 @@ Namespace CrystalDecisions.CrystalReports.Engine
         Private ReadOnly objDefinicion As New DataDefinition()
         Private ReadOnly objBaseDatos As New Database()
         Private ReadOnly lstTitulos As New List(Of KeyValuePair(Of String, String))
+        Private ReadOnly lstConsultas As New List(Of KeyValuePair(Of String, String))
         Private strConsulta As String = ""
         Private strRuta As String = ""
 
@@ -75,7 +77,7 @@ Namespace CrystalDecisions.CrystalReports.Engine
             objDefinicion.ParameterFields.Limpiar()
             objBaseDatos.Tables.Limpiar()
             lstTitulos.Clear()
-            strConsulta = ""
+            lstConsultas.Clear()
             For Each nodo As XmlNode In raiz.ChildNodes
                 Dim el As XmlElement = TryCast(nodo, XmlElement)
                 If el Is Nothing Then Continue For
@@ -87,21 +89,29 @@ Namespace CrystalDecisions.CrystalReports.Engine
                     Case "parameter"
                         objDefinicion.ParameterFields.Agregar(New ParameterFieldDefinition(el.GetAttribute("name"), el.GetAttribute("type")))
                     Case "query"
-                        strConsulta = el.InnerText.Trim()
+                        lstConsultas.Add(New KeyValuePair(Of String, String)(el.GetAttribute("when"), el.InnerText.Trim()))
                 End Select
             Next
-            If strConsulta = "" Then
+            If lstConsultas.Count = 0 Then
                 Throw New InvalidDataException("Load report failed: " & filename & " has no query.")
             End If
             strRuta = filename
         End Sub
 
-        ''' <summary>The title for the current parameter values: the first title whose "when" condition holds, else the one without condition.</summary>
+        ''' <summary>The report's title for the current parameter values.</summary>
         Friend Function ObtenerTitulo() As String
-            Dim strDefecto As String = ""
-            For Each t As KeyValuePair(Of String, String) In lstTitulos
+            Return Elegir(lstTitulos)
+        End Function
+
+        ''' <summary>
+        ''' Of texts given with an optional condition "parameter=value", the first whose condition holds for the
+        ''' parameter's current value, else the first one without condition.
+        ''' </summary>
+        Private Function Elegir(ByVal lst As List(Of KeyValuePair(Of String, String))) As String
+            Dim strDefecto As String = Nothing
+            For Each t As KeyValuePair(Of String, String) In lst
                 If t.Key = "" Then
-                    If strDefecto = "" Then strDefecto = t.Value
+                    If strDefecto Is Nothing Then strDefecto = t.Value
                 Else
                     Dim intIgual As Integer = t.Key.IndexOf("="c)
                     If intIgual > 0 Then
@@ -113,7 +123,7 @@ Namespace CrystalDecisions.CrystalReports.Engine
                     End If
                 End If
             Next
-            Return strDefecto
+            Return If(strDefecto, "")
         End Function
 
         ''' <summary>
@@ -128,6 +138,7 @@ Namespace CrystalDecisions.CrystalReports.Engine
                 Throw New InvalidOperationException("Logon failed: no server or data source name was given for the report tables.")
             End If
 
+            strConsulta = Elegir(lstConsultas)
             Dim dt As New DataTable("Reporte")
             Dim exOdbc As Exception = Nothing
             Try
