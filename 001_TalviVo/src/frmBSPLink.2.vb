@@ -67,7 +67,7 @@ Partial Public Class frmBSPLink
     Friend Shared Sub LimpiaBanderasBSPLink()
         bReembolsosDisp = False : bAdmDisp = False : bAcmDisp = False
         bReembPer = False : bAdmPer = False : bAcmPer = False
-        bActualizandoEst = False : bNoNavegar = False : bDentroBSPLink = False
+        bActualizandoEst = False : modTalviVo.bNoNavegar = False : bDentroBSPLink = False
         strUrlAnt = ""
     End Sub
 

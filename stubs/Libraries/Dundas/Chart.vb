@@ -116,10 +116,22 @@ Namespace Dundas.Charting.WinControl
             End Set
         End Property
 
+        ''' <summary>Where each data point was drawn last, for HitTest.</summary>
+        Friend ReadOnly lstZonas As New List(Of HitTestResult)
+
         Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
             MyBase.OnPaint(e)
+            lstZonas.Clear()
             ChartDibujo.Dibujar(Me, e.Graphics, ClientRectangle)
         End Sub
+
+        ''' <summary>The data point drawn under (x, y), else a result of type Nothing.</summary>
+        Public Function HitTest(ByVal x As Integer, ByVal y As Integer) As HitTestResult
+            For i As Integer = lstZonas.Count - 1 To 0 Step -1
+                If lstZonas(i).Zona.Contains(x, y) Then Return lstZonas(i)
+            Next
+            Return New HitTestResult()
+        End Function
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub
@@ -185,6 +197,19 @@ Namespace Dundas.Charting.WinControl
     End Class
 
     ''' <summary>One point of a series: its category text (or X value) and its Y value.</summary>
+    Public Enum ChartElementType
+        [Nothing]
+        DataPoint
+    End Enum
+
+    ''' <summary>What HitTest found: a data point of a series, or nothing.</summary>
+    Public Class HitTestResult
+        Friend Zona As RectangleF
+        Public Property ChartElementType As ChartElementType = ChartElementType.Nothing
+        Public Property Series As Series
+        Public Property PointIndex As Integer = -1
+    End Class
+
     Public Class DataPoint
         Public Property XValue As Double
         Public Property AxisLabel As String = ""

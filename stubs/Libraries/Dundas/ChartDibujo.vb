@@ -108,7 +108,7 @@ Namespace Dundas.Charting.WinControl
             Dim hArea As Integer = r.Height \ lstAreas.Count
             For k As Integer = 0 To lstAreas.Count - 1
                 Dim ra As New Rectangle(r.Left, r.Top + k * hArea, r.Width, hArea - If(k < lstAreas.Count - 1, MARGEN, 0))
-                DibujarArea(g, ra, lstAreas(k).Key, lstAreas(k).Value, lstSeries, colores)
+                DibujarArea(chart, g, ra, lstAreas(k).Key, lstAreas(k).Value, lstSeries, colores)
             Next
         End Sub
 
@@ -149,7 +149,7 @@ Namespace Dundas.Charting.WinControl
             Return 10 * pot
         End Function
 
-        Private Sub DibujarArea(ByVal g As Graphics, ByVal ra As Rectangle, ByVal area As ChartArea, ByVal indices As List(Of Integer),
+        Private Sub DibujarArea(ByVal chart As Chart, ByVal g As Graphics, ByVal ra As Rectangle, ByVal area As ChartArea, ByVal indices As List(Of Integer),
                                 ByVal lstSeries As List(Of Series), ByVal colores As Color())
             ' Value range (always including 0) and categories.
             Dim yMin As Double = 0, yMax As Double = 0
@@ -274,6 +274,7 @@ Namespace Dundas.Charting.WinControl
                             End Using
                             puntoAnt = New PointF(xCentro, yV)
                         End If
+                        chart.lstZonas.Add(New HitTestResult With {.Zona = rv, .ChartElementType = ChartElementType.DataPoint, .Series = s, .PointIndex = c})
                         If s.ShowLabelAsValue Then
                             Dim txt As String = Formato(p.YValue, s.LabelFormat)
                             Dim sz As SizeF = g.MeasureString(txt, s.Font)
