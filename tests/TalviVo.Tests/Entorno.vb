@@ -1,0 +1,80 @@
+' What the tests share: the session that the login leaves behind, the SQL Server stand-in's address, reading rows back,
+' and a watcher that answers the program's message boxes and dialogs as a user would.
+Imports System.Data.SqlClient
+
+Public Module Entorno
+    ''' <summary>The stand-in's address: stubs/services.sh starts it on this machine.</summary>
+    Public ReadOnly Servidor As String = If(Environment.GetEnvironmentVariable("TALVIVO_SERVIDOR"), "127.0.0.1,14330")
+    Public ReadOnly Mensajes As New List(Of String)
+    ''' <summary>The button a message box is answered with.</summary>
+    Public Respuesta As DialogResult = DialogResult.OK
+    ''' <summary>What to do with a dialog (not a message box) that opens while a test waits; Nothing leaves it open.</summary>
+    Public AlAbrir As Action(Of Form)
+    Private WithEvents tmrVigia As Timer
+
+    ''' <summary>What frmLogin and frmSelOficina set for user ADMIN in office 1 of the seeded database.</summary>
+    Public Sub Sesion()
+        strServidor = Servidor
+        strODBC = Servidor
+        intIdioma = 1
+        strUsrId = "ADMIN"
+        strUsrNombre = "ADMINISTRADOR"
+        strSucId = "1"
+        strSucNombre = "MATRIZ"
+        strPais = "MEXICO"
+        bPermiteAccesoOpciones = True
+        Mensajes.Clear()
+        Respuesta = DialogResult.OK
+        AlAbrir = Nothing
+        If tmrVigia Is Nothing Then
+            tmrVigia = New Timer With {.Interval = 100}
+            tmrVigia.Start()
+        End If
+    End Sub
+
+    Private Sub tmrVigia_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrVigia.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If f.GetType().Name = "MessageBoxForm" Then
+                Dim campo = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Mensajes.Add(If(campo IsNot Nothing, CStr(campo.GetValue(f)), f.Text))
+                f.DialogResult = Respuesta
+            ElseIf f.Modal AndAlso AlAbrir IsNot Nothing Then
+                AlAbrir(f)
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Reads rows back from the database `ant`, with the values as parameters.</summary>
+    Public Function Consulta(ByVal sql As String, ByVal ParamArray valores() As Object) As DataTable
+        Using cn As New SqlConnection("data source=" & Servidor & ";initial catalog=ant;user id=ant;password=x")
+            Dim cmd As New SqlCommand(sql, cn)
+            For i As Integer = 0 To valores.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, valores(i))
+            Next
+            Dim dt As New DataTable()
+            Call New SqlDataAdapter(cmd).Fill(dt)
+            Return dt
+        End Using
+    End Function
+
+    ''' <summary>Runs a statement on `ant` (test set-up and clean-up), with the values as parameters.</summary>
+    Public Function Ejecuta(ByVal sql As String, ByVal ParamArray valores() As Object) As Integer
+        Using cn As New SqlConnection("data source=" & Servidor & ";initial catalog=ant;user id=ant;password=x")
+            cn.Open()
+            Dim cmd As New SqlCommand(sql, cn)
+            For i As Integer = 0 To valores.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, valores(i))
+            Next
+            Return cmd.ExecuteNonQuery()
+        End Using
+    End Function
+
+    ''' <summary>Lets the form's message loop run, as a user's pause would.</summary>
+    Public Sub Espera(Optional ByVal ms As Integer = 200)
+        Dim fin As Date = Now.AddMilliseconds(ms)
+        Do While Now < fin
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+    End Sub
+End Module
