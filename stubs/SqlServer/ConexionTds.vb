@@ -44,6 +44,7 @@ Partial Friend Class ConexionTds
                     Case PKT_RPC : Reinicio(m) : Rpc(m)
                     Case PKT_TRANSACCION : Reinicio(m) : Transaccion(m)
                     Case PKT_ATENCION
+                        If Configuracion.Detalle Then Registro("[" & Spid & "] ATTENTION")
                         Dim w As New TdsEscritor()
                         w.Done(TOK_DONE, DONE_ATENCION, 0, 0)
                         w.Enviar(s, PKT_RESPUESTA, tamanoPaquete, Spid)
@@ -328,11 +329,32 @@ Partial Friend Class ConexionTds
                                 cmd.Parameters.Add(ParametroPg(v))
                             Next
                         End If
-                        Using r As NpgsqlDataReader = cmd.ExecuteReader()
-                            Do
-                                resultados.Add(ConjuntoResultado.Leer(r, nombres))
-                            Loop While r.NextResult()
-                        End Using
+                        ' Mientras corre, un ATTENTION del cliente (cancelación o tiempo agotado) cancela la consulta.
+                        Dim terminado As New Threading.ManualResetEvent(False)
+                        Dim vigia As New Threading.Thread(Sub()
+                                                              While Not terminado.WaitOne(100)
+                                                                  If cliente.Client.Poll(0, SelectMode.SelectRead) Then
+                                                                      Try
+                                                                          If Configuracion.Detalle Then Registro("[" & Spid & "] cancelando la consulta")
+                                                                          cmd.Cancel()
+                                                                      Catch ex As Exception
+                                                                          Registro("cancelar: " & ex.Message)
+                                                                      End Try
+                                                                      Exit While
+                                                                  End If
+                                                              End While
+                                                          End Sub)
+                        vigia.IsBackground = True
+                        vigia.Start()
+                        Try
+                            Using r As NpgsqlDataReader = cmd.ExecuteReader()
+                                Do
+                                    resultados.Add(ConjuntoResultado.Leer(r, nombres))
+                                Loop While r.NextResult()
+                            End Using
+                        Finally
+                            terminado.Set()
+                        End Try
                         For i As Integer = 0 To Math.Min(resultados.Count, cmd.Statements.Count) - 1
                             Dim st As NpgsqlStatement = cmd.Statements(i)
                             Dim c As ConjuntoResultado = resultados(i)

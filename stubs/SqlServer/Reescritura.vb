@@ -50,6 +50,13 @@ Friend Module Reescritura
         Return Char.IsLetterOrDigit(c) OrElse c = "_"c OrElse c = "#"c OrElse c = "$"c
     End Function
 
+    Private Function EtiquetaDolar(sql As String, i As Integer) As String
+        Dim j As Integer = i + 1
+        While j < sql.Length AndAlso (Char.IsLetter(sql(j)) OrElse sql(j) = "_"c) : j += 1 : End While
+        If j < sql.Length AndAlso sql(j) = "$"c Then Return sql.Substring(i, j - i + 1)
+        Return Nothing
+    End Function
+
     Public Function Tokens(sql As String) As List(Of Token)
         Dim l As New List(Of Token)
         Dim i As Integer = 0
@@ -76,6 +83,12 @@ Friend Module Reescritura
                     End If
                     i += 1
                 End While
+                l.Add(New Token(TipoToken.Cadena, sql.Substring(ini, i - ini)))
+            ElseIf c = "$"c AndAlso EtiquetaDolar(sql, i) IsNot Nothing Then
+                ' $$ ... $$ de PostgreSQL (cuerpos de funciones en SQL ya escrito para PostgreSQL)
+                Dim etiqueta As String = EtiquetaDolar(sql, i)
+                Dim f As Integer = sql.IndexOf(etiqueta, i + etiqueta.Length, StringComparison.Ordinal)
+                i = If(f < 0, n, f + etiqueta.Length)
                 l.Add(New Token(TipoToken.Cadena, sql.Substring(ini, i - ini)))
             ElseIf c = """"c Then
                 Dim f As Integer = sql.IndexOf(""""c, i + 1)
