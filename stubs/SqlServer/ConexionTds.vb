@@ -134,9 +134,13 @@ Partial Friend Class ConexionTds
             If basesIniciadas.Contains(base) Then Return
             Dim archivo As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "compat.sql")
             If File.Exists(archivo) Then
-                Using cmd As New NpgsqlCommand(File.ReadAllText(archivo), c)
-                    cmd.ExecuteNonQuery()
-                End Using
+                Try
+                    Using cmd As New NpgsqlCommand(File.ReadAllText(archivo), c)
+                        cmd.ExecuteNonQuery()
+                    End Using
+                Catch ex As PostgresException
+                    Registro("compat.sql en '" & base & "': " & ex.MessageText)
+                End Try
             End If
             basesIniciadas.Add(base)
         End SyncLock
