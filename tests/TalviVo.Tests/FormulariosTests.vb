@@ -21,6 +21,6 @@ Public Class FormulariosTests
                 fallas.Add(t.Name & ": " & If(ex.InnerException, ex).ToString())
             End Try
         Next
-        Assert.Empty(fallas)
+        Assert.True(fallas.Count = 0, String.Join(vbLf, fallas))
     End Sub
 End Class
