@@ -11,7 +11,7 @@ namespace CrystalReportsControllersLib
     /// marshalling attributes must match the type library or calls reach the wrong member.
     /// </summary>
     [ComImport, TypeLibType(TypeLibTypeFlags.FCanCreate), ComSourceInterfaces("CrystalReportsControllersLib._ISCRConnectionDirManagerEvents\0\0"), ClassInterface(ClassInterfaceType.None), Guid("E51B4475-A14B-41E4-832B-4C8C6E6BDCD6")]
-    public class ConnectionDirManagerClass : ISCRConnectionDirManager, ConnectionDirManager, _ISCRConnectionDirManagerEvents_Event
+    public partial class ConnectionDirManagerClass : ISCRConnectionDirManager, ConnectionDirManager, _ISCRConnectionDirManagerEvents_Event
     {
         /// <summary>
         /// Directory item types arrive as a plain integer; Reserved defaults to zero when omitted.

@@ -325,7 +325,7 @@ namespace CrystalReportsControllersLib
     [System.Runtime.InteropServices.TypeLibTypeAttribute(System.Runtime.InteropServices.TypeLibTypeFlags.FCanCreate | System.Runtime.InteropServices.TypeLibTypeFlags.FHidden)]
     [System.Runtime.InteropServices.ClassInterfaceAttribute(System.Runtime.InteropServices.ClassInterfaceType.None)]
     [System.Runtime.InteropServices.ComSourceInterfacesAttribute("CrystalReportsControllersLib._ISCRCubeDefControllerEvents\0\0")]
-    public class CubeDefControllerClass : ISCRCubeDefController, CubeDefController, _ISCRCubeDefControllerEvents_Event
+    public partial class CubeDefControllerClass : ISCRCubeDefController, CubeDefController, _ISCRCubeDefControllerEvents_Event
     {
         /// <summary>
         /// Advise and Unadvise must be given the same sink object. An advised sink that is never
@@ -491,7 +491,7 @@ namespace CrystalReportsControllersLib
     [System.Runtime.InteropServices.GuidAttribute("1534AC50-55AC-4BAE-B020-608A0C0E2500")]
     [System.Runtime.InteropServices.ClassInterfaceAttribute(System.Runtime.InteropServices.ClassInterfaceType.None)]
     [System.Runtime.InteropServices.ComSourceInterfacesAttribute("CrystalReportsControllersLib._ISCRCustomFunctionControllerEvents\0\0")]
-    public class CustomFunctionControllerClass : ISCRCustomFunctionController, CustomFunctionController, _ISCRCustomFunctionControllerEvents_Event
+    public partial class CustomFunctionControllerClass : ISCRCustomFunctionController, CustomFunctionController, _ISCRCustomFunctionControllerEvents_Event
     {
         /// <summary>
         /// Unlike CubeDefControllerClass.Advise, this pVal is marked In. The marshalling is still

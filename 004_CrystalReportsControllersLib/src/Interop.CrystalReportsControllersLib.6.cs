@@ -299,7 +299,7 @@ namespace CrystalReportsControllersLib
 [System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)]
 [System.Runtime.InteropServices.ComSourceInterfaces(typeof(_ISCRDataDefControllerEvents))]
 [System.Runtime.InteropServices.Guid("FF0DBCBC-4B27-4FBF-987D-6FEEB556D03A")]
-public class DataDefControllerClass : ISCRDataDefController, DataDefController, _ISCRDataDefControllerEvents_Event
+public partial class DataDefControllerClass : ISCRDataDefController, DataDefController, _ISCRDataDefControllerEvents_Event
 {
 /// <include file='CrystalReportsControllersLib.xml' path='doc/member[@name="ISCRDataDefController.Advise"]/*' />
 [MethodImpl(MethodImplOptions.InternalCall)]
@@ -354,7 +354,7 @@ namespace CrystalReportsControllersLib
 [System.Runtime.InteropServices.ComSourceInterfaces(typeof(_ISCRDatabaseControllerEvents))]
 [System.Runtime.InteropServices.Guid("CACE322C-9420-4BE2-BA72-CE4CB89DE3B9")]
 [System.Runtime.InteropServices.TypeLibType(System.Runtime.InteropServices.TypeLibTypeFlags.FCanCreate)]
-public class DatabaseControllerClass : ISCRDatabaseController, DatabaseController, _ISCRDatabaseControllerEvents_Event
+public partial class DatabaseControllerClass : ISCRDatabaseController, DatabaseController, _ISCRDatabaseControllerEvents_Event
 {
 /// <include file='CrystalReportsControllersLib.xml' path='doc/member[@name="ISCRDatabaseController._Advise"]/*' />
 [MethodImpl(MethodImplOptions.InternalCall)]

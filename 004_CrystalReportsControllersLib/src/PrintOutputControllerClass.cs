@@ -15,7 +15,7 @@ namespace CrystalReportsControllersLib {
     [TypeLibType(TypeLibTypeFlags.FCanCreate)]
     [Guid("8D85E8C4-9382-4C00-A710-8D9678E7A7CF")]
     [ComSourceInterfaces(typeof(_ISCRPrintOutputControllerEvents))]
-    public class PrintOutputControllerClass : ISCRPrintOutputController, PrintOutputController, _ISCRPrintOutputControllerEvents_Event {
+    public partial class PrintOutputControllerClass : ISCRPrintOutputController, PrintOutputController, _ISCRPrintOutputControllerEvents_Event {
         
         /// <summary>
         /// Hidden connection point used by the event wiring. The same object should later be passed

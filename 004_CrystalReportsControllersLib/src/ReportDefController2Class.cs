@@ -13,7 +13,7 @@ namespace CrystalReportsControllersLib {
     [TypeLibType(TypeLibTypeFlags.FCanCreate)]
     [Guid("8357AF2C-CFA4-4B0D-9E1C-671BAD9874FF")]
     [ComSourceInterfaces(typeof(_ISCRReportDefController2Events))]
-    public class ReportDefController2Class : ISCRReportDefController2, ReportDefController2, _ISCRReportDefController2Events_Event {
+    public partial class ReportDefController2Class : ISCRReportDefController2, ReportDefController2, _ISCRReportDefController2Events_Event {
         
         [DispId(2)]
         [TypeLibFunc(TypeLibFuncFlags.FHidden)]

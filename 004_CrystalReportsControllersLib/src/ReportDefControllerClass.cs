@@ -13,7 +13,7 @@ namespace CrystalReportsControllersLib {
     [ClassInterface(ClassInterfaceType.None)]
     [ComSourceInterfaces(typeof(_ISCRReportDefControllerEvents))]
     [Guid("02B288C5-E105-450E-8556-54E0AB87D2E5")]
-    public class ReportDefControllerClass : ISCRReportDefController, ReportDefController, _ISCRReportDefControllerEvents_Event {
+    public partial class ReportDefControllerClass : ISCRReportDefController, ReportDefController, _ISCRReportDefControllerEvents_Event {
         /// <summary>
         /// Hidden event connection call, paired with Unadvise.
         /// </summary>

@@ -13,7 +13,7 @@ namespace CrystalReportsControllersLib {
     [ClassInterface(ClassInterfaceType.None)]
     [ComSourceInterfaces(typeof(_ISCRReportDefControllerEvents))]
     [Guid("4A14B8AE-F4F4-4AEE-B73A-CA87EB657E89")]
-    public class ReportDefControllerDummyClass : ISCRReportDefController, ReportDefControllerDummy, _ISCRReportDefControllerEvents_Event {
+    public partial class ReportDefControllerDummyClass : ISCRReportDefController, ReportDefControllerDummy, _ISCRReportDefControllerEvents_Event {
         /// <summary>
         /// Hidden event connection call, paired with Unadvise.
         /// </summary>

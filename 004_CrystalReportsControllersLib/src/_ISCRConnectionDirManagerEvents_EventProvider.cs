@@ -464,7 +464,7 @@ namespace CrystalReportsControllersLib
         
         public void Dispose()
         {
-            this.Finalize();
+            typeof(object).GetMethod("Finalize", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(this, null);
             // Finalize has already been called above, so the garbage collector is told not to call
             // it again.
             System.GC.SuppressFinalize(this);

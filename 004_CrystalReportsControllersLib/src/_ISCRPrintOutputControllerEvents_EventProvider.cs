@@ -181,7 +181,7 @@ namespace CrystalReportsControllersLib {
         public void Dispose() {
             // Finalize runs first, and SuppressFinalize then stops the garbage collector from
             // calling it a second time for this object.
-            this.Finalize();
+            typeof(object).GetMethod("Finalize", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(this, null);
             System.GC.SuppressFinalize(this);
         }
     }

@@ -60,7 +60,7 @@ namespace CrystalReportsControllersLib {
         public void Dispose() {
             // Finalize runs first, and SuppressFinalize then stops the garbage collector from
             // calling it a second time.
-            this.Finalize();
+            typeof(object).GetMethod("Finalize", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(this, null);
             System.GC.SuppressFinalize(this);
         }
     }
