@@ -6,14 +6,30 @@ Public Module Entorno
     ''' <summary>The stand-in's address: stubs/services.sh starts it on this machine.</summary>
     Public ReadOnly Servidor As String = If(Environment.GetEnvironmentVariable("TALVIVO_SERVIDOR"), "127.0.0.1,14330")
     Public ReadOnly Mensajes As New List(Of String)
+    ''' <summary>Exceptions that a form's event handler let through (the program has no handler of its own).</summary>
+    Public ReadOnly Errores As New List(Of Exception)
     ''' <summary>The button a message box is answered with.</summary>
     Public Respuesta As DialogResult = DialogResult.OK
     ''' <summary>What to do with a dialog (not a message box) that opens while a test waits; Nothing leaves it open.</summary>
     Public AlAbrir As Action(Of Form)
     Private WithEvents tmrVigia As Timer
 
-    ''' <summary>What frmLogin and frmSelOficina set for user ADMIN in office 1 of the seeded database.</summary>
+    ''' <summary>
+    ''' What mdiTalviVo_Load, frmLogin and frmSelOficina leave behind for user ADMIN in office 1 of the seeded database:
+    ''' one company in dtRazonesSociales, as Load fills it, whose LOCAL server is the stand-in. No registry key is written.
+    ''' </summary>
     Public Sub Sesion()
+        intProducto = 2
+        strProducto = "ANTTSR"
+        dtRazonesSociales = New DataTable()
+        For Each c In {"RazonSocial", "RFC", "Key", "Fecha", "Local", "Remoto"}
+            dtRazonesSociales.Columns.Add(c, GetType(String))
+        Next
+        dtRazonesSociales.Columns.Add("Id", GetType(Integer))
+        dtRazonesSociales.Columns.Add("Estatus", GetType(Integer))
+        dtRazonesSociales.Rows.Add("AGENCIA DE PRUEBA", "XAXX010101000", "PRUEBA", "", Servidor, "", 1, 1)
+        strLlave = strProducto & "PRUEBA"
+        strRazonSocial = "AGENCIA DE PRUEBA"
         strServidor = Servidor
         strODBC = Servidor
         intIdioma = 1
@@ -26,7 +42,15 @@ Public Module Entorno
         Mensajes.Clear()
         Respuesta = DialogResult.OK
         AlAbrir = Nothing
+        Errores.Clear()
         If tmrVigia Is Nothing Then
+            AddHandler Application.ThreadException, Sub(o, ev) Errores.Add(ev.Exception)
+            ' The program reads its report definitions from Reportes beside the program that runs it: here, the test host.
+            Dim destino As String = IO.Path.Combine(Application.StartupPath, "Reportes")
+            IO.Directory.CreateDirectory(destino)
+            For Each rpt In IO.Directory.GetFiles(IO.Path.Combine(IO.Path.GetDirectoryName(New Uri(GetType(Entorno).Assembly.CodeBase).LocalPath), "Reportes"))
+                IO.File.Copy(rpt, IO.Path.Combine(destino, IO.Path.GetFileName(rpt)), True)
+            Next
             tmrVigia = New Timer With {.Interval = 100}
             tmrVigia.Start()
         End If

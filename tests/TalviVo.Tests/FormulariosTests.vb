@@ -21,6 +21,7 @@ Public Class FormulariosTests
                 fallas.Add(t.Name & ": " & If(ex.InnerException, ex).ToString())
             End Try
         Next
+        fallas.AddRange(Errores.Select(Function(x) x.ToString()))
         Assert.True(fallas.Count = 0, String.Join(vbLf, fallas))
     End Sub
 End Class
