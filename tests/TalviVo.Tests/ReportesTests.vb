@@ -1,0 +1,222 @@
+Imports System.Reflection
+Imports NPOI.HSSF.UserModel
+
+' Reportes › Reportes (frmReportes) over stored reconciliation rows: the ticket listing and its totals, its export to a
+' spreadsheet, the market chart; and the ticket information screen (frmInfoBoletos) with its filter and report.
+Public Class ReportesTests
+    Private Const Iata As String = "8600001"
+    Private Const IdConcil As Integer = 96001
+    Private Const Codigo As String = "961"
+    Private Shared ReadOnly Inicio As New Date(2024, 3, 1)
+    Private Shared ReadOnly Fin As New Date(2024, 3, 15)
+
+    Private Shared Function Llama(ByVal obj As Object, ByVal nombre As String, ByVal ParamArray args() As Object) As Object
+        Dim m = obj.GetType().GetMethod(nombre, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
+        Return m.Invoke(obj, args)
+    End Function
+
+    Private Shared Function Control(Of T)(ByVal obj As Object, ByVal nombre As String) As T
+        Dim p = obj.GetType().GetProperty(nombre, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase)
+        If p IsNot Nothing Then Return CType(p.GetValue(obj), T)
+        Return CType(obj.GetType().GetField(nombre, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase).GetValue(obj), T)
+    End Function
+
+    ''' <summary>
+    ''' One IATA of the session's country with one captured period: two domestic tickets and one international one.
+    ''' </summary>
+    Private Shared Sub Sembrar()
+        Limpiar()
+        Ejecuta("INSERT INTO tsr_iata (iata, iata_pais, iata_razon_social) VALUES (@p0, @p1, @p2)", Iata, strPais, "AGENCIA DE PRUEBA")
+        Ejecuta("INSERT INTO tsr_codigo_bsp (codbsp_codigo, codbsp_clave_la, codbsp_descripcion) VALUES (@p0, @p1, @p2)", Codigo, "ZZ", "LINEA DE PRUEBA")
+        Ejecuta("INSERT INTO tsr_conciliacion (concil_id, iata, concil_nombre, concil_periodo_bsp, concil_fecha_inicia, concil_fecha_termina, concil_fecha_captura, usr_id) " &
+                "VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7)", IdConcil, Iata, "PRUEBA REPORTES", "2024-03-1", Inicio, Fin, Fin, "ADMIN")
+        InsertaBSP(1, 9610000001, "DOMESTICO", 1000, 160, 100)
+        InsertaBSP(2, 9610000002, "DOMESTICO", 2000, 320, 200)
+        InsertaBSP(3, 9610000003, "INTERNACIONAL", 5000, 800, 450)
+        Ejecuta("INSERT INTO tsr_conciliacion_backoffice (concil_id, conbo_id, conbo_boleto, conbo_codigo, conbo_fecha_emision, conbo_contado, conbo_impuestos, conbo_comision, conbo_seriefac, conbo_numfac) " &
+                "VALUES (@p0, 1, @p1, @p2, @p3, 1000, 160, 100, 'A', 501)", IdConcil, 9610000001.0, Codigo, Inicio.AddDays(1))
+    End Sub
+
+    Private Shared Sub InsertaBSP(ByVal id As Integer, ByVal boleto As Double, ByVal domint As String, ByVal contado As Double, ByVal impuestos As Double, ByVal comision As Double)
+        Ejecuta("INSERT INTO tsr_conciliacion_bsp (concil_id, conbsp_id, conbsp_boleto, conbsp_codigo, conbsp_fecha_emision, conbsp_tipo_boleto, conbsp_domint, " &
+                "conbsp_contado, conbsp_impuestos, conbsp_pct_comision, conbsp_comision, conbsp_iva_comision, conbsp_neto, conbsp_estatus, conbsp_concil_num, conbsp_concil_cant) " &
+                "VALUES (@p0, @p1, @p2, @p3, @p4, 'TKTT', @p5, @p6, @p7, 10, @p8, @p9, @p10, 'CONCILIADO', 1, 1)",
+                IdConcil, id, boleto, Codigo, Inicio.AddDays(id), domint, contado, impuestos, comision, Math.Round(comision * 0.16, 2), contado - comision * 1.16)
+    End Sub
+
+    Private Shared Sub Limpiar()
+        For Each t In {"tsr_conciliacion_bsp", "tsr_conciliacion_backoffice", "tsr_conciliacion"}
+            Ejecuta("DELETE FROM " & t & " WHERE concil_id = @p0", IdConcil)
+        Next
+        Ejecuta("DELETE FROM tsr_codigo_bsp WHERE codbsp_codigo = @p0", Codigo)
+        Ejecuta("DELETE FROM tsr_iata WHERE iata = @p0", Iata)
+    End Sub
+
+    ''' <summary>Opens Reportes as the menu does, with only the seeded IATA checked, and returns the window it shows.</summary>
+    Private Shared Function AbreReportes() As frmReportes
+        Dim mdi = VentanaPrincipal()
+        Llama(mdi, "tsmiReportes_Click", mdi, EventArgs.Empty)
+        Espera(300)
+        Dim frm = mdi.MdiChildren.OfType(Of frmReportes)().Single()
+        Dim tvIata = Control(Of TreeView)(frm, "tvIata")
+        For Each n As TreeNode In tvIata.Nodes
+            n.Checked = (CStr(n.Tag) = Iata)
+        Next
+        Llama(frm, "Periodos")
+        Return frm
+    End Function
+
+    ''' <summary>
+    ''' The main window shown, as after the login. Its Load (the licence check and the company list) is what Sesion()
+    ''' stands for, so it is not run here; a child window only loads once its MDI parent is shown.
+    ''' </summary>
+    Private Shared Function VentanaPrincipal() As mdiTalviVo
+        Dim mdi As New mdiTalviVo()
+        Dim eventos = CType(GetType(System.ComponentModel.Component).GetProperty("Events", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(mdi), System.ComponentModel.EventHandlerList)
+        Dim clave = GetType(Form).GetField("LoadEvent", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        eventos.RemoveHandler(clave, eventos(clave))
+        mdi.Show()
+        Return mdi
+    End Function
+
+    ''' <summary>Clicks the report's node in the tree and then Ver Reporte.</summary>
+    Private Shared Sub VerReporte(ByVal frm As frmReportes, ByVal strRepId As String)
+        Dim tvRep = Control(Of TreeView)(frm, "tvRep")
+        Dim nodo = tvRep.Nodes.Find(strRepId, True).Single()
+        Llama(frm, "tvRep_NodeMouseClick", tvRep, New TreeNodeMouseClickEventArgs(nodo, MouseButtons.Left, 1, 0, 0))
+        Control(Of ToolStripButton)(frm, "tsbVerReporte").PerformClick()
+        Espera(200)
+    End Sub
+
+    Private Shared Function Suma(ByVal fg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal col As Integer) As Double
+        Dim total As Double = 0
+        For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1
+            total += CDbl(fg.GetData(r, col))
+        Next
+        Return total
+    End Function
+
+    <Fact>
+    Public Sub ListadoDeBoletosDaLosTotalesDelPeriodoYMercado()
+        Sesion()
+        Sembrar()
+        Try
+            Dim frm = AbreReportes()
+            Assert.Contains(Format(Inicio, "yyyy-MM"), Control(Of ComboBox)(frm, "cmbPeriodos").Text)
+            Control(Of ComboBox)(frm, "cmbDomInt").Text = "DOMESTICO"
+            VerReporte(frm, "gridListado")
+            Dim fg = Control(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "fgRep")
+            Assert.Equal(2, fg.Rows.Count - fg.Rows.Fixed)
+            Assert.Equal(3000.0, Suma(fg, 17))
+            Assert.Equal(300.0, Suma(fg, 19))
+            Assert.Empty(Mensajes)
+            frm.MdiParent.Close()
+        Finally
+            Limpiar()
+        End Try
+        Assert.Empty(Errores)
+    End Sub
+
+    <Fact>
+    Public Sub ListadoSeExportaAHojaDeCalculo()
+        Sesion()
+        Sembrar()
+        Dim archivo As String = IO.Path.Combine(IO.Path.GetTempPath(), "reportes2-" & Guid.NewGuid().ToString("N") & ".xls")
+        Try
+            Dim frm = AbreReportes()
+            VerReporte(frm, "gridListado")
+            AlAbrir = Sub(f) GuardaComo(f, archivo)
+            Control(Of ToolStripButton)(frm, "tsbExcel").PerformClick()
+            AlAbrir = Nothing
+            Assert.True(IO.File.Exists(archivo), String.Join(vbLf, Mensajes))
+            Using fs As New IO.FileStream(archivo, IO.FileMode.Open, IO.FileAccess.Read)
+                Dim hoja = New HSSFWorkbook(fs).GetSheet("REPORTE")
+                Assert.Equal("Boleto", hoja.GetRow(0).GetCell(1).StringCellValue)
+                Dim total As Double = 0
+                For r As Integer = 2 To hoja.LastRowNum
+                    total += hoja.GetRow(r).GetCell(17).NumericCellValue
+                Next
+                Assert.Equal(3, hoja.LastRowNum - 1)
+                Assert.Equal(8000.0, total)
+            End Using
+            frm.MdiParent.Close()
+        Finally
+            Limpiar()
+            If IO.File.Exists(archivo) Then IO.File.Delete(archivo)
+        End Try
+        Assert.Empty(Errores)
+    End Sub
+
+    ''' <summary>Answers a save-file dialog with the given path, as a user typing it and pressing Save.</summary>
+    Private Shared Sub GuardaComo(ByVal f As Form, ByVal archivo As String)
+        Dim campoDueno = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.FlattenHierarchy)
+        Dim t As Type = f.GetType()
+        Do While campoDueno Is Nothing AndAlso t IsNot Nothing
+            campoDueno = t.GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance)
+            t = t.BaseType
+        Loop
+        Dim dlg = CType(campoDueno.GetValue(f), FileDialog)
+        Dim cmb = CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg), ComboBox)
+        cmb.Text = archivo
+        GetType(FileDialog).GetMethod("OnClickOpenSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dlg, {dlg, EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub GraficaDeIngresosTieneUnPuntoPorMercado()
+        Sesion()
+        Sembrar()
+        Try
+            Dim frm = AbreReportes()
+            VerReporte(frm, "chartIngMercado")
+            Dim cht = Control(Of Dundas.Charting.WinControl.Chart)(frm, "chtRep")
+            Assert.Equal(1, cht.Series("Nacional").Points.Count)
+            Assert.Equal(Iata, cht.Series("Nacional").Points(0).AxisLabel)
+            Assert.Equal(300.0, cht.Series("Nacional").Points(0).YValue)
+            Assert.Equal(1, cht.Series("Internacional").Points.Count)
+            Assert.Equal(450.0, cht.Series("Internacional").Points(0).YValue)
+            Assert.Empty(Mensajes)
+            frm.MdiParent.Close()
+        Finally
+            Limpiar()
+        End Try
+        Assert.Empty(Errores)
+    End Sub
+
+    <Fact>
+    Public Sub InfoBoletosEncuentraElBoletoPorSuFiltroYMuestraSuReporte()
+        Sesion()
+        Sembrar()
+        Try
+            Dim rep = AbreReportes()
+            Control(Of ToolStripTextBox)(rep, "tstxtBoleto").Text = "9610000001"
+            Control(Of ToolStripButton)(rep, "tsbBoleto").PerformClick()
+            Espera(300)
+            Dim frm = rep.MdiParent.MdiChildren.OfType(Of frmInfoBoletos)().Single()
+            Dim crv = Control(Of CrystalDecisions.Windows.Forms.CrystalReportViewer)(frm, "crvRep")
+            Dim dgv = crv.Controls.OfType(Of DataGridView)().Single()
+            Assert.Equal(1, dgv.Rows.Count)
+
+            ' The filter field "Boleto" dragged into the conditions, "=" and the international ticket's number.
+            Dim tvFil = Control(Of TreeView)(frm, "tvFil")
+            tvFil.SelectedNode = tvFil.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Boleto")
+            frm.GetType().GetField("strFilDrag", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm, CStr(tvFil.SelectedNode.Tag))
+            Dim fgCon = Control(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "fgCon")
+            Llama(frm, "fgCon_DragDrop", fgCon, New DragEventArgs(Nothing, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+            fgCon.SetData(1, 1, "=")
+            fgCon.SetData(1, 2, 9610000003.0)
+            Control(Of ToolStripButton)(frm, "tsbBoletos").PerformClick()
+            Dim tvBol = Control(Of TreeView)(frm, "tvBol")
+            Assert.Equal({"9610000003"}, tvBol.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray())
+
+            Llama(frm, "tvBol_NodeMouseClick", tvBol, New TreeNodeMouseClickEventArgs(tvBol.Nodes(0), MouseButtons.Left, 1, 0, 0))
+            Assert.Equal(1, dgv.Rows.Count)
+            Assert.Equal(9610000003D, CDec(dgv.Rows(0).Cells("Boleto").Value))
+            Assert.Equal("INTERNACIONAL", CStr(dgv.Rows(0).Cells("Dom/Int").Value))
+            Assert.Empty(Mensajes)
+            rep.MdiParent.Close()
+        Finally
+            Limpiar()
+        End Try
+        Assert.Empty(Errores)
+    End Sub
+End Class
