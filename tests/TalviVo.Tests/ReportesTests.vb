@@ -3,7 +3,7 @@ Imports NPOI.HSSF.UserModel
 
 ' Reportes › Reportes (frmReportes) over stored reconciliation rows: the ticket listing and its totals, its export to a
 ' spreadsheet, the market chart; and the ticket information screen (frmInfoBoletos) with its filter and report.
-Public Class ReportesTests
+Partial Public Class ReportesTests
     Private Const Iata As String = "8600001"
     Private Const IdConcil As Integer = 96001
     Private Const Codigo As String = "961"
@@ -75,6 +75,9 @@ Public Class ReportesTests
         Dim eventos = CType(GetType(System.ComponentModel.Component).GetProperty("Events", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(mdi), System.ComponentModel.EventHandlerList)
         Dim clave = GetType(Form).GetField("LoadEvent", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
         eventos.RemoveHandler(clave, eventos(clave))
+        ' Mono lays the MDI client of an AutoSize form out at 1x1 pixel, which leaves every child window (and the
+        ' chart drawn in it) without room; the designer's AutoSize is turned off here until mdiTalviVo is mended.
+        mdi.AutoSize = False
         mdi.Show()
         Return mdi
     End Function
@@ -210,7 +213,7 @@ Public Class ReportesTests
 
             Llama(frm, "tvBol_NodeMouseClick", tvBol, New TreeNodeMouseClickEventArgs(tvBol.Nodes(0), MouseButtons.Left, 1, 0, 0))
             Assert.Equal(1, dgv.Rows.Count)
-            Assert.Equal(9610000003D, CDec(dgv.Rows(0).Cells("Boleto").Value))
+            Assert.Equal("9610000003", CStr(dgv.Rows(0).Cells("Boleto").FormattedValue))
             Assert.Equal("INTERNACIONAL", CStr(dgv.Rows(0).Cells("Dom/Int").Value))
             Assert.Empty(Mensajes)
             rep.MdiParent.Close()
