@@ -129,6 +129,7 @@ Partial Public Class frmReportes
                 fgRep.Cols(11).Caption = "Int/Nal"
                 fgRep.Cols(12).Caption = "Observaciones"
             Case "gridListado"
+                fgRep.DataSource = Nothing
                 fgRep.Clear(ClearFlags.All)
                 fgRep.Cols.Count = 29
                 fgRep.Rows.Fixed = 2

@@ -128,7 +128,13 @@ Partial Public Class ReportesTests
         Try
             Dim frm = AbreReportes()
             VerReporte(frm, "gridListado")
-            AlAbrir = Sub(f) GuardaComo(f, archivo)
+            ' The dialog opens in a folder that exists (Mono's starts in the Desktop, which this machine lacks).
+            Control(Of SaveFileDialog)(frm, "sfdExcel").InitialDirectory = IO.Path.GetDirectoryName(archivo)
+            Dim bGuardado As Boolean = False
+            AlAbrir = Sub(f)
+                          ' A dialog still open after Save was pressed is cancelled, so a refusal fails the test instead of hanging it.
+                          If bGuardado Then f.DialogResult = DialogResult.Cancel Else bGuardado = GuardaComo(f, archivo)
+                      End Sub
             Control(Of ToolStripButton)(frm, "tsbExcel").PerformClick()
             AlAbrir = Nothing
             Assert.True(IO.File.Exists(archivo), String.Join(vbLf, Mensajes))
@@ -151,18 +157,21 @@ Partial Public Class ReportesTests
     End Sub
 
     ''' <summary>Answers a save-file dialog with the given path, as a user typing it and pressing Save.</summary>
-    Private Shared Sub GuardaComo(ByVal f As Form, ByVal archivo As String)
-        Dim campoDueno = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.FlattenHierarchy)
+    Private Shared Function GuardaComo(ByVal f As Form, ByVal archivo As String) As Boolean
+        Dim campoDueno As FieldInfo = Nothing
         Dim t As Type = f.GetType()
         Do While campoDueno Is Nothing AndAlso t IsNot Nothing
             campoDueno = t.GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance)
             t = t.BaseType
         Loop
-        Dim dlg = CType(campoDueno.GetValue(f), FileDialog)
+        Dim dlg = TryCast(campoDueno?.GetValue(f), FileDialog)
+        If dlg Is Nothing Then Return False
         Dim cmb = CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg), ComboBox)
         cmb.Text = archivo
-        GetType(FileDialog).GetMethod("OnClickOpenSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dlg, {dlg, EventArgs.Empty})
-    End Sub
+        ' Pressed after the watcher's turn, so a message the dialog shows in turn is answered by the watcher.
+        f.BeginInvoke(Sub() GetType(FileDialog).GetMethod("OnClickOpenSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dlg, {dlg, EventArgs.Empty}))
+        Return True
+    End Function
 
     <Fact>
     Public Sub GraficaDeIngresosTieneUnPuntoPorMercado()
@@ -180,6 +189,81 @@ Partial Public Class ReportesTests
             Assert.Empty(Mensajes)
             frm.MdiParent.Close()
         Finally
+            Limpiar()
+        End Try
+        Assert.Empty(Errores)
+    End Sub
+
+    ''' <summary>A point of the chart's series where the chart drew it, found as the mouse would (HitTest).</summary>
+    Private Shared Function PuntoDe(ByVal cht As Dundas.Charting.WinControl.Chart, ByVal strSerie As String) As Drawing.Point
+        For x As Integer = 0 To cht.Width - 1 Step 4
+            For y As Integer = 0 To cht.Height - 1 Step 4
+                Dim h = cht.HitTest(x, y)
+                If h.ChartElementType = Dundas.Charting.WinControl.ChartElementType.DataPoint AndAlso h.Series.Name = strSerie Then Return New Drawing.Point(x, y)
+            Next
+        Next
+        Throw New InvalidOperationException("The chart drew no point of " & strSerie)
+    End Function
+
+    <Fact>
+    Public Sub GraficaBajaDelMercadoALasLineasAereasYASusBoletos()
+        Sesion()
+        Sembrar()
+        Try
+            Dim frm = AbreReportes()
+            VerReporte(frm, "chartIngMercado")
+            Dim cht = Control(Of Dundas.Charting.WinControl.Chart)(frm, "chtRep")
+            Dim pt = PuntoDe(cht, "Nacional")
+            Llama(frm, "chtRep_MouseDown", cht, New MouseEventArgs(MouseButtons.Left, 1, pt.X, pt.Y, 0))
+            Espera(300)
+            Assert.Equal(1, cht.Series("LA").Points.Count)
+            Assert.StartsWith(Codigo & " LINEA DE PRUEBA", cht.Series("LA").Points(0).AxisLabel)
+            Assert.Equal(300.0, cht.Series("LA").Points(0).YValue)
+
+            pt = PuntoDe(cht, "LA")
+            Llama(frm, "chtRep_MouseDown", cht, New MouseEventArgs(MouseButtons.Left, 1, pt.X, pt.Y, 0))
+            Dim fg = Control(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "fgRep")
+            Assert.Equal({"9610000001", "9610000002"}, Enumerable.Range(fg.Rows.Fixed, fg.Rows.Count - fg.Rows.Fixed).Select(Function(r) CStr(fg.GetDataDisplay(r, 1))).ToArray())
+            Assert.Empty(Mensajes)
+            frm.MdiParent.Close()
+        Finally
+            Limpiar()
+        End Try
+        Assert.Empty(Errores)
+    End Sub
+
+    ''' <summary>A saved report reopened through frmConsultaReporte, and the ticket listing run again after it.</summary>
+    <Fact>
+    Public Sub ReporteGuardadoSeReabreYElListadoVuelveACorrer()
+        Sesion()
+        Sembrar()
+        Ejecuta("INSERT INTO tsr_industry_cwt (iata, indcwt_nombre) VALUES (@p0, @p1)", Iata, "GUARDADO DE PRUEBA")
+        Try
+            Dim frm = AbreReportes()
+            AlAbrir = Sub(f)
+                          If Not TypeOf f Is frmConsultaReporte Then Return
+                          Dim cmb = Control(Of ToolStripComboBox)(f, "tscmbIata")
+                          If cmb.Text <> Iata Then
+                              cmb.SelectedItem = Iata
+                          Else
+                              Dim fgCat = Control(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgCat")
+                              fgCat.Row = 1
+                              Llama(f, "fgCat_DoubleClick", fgCat, EventArgs.Empty)
+                          End If
+                      End Sub
+            Dim tvRep = Control(Of TreeView)(frm, "tvRep")
+            Llama(frm, "tvRep_NodeMouseClick", tvRep, New TreeNodeMouseClickEventArgs(tvRep.Nodes.Find("consultaReporte", True).Single(), MouseButtons.Left, 1, 0, 0))
+            AlAbrir = Nothing
+            Assert.Equal("GUARDADO DE PRUEBA (IATA " & Iata & ")", Control(Of ToolStripLabel)(frm, "tslRepNom").Text)
+
+            VerReporte(frm, "gridListado")
+            Dim fg = Control(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "fgRep")
+            Assert.Equal(3, fg.Rows.Count - fg.Rows.Fixed)
+            Assert.Equal(8000.0, Suma(fg, 17))
+            Assert.Empty(Mensajes)
+            frm.MdiParent.Close()
+        Finally
+            Ejecuta("DELETE FROM tsr_industry_cwt WHERE iata = @p0", Iata)
             Limpiar()
         End Try
         Assert.Empty(Errores)
