@@ -3,7 +3,7 @@ Imports NPOI.HSSF.UserModel
 
 ' Reportes › Reportes (frmReportes) over stored reconciliation rows: the ticket listing and its totals, its export to a
 ' spreadsheet, the market chart; and the ticket information screen (frmInfoBoletos) with its filter and report.
-Partial Public Class ReportesTests
+Public Class ReportesTests
     Private Const Iata As String = "8600001"
     Private Const IdConcil As Integer = 96001
     Private Const Codigo As String = "961"
@@ -59,10 +59,13 @@ Partial Public Class ReportesTests
         Espera(300)
         Dim frm = mdi.MdiChildren.OfType(Of frmReportes)().Single()
         Dim tvIata = Control(Of TreeView)(frm, "tvIata")
+        ' Only the seeded IATA stays checked, as the user's clicks leave it; each click reloads the periods.
         For Each n As TreeNode In tvIata.Nodes
-            n.Checked = (CStr(n.Tag) = Iata)
+            If n.Checked <> (CStr(n.Tag) = Iata) Then
+                n.Checked = Not n.Checked
+                Llama(frm, "tvIata_AfterCheck", tvIata, New TreeViewEventArgs(n, TreeViewAction.ByMouse))
+            End If
         Next
-        Llama(frm, "Periodos")
         Return frm
     End Function
 
