@@ -68,6 +68,24 @@ Public Module Entorno
         Next
     End Sub
 
+    ''' <summary>Answers the next save-file dialog with this path, as a user typing it and pressing Save would.</summary>
+    Public Sub GuardarComo(ByVal ruta As String)
+        AlAbrir = Sub(f)
+                      Dim nombre As Control = Nothing, guardar As Button = Nothing
+                      Dim pendientes As New Stack(Of Control)(f.Controls.Cast(Of Control)())
+                      Do While pendientes.Count > 0
+                          Dim c As Control = pendientes.Pop()
+                          If TypeOf c Is ComboBox AndAlso nombre Is Nothing AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then nombre = c
+                          If TypeOf c Is Button AndAlso (c.Text.Replace("&", "") = "Save" OrElse c.Text.Replace("&", "") = "Guardar") Then guardar = CType(c, Button)
+                          For Each h As Control In c.Controls : pendientes.Push(h) : Next
+                      Loop
+                      If nombre Is Nothing OrElse guardar Is Nothing Then Exit Sub
+                      AlAbrir = Nothing
+                      nombre.Text = ruta
+                      guardar.PerformClick()
+                  End Sub
+    End Sub
+
     ''' <summary>Reads rows back from the database `ant`, with the values as parameters.</summary>
     Public Function Consulta(ByVal sql As String, ByVal ParamArray valores() As Object) As DataTable
         Using cn As New SqlConnection("data source=" & Servidor & ";initial catalog=ant;user id=ant;password=x")
