@@ -170,7 +170,7 @@ Partial Module modTalviVo
                                 strSQLObs = strSQLObs & "conbsp_credito, "
                                 strSQLObs = strSQLObs & "conbsp_impuestos "
                                 strSQLObs = strSQLObs & "FROM "
-                                strSQLObs = strSQLObs & "conciliacion_bsp "
+                                strSQLObs = strSQLObs & "tsr_conciliacion_bsp "
                                 strSQLObs = strSQLObs & "WHERE "
                                 strSQLObs = strSQLObs & "concil_id = " & dblIdConcil & " AND "
                                 strSQLObs = strSQLObs & "conbsp_boleto = @conbsp_boleto AND "

@@ -1,0 +1,227 @@
+' Import of a BSP period (frmCaptura, Capturar Info.): the statement PDF and the back-office workbook are written by
+' the tests themselves, laid out as the program's loaders read them, and loaded through frmCaptura's own worker.
+' The licence gates stay as they are: each test sets the registry value CI of its company and the licensed period
+' (dtFecIniVal/dtFecFinVal, fechaActIni/fechaActFin) as its own set-up, and removes them afterwards.
+Imports NPOI.HSSF.UserModel
+Imports UglyToad.PdfPig.Content
+Imports UglyToad.PdfPig.Core
+Imports UglyToad.PdfPig.Fonts.Standard14Fonts
+Imports UglyToad.PdfPig.Writer
+
+Public Class ImportacionTests
+    Private Const IATA As String = "7654321"
+    Private Const CODIGO As String = "975"
+    Private ReadOnly dtIni As New Date(2024, 3, 4)
+    Private ReadOnly dtFin As New Date(2024, 3, 10)
+    Private ReadOnly strDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "importa-" & Guid.NewGuid().ToString("N"))
+
+    ''' <summary>The session, the licence that the import checks and the airline code the statements carry.</summary>
+    Private Sub Prepara(ByVal strPaisPrueba As String, ByVal strIatasLicencia As String)
+        Sesion()
+        strPais = strPaisPrueba
+        bIATAFree = False
+        dtFecIniVal = New Date(2024, 1, 1)
+        dtFecFinVal = New Date(2024, 12, 31)
+        fechaActIni = dtFecIniVal
+        fechaActFin = dtFecFinVal
+        SaveSetting("ANT", strLlave, "CI", strIatasLicencia)
+        IO.Directory.CreateDirectory(strDir)
+        Ejecuta("INSERT INTO tsr_codigo_bsp (codbsp_codigo, codbsp_clave_la, codbsp_descripcion, codbsp_predeterminado) VALUES (@p0, 'ZZ', 'PRUEBA IMPORTACION', 0)", CODIGO)
+    End Sub
+
+    Private Sub Limpia(ByVal strNombre As String)
+        For Each r As DataRow In Consulta("SELECT concil_id FROM tsr_conciliacion WHERE concil_nombre = @p0", strNombre).Rows
+            For Each t In {"tsr_conciliacion_bsp", "tsr_conciliacion_backoffice", "tsr_conciliacion_backoffice_na", "tsr_informacion_adicional", "tsr_ajuste_backoffice", "tsr_conciliacion"}
+                Ejecuta("DELETE FROM " & t & " WHERE concil_id = @p0", r("concil_id"))
+            Next
+        Next
+        Ejecuta("DELETE FROM tsr_codigo_bsp WHERE codbsp_codigo = @p0 AND codbsp_descripcion = 'PRUEBA IMPORTACION'", CODIGO)
+        Ejecuta("DELETE FROM tsr_tipo_boleto WHERE tipbol_pais = 'PRUEBA IMPORTACION'")
+        Try
+            DeleteSetting("ANT", strLlave, "CI")
+        Catch ex As ArgumentException
+        End Try
+        bAnt = True
+        strPais = "MEXICO"
+        Try
+            IO.Directory.Delete(strDir, True)
+        Catch ex As IO.IOException
+        End Try
+    End Sub
+
+    ''' <summary>Opens Capturar Info., fills it as a user does and runs its worker's load, answering "load another?" No.</summary>
+    Private Function Importa(ByVal strNombre As String, ByVal strBsp As String, ByVal strBo As String, ByVal strSistema As String) As frmCaptura
+        Dim f As New frmCaptura()
+        f.Show()
+        Espera()
+        f.txtIata.Text = IATA
+        f.txtBSP.Text = strBsp
+        If strBo IsNot Nothing Then f.txtBO.Text = strBo
+        If strSistema IsNot Nothing Then f.cmbBO.Text = strSistema
+        f.dtFecIni.Value = dtIni
+        f.dtFecFin.Value = dtFin
+        f.txtNombre.Text = strNombre
+        Respuesta = DialogResult.No
+        GetType(frmCaptura).GetMethod("bgwCaptura_DoWork", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(f, {f.bgwCaptura, New ComponentModel.DoWorkEventArgs(Nothing)})
+        Espera()
+        Return f
+    End Function
+
+    ''' <summary>A one-page statement in a fixed-pitch font, one text line a report line, as BSPlink prints it.</summary>
+    Private Function EscribePdf(ByVal strArchivo As String, ByVal lineas As IEnumerable(Of String)) As String
+        Dim builder As New PdfDocumentBuilder()
+        Dim pagina = builder.AddPage(PageSize.A4, False)
+        Dim fuente = builder.AddStandard14Font(Standard14Font.Courier)
+        Dim y As Double = 560
+        For Each l As String In lineas
+            pagina.AddText(l, 6, New PdfPoint(20, y), fuente)
+            y -= 10
+        Next
+        Dim strRuta As String = IO.Path.Combine(strDir, strArchivo)
+        IO.File.WriteAllBytes(strRuta, builder.Build())
+        Return strRuta
+    End Function
+
+    ''' <summary>An Excel 97-2003 book with one sheet: a header row and the rows given (dates formatted as dates).</summary>
+    Private Function EscribeXls(ByVal strArchivo As String, ByVal strHoja As String, ByVal encabezados As String(), ByVal renglones As Object()()) As String
+        Dim libro As New HSSFWorkbook()
+        Dim hoja = libro.CreateSheet(strHoja)
+        Dim estiloFecha = libro.CreateCellStyle()
+        estiloFecha.DataFormat = HSSFDataFormat.GetBuiltinFormat("m/d/yy")
+        Dim r = hoja.CreateRow(0)
+        For i As Integer = 0 To encabezados.Length - 1
+            r.CreateCell(i).SetCellValue(encabezados(i))
+        Next
+        For j As Integer = 0 To renglones.Length - 1
+            r = hoja.CreateRow(j + 1)
+            For i As Integer = 0 To renglones(j).Length - 1
+                Dim v As Object = renglones(j)(i)
+                Dim c = r.CreateCell(i)
+                If TypeOf v Is Date Then
+                    c.SetCellValue(CDate(v))
+                    c.CellStyle = estiloFecha
+                ElseIf TypeOf v Is String Then
+                    c.SetCellValue(CStr(v))
+                Else
+                    c.SetCellValue(CDbl(v))
+                End If
+            Next
+        Next
+        Dim strRuta As String = IO.Path.Combine(strDir, strArchivo)
+        Using fs As New IO.FileStream(strRuta, IO.FileMode.Create)
+            libro.Write(fs)
+        End Using
+        Return strRuta
+    End Function
+
+    ''' <summary>A report line with each text put at its 1-based column.</summary>
+    Private Shared Function Renglon(ByVal ParamArray campos() As Object) As String
+        Dim sb As New Text.StringBuilder(New String(" "c, 200))
+        For i As Integer = 0 To campos.Length - 1 Step 2
+            Dim intCol As Integer = CInt(campos(i))
+            Dim s As String = CStr(campos(i + 1))
+            For k As Integer = 0 To s.Length - 1
+                sb(intCol - 1 + k) = s(k)
+            Next
+        Next
+        Return sb.ToString().TrimEnd()
+    End Function
+
+    ''' <summary>A number right-aligned so that it ends at column <paramref name="intFin"/>.</summary>
+    Private Shared Function Cifra(ByVal intFin As Integer, ByVal dbl As Double) As Object()
+        Dim s As String = dbl.ToString("0.00", Globalization.CultureInfo.InvariantCulture)
+        Return {intFin - s.Length + 1, s}
+    End Function
+
+    ''' <summary>A PERU statement document line (the columns InfoPDFNetPER reads).</summary>
+    Private Shared Function DocumentoPeru(ByVal strBoleto As String, ByVal dblContado As Double, ByVal dblImpuestos As Double,
+                                          ByVal dblComision As Double, ByVal dblIvaCom As Double, ByVal dblTotal As Double) As String
+        Dim lst As New List(Of Object) From {2, CODIGO, 12, strBoleto, 23, "1", 27, "I", 30, "FVVV", 36, "04MAR24"}
+        lst.AddRange(Cifra(58, dblContado))
+        lst.AddRange(Cifra(71, dblImpuestos))
+        lst.AddRange(Cifra(125, 5))
+        lst.AddRange(Cifra(138, dblComision))
+        lst.AddRange({139, "-"})
+        lst.AddRange(Cifra(164, dblIvaCom))
+        lst.AddRange({165, "-"})
+        lst.AddRange(Cifra(179, dblTotal))
+        lst.AddRange({181, "CA"})
+        Return Renglon(lst.ToArray())
+    End Function
+
+    <Fact>
+    Public Sub ImportaPeruDesdePdfYBackOfficeXls()
+        Const NOMBRE As String = "PRUEBA IMPORTACION PERU"
+        Try
+            Prepara("PERU", "1111111," & IATA)
+            bAnt = False
+            Dim strPdf = EscribePdf("peru.pdf", {
+                "ELECTRONIC TICKETING",
+                DocumentoPeru("1234567890", 1000, 180, 50, 9, 1121),
+                DocumentoPeru("1234567891", 500, 90, 25, 4.5, 560.5),
+                "TOT ELECTRONIC TICKETING"})
+            Dim encabezados = {"ID_transportador", "numero_de_boleto", "fecha_emision", "tarifa_cash", "tarifa_uatp", "dnt", "seguro", "tax",
+                               "porc_comision", "comision_pesos", "comision_adic", "over_adic_3", "over_adic_4", "tipo_de_ruta_i_r_c",
+                               "_id_file", "ruta", "marca_void", "i_a_pagar_2"}
+            Dim strXls = EscribeXls("bo.xls", "BO", encabezados, {
+                New Object() {"ZZ", 1234567890.0, New Date(2024, 3, 4), 1000, 0, 0, 0, 180, 5, 50, 0, 0, 0, "I", 555, "LIM/MIA", 0, 1121},
+                New Object() {"ZZ", 1234567892.0, New Date(2024, 3, 5), 300, 0, 10, 0, 44, 5, 15, 0.004, 0, 0, "C", 556, "LIM/CUZ", 0, 338.05}})
+
+            Importa(NOMBRE, strPdf, strXls, "PTA (PERU)")
+
+            Assert.Empty(Errores)
+            Dim dtC = Consulta("SELECT concil_id, iata FROM tsr_conciliacion WHERE concil_nombre = @p0", NOMBRE)
+            Assert.True(dtC.Rows.Count = 1, "no period stored; messages: " & String.Join(" | ", Mensajes))
+            Dim id = dtC.Rows(0)("concil_id")
+            Assert.Equal(IATA, CStr(dtC.Rows(0)("iata")))
+
+            Dim dtB = Consulta("SELECT conbsp_boleto, conbsp_contado, conbsp_impuestos, conbsp_comision, conbsp_neto, conbsp_tipo_boleto FROM tsr_conciliacion_bsp WHERE concil_id = @p0 ORDER BY conbsp_boleto", id)
+            Assert.Equal(2, dtB.Rows.Count)
+            Assert.Equal(1234567890.0, CDbl(dtB.Rows(0)("conbsp_boleto")))
+            Assert.Equal(1000.0, CDbl(dtB.Rows(0)("conbsp_contado")))
+            Assert.Equal(180.0, CDbl(dtB.Rows(0)("conbsp_impuestos")))
+            Assert.Equal(-50.0, CDbl(dtB.Rows(0)("conbsp_comision")))
+            Assert.Equal(1121.0, CDbl(dtB.Rows(0)("conbsp_neto")))
+            Assert.Equal("ELECTRONIC TICKETING", CStr(dtB.Rows(0)("conbsp_tipo_boleto")))
+            Assert.Equal(1234567891.0, CDbl(dtB.Rows(1)("conbsp_boleto")))
+            Assert.Equal(560.5, CDbl(dtB.Rows(1)("conbsp_neto")))
+
+            ' The back office: taxes are dnt + seguro + tax, the commission ROUND(comision_adic, 2) + comision_pesos stored negative.
+            Dim dtO = Consulta("SELECT conbo_boleto, conbo_codigo, conbo_contado, conbo_impuestos, conbo_comision, conbo_neto, conbo_numfac, conbo_domint, conbo_ruta FROM tsr_conciliacion_backoffice WHERE concil_id = @p0 ORDER BY conbo_boleto", id)
+            Assert.Equal(2, dtO.Rows.Count)
+            Assert.Equal(1234567890.0, CDbl(dtO.Rows(0)("conbo_boleto")))
+            Assert.Equal(CODIGO, CStr(dtO.Rows(0)("conbo_codigo")))
+            Assert.Equal(1000.0, CDbl(dtO.Rows(0)("conbo_contado")))
+            Assert.Equal(180.0, CDbl(dtO.Rows(0)("conbo_impuestos")))
+            Assert.Equal(-50.0, CDbl(dtO.Rows(0)("conbo_comision")))
+            Assert.Equal(555.0, CDbl(dtO.Rows(0)("conbo_numfac")))
+            Assert.Equal("INTERNACIONAL", CStr(dtO.Rows(0)("conbo_domint")))
+            Assert.Equal(1234567892.0, CDbl(dtO.Rows(1)("conbo_boleto")))
+            Assert.Equal(54.0, CDbl(dtO.Rows(1)("conbo_impuestos")))
+            Assert.Equal(-15.0, CDbl(dtO.Rows(1)("conbo_comision")))
+            Assert.Equal(338.05, CDbl(dtO.Rows(1)("conbo_neto")), 2)
+            Assert.Equal("DOMESTICO", CStr(dtO.Rows(1)("conbo_domint")))
+            Assert.Equal("LIM/CUZ", CStr(dtO.Rows(1)("conbo_ruta")))
+        Finally
+            Limpia(NOMBRE)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ImportaRechazaIataSinLicencia()
+        Const NOMBRE As String = "PRUEBA IMPORTACION SIN LICENCIA"
+        Try
+            Prepara("PERU", "1111111")
+            bAnt = False
+            Dim strPdf = EscribePdf("peru.pdf", {"ELECTRONIC TICKETING", DocumentoPeru("1234567890", 1000, 180, 50, 9, 1121)})
+
+            Importa(NOMBRE, strPdf, "", Nothing)
+
+            Assert.Contains(Mensajes, Function(m) m.Contains("no corresponde a una clave IATA valida"))
+            Assert.Equal(0, Consulta("SELECT concil_id FROM tsr_conciliacion WHERE concil_nombre = @p0", NOMBRE).Rows.Count)
+        Finally
+            Limpia(NOMBRE)
+        End Try
+    End Sub
+End Class
