@@ -224,4 +224,56 @@ Public Class ImportacionTests
             Limpia(NOMBRE)
         End Try
     End Sub
+    ''' <summary>A MEXICO statement document line (the columns InfoPDF2 reads).</summary>
+    Private Shared Function DocumentoMexico(ByVal strBoleto As String, ByVal dblContado As Double, ByVal dblImpuestos As Double,
+                                            ByVal dblComision As Double, ByVal dblIvaCom As Double, ByVal dblNeto As Double) As String
+        Dim lst As New List(Of Object) From {1, CODIGO, 6, strBoleto, 18, "0", 23, "1", 24, "04/03/24"}
+        lst.AddRange(Cifra(42, dblContado))
+        lst.AddRange(Cifra(62, dblImpuestos))
+        lst.AddRange(Cifra(68, 5))
+        lst.AddRange(Cifra(78, dblComision))
+        lst.AddRange(Cifra(92, dblIvaCom))
+        lst.AddRange(Cifra(112, dblNeto))
+        Return Renglon(lst.ToArray())
+    End Function
+
+    <Fact>
+    Public Sub ImportaMexicoDesdePdf()
+        Const NOMBRE As String = "PRUEBA IMPORTACION MEXICO"
+        Dim strSep As String = strSepDecimales
+        Try
+            Prepara("MEXICO", IATA)
+            strSepDecimales = "."
+            Ejecuta("INSERT INTO tsr_tipo_boleto (tipbol_tipo, tipbol_pais, tipbol_alerta, tipbol_alerta_boletos) VALUES ('EMISIONES PRUEBA', 'PRUEBA IMPORTACION', 0, 0)")
+            ' The conjunction line (CNJ) of the second ticket closes it, as the statement prints it.
+            Dim strPdf = EscribePdf("mexico.pdf", {
+                "PERIODO: 04/03/2024",
+                "EMISIONES PRUEBA",
+                DocumentoMexico("1234567890", 1000, 160, 50, 8, 1102),
+                DocumentoMexico("1234567891", 2000, 320, 100, 16, 2204),
+                Renglon(1, "CNJ", 6, "1234567892"),
+                "TOT. EMISIONES PRUEBA"})
+
+            Importa(NOMBRE, strPdf, Nothing, Nothing)
+
+            Assert.Empty(Errores)
+            Dim dtC = Consulta("SELECT concil_id, concil_periodo_bsp FROM tsr_conciliacion WHERE concil_nombre = @p0", NOMBRE)
+            Assert.True(dtC.Rows.Count = 1, "no period stored; messages: " & String.Join(" | ", Mensajes))
+            Assert.Equal("04032024", CStr(dtC.Rows(0)("concil_periodo_bsp")))
+            Dim dtB = Consulta("SELECT conbsp_boleto, conbsp_codigo, conbsp_contado, conbsp_impuestos, conbsp_comision, conbsp_iva_comision, conbsp_neto, conbsp_tipo_boleto FROM tsr_conciliacion_bsp WHERE concil_id = @p0 ORDER BY conbsp_boleto", dtC.Rows(0)("concil_id"))
+            Assert.Equal(2, dtB.Rows.Count)
+            Assert.Equal(1234567890.0, CDbl(dtB.Rows(0)("conbsp_boleto")))
+            Assert.Equal(CODIGO, CStr(dtB.Rows(0)("conbsp_codigo")))
+            Assert.Equal(1000.0, CDbl(dtB.Rows(0)("conbsp_contado")))
+            Assert.Equal(160.0, CDbl(dtB.Rows(0)("conbsp_impuestos")))
+            Assert.Equal(50.0, CDbl(dtB.Rows(0)("conbsp_comision")))
+            Assert.Equal(8.0, CDbl(dtB.Rows(0)("conbsp_iva_comision")))
+            Assert.Equal(1102.0, CDbl(dtB.Rows(0)("conbsp_neto")))
+            Assert.Equal("EMISIONES PRUEBA", CStr(dtB.Rows(0)("conbsp_tipo_boleto")))
+            Assert.Equal(2204.0, CDbl(dtB.Rows(1)("conbsp_neto")))
+        Finally
+            strSepDecimales = strSep
+            Limpia(NOMBRE)
+        End Try
+    End Sub
 End Class
