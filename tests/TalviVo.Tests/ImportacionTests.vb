@@ -224,6 +224,7 @@ Public Class ImportacionTests
             Limpia(NOMBRE)
         End Try
     End Sub
+
     ''' <summary>A MEXICO statement document line (the columns InfoPDF2 reads).</summary>
     Private Shared Function DocumentoMexico(ByVal strBoleto As String, ByVal dblContado As Double, ByVal dblImpuestos As Double,
                                             ByVal dblComision As Double, ByVal dblIvaCom As Double, ByVal dblNeto As Double) As String
