@@ -595,10 +595,6 @@ Namespace C1.Win.C1FlexGrid
             Return dc
         End Function
 
-        Friend Sub SetBoundFixedRows(ByVal count As Integer)
-            ' A bound grid's row count follows its records; a request below the fixed rows drops nothing.
-        End Sub
-
         Friend Sub AddBoundRecord()
             Dim drv As DataRowView = m_data.AddNew()
             drv.EndEdit()
@@ -797,85 +793,137 @@ Namespace C1.Win.C1FlexGrid
             End Try
         End Sub
 
+        ''' <summary>Brings the view's columns and rows in line with the grid, changing only what differs, so the
+        ''' scroll position and cursor survive.</summary>
         Private Sub RebuildView()
             Dim hdr As Integer = HeaderOffset
             Dim rowHeight As Integer = Math.Max(Math.Max(m_rows.DefaultSize, m_rows.MinSize), 4)
             m_view.SuspendLayout()
             Try
                 If m_view.IsCurrentCellInEditMode Then m_view.CancelEdit()
-                m_view.RowCount = 0
-                m_view.Columns.Clear()
-                m_view.RowTemplate.Height = rowHeight
                 m_view.ReadOnly = Not m_allowEditing
                 m_view.AllowUserToResizeColumns = (m_allowResizing = AllowResizingEnum.Columns OrElse m_allowResizing = AllowResizingEnum.Both)
                 m_view.AllowUserToResizeRows = (m_allowResizing = AllowResizingEnum.Rows OrElse m_allowResizing = AllowResizingEnum.Both)
                 m_view.AllowUserToOrderColumns = False
+
+                ' Columns: rebuilt only when their number or kind (text, check box, list) changed.
+                Dim rebuild As Boolean = (m_view.Columns.Count <> m_cols.Count) OrElse m_view.RowTemplate.Height <> rowHeight
+                If Not rebuild Then
+                    For Each c As Column In m_cols
+                        If m_view.Columns(c.Index).GetType() IsNot ViewColumnType(c) Then
+                            rebuild = True
+                            Exit For
+                        End If
+                    Next
+                End If
+                Dim firstRow As Integer = m_view.FirstDisplayedScrollingRowIndex
+                Dim hScroll As Integer = m_view.HorizontalScrollingOffset
+                If rebuild Then
+                    m_view.RowCount = 0
+                    m_view.Columns.Clear()
+                    m_view.RowTemplate.Height = rowHeight
+                    For Each c As Column In m_cols
+                        Dim vc As DataGridViewColumn = DirectCast(Activator.CreateInstance(ViewColumnType(c)), DataGridViewColumn)
+                        vc.SortMode = DataGridViewColumnSortMode.Programmatic
+                        vc.MinimumWidth = 2
+                        m_view.Columns.Add(vc)
+                    Next
+                End If
                 Dim frozenCols As Integer = m_cols.Fixed + m_cols.Frozen
                 For Each c As Column In m_cols
-                    Dim vc As DataGridViewColumn
-                    If c.DataMap IsNot Nothing Then
-                        Dim combo As New DataGridViewComboBoxColumn()
-                        Dim items As New List(Of KeyValuePair(Of Object, String))
+                    Dim vc As DataGridViewColumn = m_view.Columns(c.Index)
+                    Dim combo As DataGridViewComboBoxColumn = TryCast(vc, DataGridViewComboBoxColumn)
+                    If combo IsNot Nothing AndAlso (rebuild OrElse combo.Tag IsNot c.DataMap) Then
+                        ' The list offers the map's texts; the chosen text is turned back into its key when stored.
+                        combo.Items.Clear()
                         For Each de As DictionaryEntry In c.DataMap
-                            items.Add(New KeyValuePair(Of Object, String)(de.Key, Convert.ToString(de.Value)))
+                            combo.Items.Add(Convert.ToString(de.Value))
                         Next
-                        combo.DataSource = items
-                        combo.ValueMember = "Key"
-                        combo.DisplayMember = "Value"
                         combo.DisplayStyle = DataGridViewComboBoxDisplayStyle.Nothing
-                        vc = combo
-                    ElseIf c.DataType Is GetType(Boolean) Then
-                        vc = New DataGridViewCheckBoxColumn()
-                    Else
-                        vc = New DataGridViewTextBoxColumn()
+                        combo.Tag = c.DataMap
                     End If
-                    vc.SortMode = DataGridViewColumnSortMode.Programmatic
-                    vc.HeaderText = If(hdr = 1 AndAlso m_rows.Count > 0, GetDataDisplay(0, c.Index), "")
-                    vc.MinimumWidth = 2
-                    vc.Width = Math.Max(c.WidthDisplay, 2)
-                    vc.Visible = c.Visible
-                    vc.ReadOnly = Not c.AllowEditing OrElse c.Index < m_cols.Fixed
+                    Dim header As String = If(hdr = 1 AndAlso m_rows.Count > 0, GetDataDisplay(0, c.Index), "")
+                    If vc.HeaderText <> header Then vc.HeaderText = header
+                    Dim w As Integer = Math.Max(c.WidthDisplay, 2)
+                    If vc.Width <> w Then vc.Width = w
+                    If vc.Visible <> c.Visible Then vc.Visible = c.Visible
+                    Dim ro As Boolean = Not c.AllowEditing OrElse c.Index < m_cols.Fixed
+                    If vc.ReadOnly <> ro Then vc.ReadOnly = ro
+                    Dim align As DataGridViewContentAlignment = DataGridViewContentAlignment.NotSet
                     If c.TextAlign = TextAlignEnum.CenterCenter Then
-                        vc.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
-                    ElseIf c.TextAlign = TextAlignEnum.RightCenter OrElse (c.TextAlign = TextAlignEnum.GeneralCenter AndAlso c.DataType IsNot Nothing AndAlso IsNumericType(c.DataType)) Then
-                        vc.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+                        align = DataGridViewContentAlignment.MiddleCenter
+                    ElseIf c.TextAlign = TextAlignEnum.LeftCenter Then
+                        align = DataGridViewContentAlignment.MiddleLeft
+                    ElseIf c.TextAlign = TextAlignEnum.RightCenter OrElse (c.DataType IsNot Nothing AndAlso IsNumericType(c.DataType)) Then
+                        align = DataGridViewContentAlignment.MiddleRight
                     End If
-                    If c.Index < m_cols.Fixed Then vc.DefaultCellStyle.BackColor = SystemColors.Control
-                    m_view.Columns.Add(vc)
+                    If vc.DefaultCellStyle.Alignment <> align Then vc.DefaultCellStyle.Alignment = align
+                    Dim back As Color = If(c.Index < m_cols.Fixed, SystemColors.Control, Color.Empty)
+                    If vc.DefaultCellStyle.BackColor <> back Then vc.DefaultCellStyle.BackColor = back
                 Next
-                For j As Integer = 0 To Math.Min(frozenCols, m_view.Columns.Count) - 1
-                    m_view.Columns(j).Frozen = True
+                For j As Integer = m_view.Columns.Count - 1 To 0 Step -1
+                    Dim fz As Boolean = j < frozenCols
+                    If m_view.Columns(j).Frozen <> fz Then m_view.Columns(j).Frozen = fz
                 Next
                 m_view.ColumnHeadersVisible = (hdr = 1 AndAlso m_view.Columns.Count > 0)
                 If m_view.ColumnHeadersVisible Then
                     m_view.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing
                     m_view.ColumnHeadersHeight = Math.Max(rowHeight + 4, 20)
                 End If
+
+                ' Rows: the count is adjusted, then only rows whose state (visible, fixed, height) differs are touched.
                 If m_view.Columns.Count > 0 Then
-                    m_view.RowCount = Math.Max(m_rows.Count - hdr, 0)
+                    Dim target As Integer = Math.Max(m_rows.Count - hdr, 0)
+                    If m_view.RowCount <> target Then m_view.RowCount = target
                     For r As Integer = hdr To m_rows.Count - 1
                         Dim gr As GridRow = m_rows.m_list(r)
-                        If r < m_rows.Fixed OrElse Not gr.Visible OrElse gr.Height >= 0 Then
-                            Dim vr As DataGridViewRow = m_view.Rows(r - hdr)
-                            If gr.Height >= 0 Then vr.Height = Math.Max(gr.Height, 2)
-                            If r < m_rows.Fixed Then
-                                vr.Frozen = True
-                                vr.ReadOnly = True
-                            End If
-                            If Not gr.Visible Then
-                                If m_view.CurrentCell IsNot Nothing AndAlso m_view.CurrentCell.RowIndex = r - hdr Then m_view.CurrentCell = Nothing
-                                vr.Visible = False
+                        Dim vi As Integer = r - hdr
+                        Dim state As DataGridViewElementStates = m_view.Rows.GetRowState(vi)
+                        Dim isVisible As Boolean = (state And DataGridViewElementStates.Visible) <> 0
+                        Dim isFrozen As Boolean = (state And DataGridViewElementStates.Frozen) <> 0
+                        Dim wantFrozen As Boolean = r < m_rows.Fixed
+                        Dim wantHeight As Integer = If(gr.Height >= 0, Math.Max(gr.Height, 2), rowHeight)
+                        If isVisible <> gr.Visible OrElse isFrozen <> wantFrozen OrElse m_view.Rows.SharedRow(vi).Height <> wantHeight Then
+                            Dim vr As DataGridViewRow = m_view.Rows(vi)
+                            If vr.Height <> wantHeight Then vr.Height = wantHeight
+                            If vr.Frozen <> wantFrozen Then vr.Frozen = wantFrozen
+                            If vr.ReadOnly <> wantFrozen Then vr.ReadOnly = wantFrozen
+                            If vr.Visible <> gr.Visible Then
+                                If Not gr.Visible AndAlso m_view.CurrentCell IsNot Nothing AndAlso m_view.CurrentCell.RowIndex = vi Then m_view.CurrentCell = Nothing
+                                vr.Visible = gr.Visible
                             End If
                         End If
                     Next
+                End If
+                If rebuild Then
+                    Try
+                        If firstRow >= 0 AndAlso firstRow < m_view.RowCount AndAlso m_view.Rows(firstRow).Visible AndAlso Not m_view.Rows(firstRow).Frozen Then m_view.FirstDisplayedScrollingRowIndex = firstRow
+                        m_view.HorizontalScrollingOffset = hScroll
+                    Catch ex As System.Exception
+                        ' The old position may not exist any more; the view then stays at the top.
+                    End Try
                 End If
             Finally
                 m_view.ResumeLayout()
             End Try
         End Sub
 
+        Private Shared Function ViewColumnType(ByVal c As Column) As Type
+            If c.DataMap IsNot Nothing Then Return GetType(DataGridViewComboBoxColumn)
+            If c.DataType Is GetType(Boolean) Then Return GetType(DataGridViewCheckBoxColumn)
+            Return GetType(DataGridViewTextBoxColumn)
+        End Function
+
         Private Sub ApplyCursor()
             Dim hdr As Integer = HeaderOffset
+            If (m_row < 0 OrElse m_row >= m_rows.Count) AndAlso m_view.CurrentCell IsNot Nothing Then
+                ' The view placed its cursor by itself (e.g. on the first row after filling): the grid follows it.
+                m_row = m_view.CurrentCell.RowIndex + hdr
+                m_col = m_view.CurrentCell.ColumnIndex
+                m_rowSel = m_row
+                m_colSel = m_col
+                Exit Sub
+            End If
             Dim vr As Integer = m_row - hdr
             If m_view.Columns.Count = 0 OrElse vr < 0 OrElse vr >= m_view.RowCount Then Exit Sub
             Dim vc As Integer = Math.Max(m_col, 0)
@@ -930,13 +978,23 @@ Namespace C1.Win.C1FlexGrid
                 Dim b As Object = Coerce(v, GetType(Boolean), ok)
                 Return ok AndAlso b IsNot Nothing AndAlso CBool(b)
             End If
-            If TypeOf vc Is DataGridViewComboBoxColumn Then Return GetData(r, col)
             Return GetDataDisplay(r, col)
         End Function
 
         Friend Sub ViewValuePushed(ByVal viewRow As Integer, ByVal col As Integer, ByVal value As Object)
             Dim r As Integer = viewRow + HeaderOffset
             If r < 0 OrElse r >= m_rows.Count OrElse col < 0 OrElse col >= m_cols.Count Then Exit Sub
+            Dim map As IDictionary = m_cols(col).DataMap
+            If map IsNot Nothing AndAlso r >= m_rows.Fixed Then
+                ' A list choice is the text shown; the cell stores the key it stands for.
+                Dim shown As String = Convert.ToString(value)
+                For Each de As DictionaryEntry In map
+                    If String.Equals(Convert.ToString(de.Value), shown) Then
+                        value = de.Key
+                        Exit For
+                    End If
+                Next
+            End If
             Dim wasSyncing As Boolean = m_syncing
             m_syncing = True
             Try

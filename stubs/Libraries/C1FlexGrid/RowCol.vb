@@ -277,11 +277,8 @@ Namespace C1.Win.C1FlexGrid
             End Get
             Set(ByVal value As Integer)
                 If value < 0 Then value = 0
-                If m_grid.IsBound Then
-                    ' A bound grid has one row per record; only the fixed rows can be changed.
-                    m_grid.SetBoundFixedRows(value)
-                    Exit Property
-                End If
+                ' A bound grid has one row per record of its data source, so its count is not set here.
+                If m_grid.IsBound Then Exit Property
                 SetCountInternal(value)
             End Set
         End Property
