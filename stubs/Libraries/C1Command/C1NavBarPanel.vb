@@ -62,7 +62,8 @@ Namespace C1.Win.C1Command
 
         ''' <summary>Shown when it is the bar's selected panel, hidden otherwise.</summary>
         Friend Sub ShowInBar(ByVal shown As Boolean)
-            If Visible <> shown Then Visible = shown
+            ' Set every time: the Visible getter also reports the parents, so it cannot tell what was set here.
+            Visible = shown
         End Sub
 
         Friend Sub RaiseButtonClick()

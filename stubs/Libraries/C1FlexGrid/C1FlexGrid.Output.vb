@@ -132,19 +132,57 @@ Namespace C1.Win.C1FlexGrid
         ''' <summary>Prints the grid's visible cells on the default printer as a document named docName.
         ''' FitToPageWidth scales the columns to the page width; ActualSize prints them at their size (columns that
         ''' do not fit go on further pages). header and footer are printed on every page (the footer with the
-        ''' page number). Where no printer is installed the pages are shown in a print preview instead.</summary>
+        ''' page number). Where no printer is installed the pages are drawn on images and shown in a page viewer instead.</summary>
         Public Sub PrintGrid(ByVal docName As String, ByVal flags As PrintGridFlags, Optional ByVal header As String = "", Optional ByVal footer As String = "")
             Using doc As New GridPrintDocument(Me, flags, header, footer)
                 doc.DocumentName = If(docName, "")
                 If PrinterSettings.InstalledPrinters.Count = 0 Then
-                    Using dlg As New PrintPreviewDialog()
-                        dlg.Document = doc
-                        dlg.ShowDialog(FindForm())
-                    End Using
+                    ' No printer: the pages are drawn on letter-size images and shown in a plain page viewer.
+                    ShowPages(doc.DocumentName, doc.RenderPages())
                 Else
                     doc.Print()
                 End If
             End Using
+        End Sub
+
+        ''' <summary>Shows page images one at a time, with buttons to move between them.</summary>
+        Private Sub ShowPages(ByVal title As String, ByVal pages As List(Of Bitmap))
+            If pages.Count = 0 Then Exit Sub
+            Dim index As Integer = 0
+            Using frm As New Form()
+                frm.Text = title
+                frm.Size = New Size(900, 700)
+                frm.StartPosition = FormStartPosition.CenterParent
+                Dim holder As New Panel() With {.Dock = DockStyle.Fill, .AutoScroll = True, .BackColor = SystemColors.AppWorkspace}
+                Dim pic As New PictureBox() With {.SizeMode = PictureBoxSizeMode.AutoSize, .Location = New Point(10, 10)}
+                holder.Controls.Add(pic)
+                Dim bar As New ToolStrip()
+                Dim prev As New ToolStripButton("<")
+                Dim nxt As New ToolStripButton(">")
+                Dim info As New ToolStripLabel()
+                bar.Items.AddRange(New ToolStripItem() {prev, info, nxt})
+                Dim showPage As Action = Sub()
+                                             pic.Image = pages(index)
+                                             info.Text = (index + 1).ToString(CultureInfo.CurrentCulture) & " / " & pages.Count.ToString(CultureInfo.CurrentCulture)
+                                             prev.Enabled = index > 0
+                                             nxt.Enabled = index < pages.Count - 1
+                                         End Sub
+                AddHandler prev.Click, Sub()
+                                           index -= 1
+                                           showPage()
+                                       End Sub
+                AddHandler nxt.Click, Sub()
+                                          index += 1
+                                          showPage()
+                                      End Sub
+                frm.Controls.Add(holder)
+                frm.Controls.Add(bar)
+                showPage()
+                frm.ShowDialog(FindForm())
+            End Using
+            For Each b As Bitmap In pages
+                b.Dispose()
+            Next
         End Sub
 
         ''' <summary>Lays the grid out in pages: rows top to bottom, and (at actual size) column bands left to right.</summary>
@@ -167,6 +205,26 @@ Namespace C1.Win.C1FlexGrid
                 m_header = If(header, "")
                 m_footer = If(footer, "")
             End Sub
+
+            ''' <summary>Draws the pages on letter-size images (100 dpi, 1 inch margins) without a printer.</summary>
+            Public Function RenderPages() As List(Of Bitmap)
+                Dim pages As New List(Of Bitmap)
+                OnBeginPrint(New PrintEventArgs())
+                Do
+                    Dim bmp As New Bitmap(850, 1100)
+                    bmp.SetResolution(100, 100)
+                    pages.Add(bmp)
+                    Dim e As PrintPageEventArgs
+                    Using g As Graphics = Graphics.FromImage(bmp)
+                        g.Clear(Color.White)
+                        g.PageUnit = GraphicsUnit.Display
+                        e = New PrintPageEventArgs(g, New Rectangle(100, 100, 650, 900), New Rectangle(0, 0, 850, 1100), New PageSettings())
+                        OnPrintPage(e)
+                    End Using
+                    If Not e.HasMorePages OrElse e.Cancel Then Exit Do
+                Loop
+                Return pages
+            End Function
 
             Protected Overrides Sub OnBeginPrint(ByVal e As PrintEventArgs)
                 MyBase.OnBeginPrint(e)
