@@ -3,7 +3,9 @@ Imports System.Data.SqlClient
 ''' <summary>
 ''' Manual capture of a refund, ADM or ACM into tsr_reembolso / tsr_adm / tsr_acm and their
 ''' _boleto tables, with the columns frmBSPLink writes and frmListado reads back. Origen 7 is the
-''' "Captura Manual" menu; Origen 2 comes from frmBSPLink with the refund read from the page.
+''' "Captura Manual" menu; Origen 2 comes from frmBSPLink with the refund read from the page;
+''' Origen 3 shows the record Id of type Tipo (1 refund, 2 ADM, 3 ACM) from the tables prefixed by
+''' BD ("" for ant, "bsp.dbo." for the legacy module), without saving.
 ''' </summary>
 Public Class frmManual
     Public Origen As Integer = 7
@@ -30,6 +32,10 @@ Public Class frmManual
     Public TotalReemb As Double
     Public Impuesto As Double
     Public Periodo As String = ""
+    'Detalle de un registro (Origen 3)
+    Public Tipo As Integer = 1
+    Public Id As Double
+    Public BD As String = ""
 
     Private Sub frmManual_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim cnn As SqlConnection = DbConn()
@@ -74,6 +80,79 @@ Public Class frmManual
             txtImpuesto.Text = CStr(Impuesto)
             txtPenalidad.Text = CStr(Penalidad)
             txtTotalReemb.Text = CStr(TotalReemb)
+        ElseIf Origen = 3 Then
+            MuestraDetalle()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Fills the form with record Id of table Tipo and its first ticket, read only: the title says
+    ''' Detalle and Guardar is hidden.
+    ''' </summary>
+    Private Sub MuestraDetalle()
+        Dim p As String = Choose(Tipo, "reemb", "adm", "acm")
+        Dim strTabla As String = BD & "tsr_" & Choose(Tipo, "reembolso", "adm", "acm")
+        Dim cnn As SqlConnection = DbConn()
+        If cnn Is Nothing Then Exit Sub
+        Dim dt As New DataTable, dtBol As New DataTable
+        Dim cmd As New SqlCommand("SELECT * FROM " & strTabla & " WHERE " & p & "_id = @id", cnn)
+        cmd.Parameters.AddWithValue("@id", Id)
+        Try
+            Dim da As New SqlDataAdapter(cmd)
+            da.Fill(dt)
+            cmd.CommandText = "SELECT * FROM " & strTabla & "_boleto WHERE " & p & "_id = @id"
+            da.Fill(dtBol)
+        Catch ex As Exception
+            MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+        cnn.Close()
+        cmbTipo.SelectedIndex = Tipo - 1
+        cmbTipo.Enabled = False
+        tsbGuardar.Visible = False
+        Select Case intIdioma
+            Case 2 : tslTitulo.Text = "Details - " & cmbTipo.Text
+            Case 3 : tslTitulo.Text = "Detalhes - " & cmbTipo.Text
+            Case Else : tslTitulo.Text = "Detalle - " & cmbTipo.Text
+        End Select
+        Me.Text = tslTitulo.Text
+        If dt.Rows.Count = 0 Then Exit Sub
+        Dim dr As DataRow = dt.Rows(0)
+        cmbIata.Text = dr("iata") & ""
+        txtFolio.Text = Val(dr(p & "_folio_bsplink") & "")
+        If IsDate(dr(p & "_fecha_emision")) Then dtFecEmision.Value = dr(p & "_fecha_emision")
+        cmbDomInt.Text = dr(p & "_domint") & ""
+        txtLa.Text = dr(p & "_codigo") & ""
+        txtPax.Text = dr(p & "_pasajero") & ""
+        txtRazon.Text = dr(p & "_descripcion_razon") & ""
+        txtPeriodo.Text = dr(p & "_periodo") & ""
+        Dim intEst As Integer = Val(dr(p & "_estatus") & "")
+        If intEst >= 1 And intEst <= cmbEstatus.Items.Count Then cmbEstatus.SelectedIndex = intEst - 1
+        If Tipo = 1 Then
+            txtContado.Text = Val(dr("reemb_monto_cash") & "")
+            cmbTipoTc.Text = dr("reemb_tipo_tc_uno") & ""
+            txtNumTc.Text = dr("reemb_numero_tc_uno") & ""
+            txtCredito.Text = Val(dr("reemb_monto_tc_uno") & "") + Val(dr("reemb_monto_tc_dos") & "")
+            txtTarifa.Text = Val(dr("reemb_tarifa") & "")
+            txtTarifaUsada.Text = Val(dr("reemb_tarifa_usada") & "")
+            txtComision.Text = Val(dr("reemb_comision") & "")
+            txtImpuesto.Text = Val(dr("reemb_impuestos") & "")
+            txtPenalidad.Text = Val(dr("reemb_penalidad") & "")
+            txtTotalReemb.Text = Val(dr("reemb_monto_cash") & "") + Val(txtCredito.Text)
+            If dtBol.Rows.Count > 0 Then
+                txtBoleto.Text = Val(dtBol.Rows(0)("reembol_boleto") & "")
+                txtCupones.Text = ""
+                For intCup As Integer = 1 To 4
+                    If Val(dtBol.Rows(0)("reembol_c" & Choose(intCup, "uno", "dos", "tres", "cuatro")) & "") <> 0 Then txtCupones.Text &= intCup
+                Next
+                If IsDate(dtBol.Rows(0)("reembol_fecha_emision")) Then dtFecEmiBol.Value = dtBol.Rows(0)("reembol_fecha_emision")
+            End If
+        Else
+            Dim txtMontos() As TextBox = {txtTarifaLa, txtTarifaAg, txtImpuestosLa, txtImpuestosAg, txtComisionLa, txtComisionAg, txtIvaComLa, txtIvaComAg}
+            Dim strCols() As String = {"tarifa_la", "tarifa_ag", "impuestos_la", "impuestos_ag", "comision_la", "comision_ag", "iva_comision_la", "iva_comision_ag"}
+            For i As Integer = 0 To 7
+                txtMontos(i).Text = Val(dr(p & "_" & strCols(i)) & "")
+            Next
+            If dtBol.Rows.Count > 0 Then txtBoleto.Text = Val(dtBol.Rows(0)(p & "_boleto") & "")
         End If
     End Sub
 

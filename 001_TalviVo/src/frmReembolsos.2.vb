@@ -34,6 +34,13 @@ Partial Public Class frmReembolsos
                     For Each cmb As ComboBox In New ComboBox() {cmbCMIata, cmbADIata, cmbACIata, cmbLisIata}
                         cmb.Items.Add(rd.Item("iata") & "")
                     Next
+                    ' The IATA trees of the reconciliation and the reports start all checked.
+                    For Each tv As TreeView In New TreeView() {tvIata, tvIataRep}
+                        tv.Nodes.Add(rd.Item("iata") & "").Tag = rd.Item("iata") & ""
+                        tv.Nodes(tv.Nodes.Count - 1).Checked = True
+                    Next
+                    bCheckedIata = True
+                    bRepCheckedIata = True
                 End While
                 rd.Close()
             Catch ex As Exception
@@ -500,6 +507,23 @@ Partial Public Class frmReembolsos
         End Try
         cnn.Close()
         ListadoReembolsos()
+    End Sub
+
+    ' The record of the current row of the listing.
+    Private Sub tsbLisDetalles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbLisDetalles.Click
+        If fgLis.Row < fgLis.Rows.Fixed Or fgLis.Row >= fgLis.Rows.Count Then Exit Sub
+        DetalleRegistro(intListadoDe, Val(fgLis.GetData(fgLis.Row, ColSel() - 1) & ""))
+    End Sub
+
+    ' Shows a refund (1), ADM (2) or ACM (3) of the bsp tables in the capture form, read only.
+    Private Sub DetalleRegistro(ByVal intTipo As Integer, ByVal dblId As Double)
+        Dim frmDet As New frmManual
+        frmDet.Origen = 3
+        frmDet.Tipo = intTipo
+        frmDet.Id = dblId
+        frmDet.BD = "bsp.dbo."
+        frmDet.MdiParent = Me.MdiParent
+        frmDet.Show()
     End Sub
 
     ' The letter report takes the selected refunds as "AND a.reemb_id IN (...)".

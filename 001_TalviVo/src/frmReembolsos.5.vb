@@ -265,5 +265,136 @@ Partial Public Class frmReembolsos
         ' is still busy.
         bgwCR.RunWorkerAsync()
     End Sub
+    ''' <summary>
+    ''' Filters of the reconciliation screen, read on the UI thread for the worker: dates, DOM/INT,
+    ''' airline, the IATAs of tvIata (Nothing when the tree has none) and which rows to see.
+    ''' </summary>
+    Private Function FiltrosCR() As Object()
+        Dim lstIatas As List(Of String) = Nothing
+        If tvIata.Nodes.Count > 0 Then
+            lstIatas = New List(Of String)
+            For Each tn As TreeNode In tvIata.Nodes
+                If tn.Checked Then lstIatas.Add(CStr(tn.Tag))
+            Next
+        End If
+        Dim strLaCR As String = ""
+        If Not cmbLA.SelectedValue Is Nothing Then strLaCR = CStr(cmbLA.SelectedValue)
+        If strLaCR = "TODAS" Or strLaCR = "ALL" Then strLaCR = ""
+        Return New Object() {dtFecIni.Value.Date, dtFecFin.Value.Date, cmbDomInt.SelectedIndex, strLaCR, lstIatas, IIf(rbConcil.Checked, 1, IIf(rbSConcil.Checked, 2, 0))}
+    End Function
+
+    ''' <summary>
+    ''' Puts each refund of the period against the ticket it refunds: the refund (bsp.dbo.tsr_reembolso
+    ''' and its _boleto row) beside the sale of that ticket in the BSP statements of the same IATA
+    ''' (tsr_conciliacion_bsp, refund rows left out), in the 27 columns ConfiguraCR names: refund,
+    ''' ticket, both dates, then refund amount, ticket amount and difference for cash, credit, taxes,
+    ''' % commission, commission, VAT on commission and net; hidden IATA and statement id. A refund
+    ''' whose ticket is in no statement is not reconciled and shows its ticket amounts empty.
+    ''' </summary>
+    Private Sub bgwCR_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bgwCR.DoWork
+        Dim f() As Object = CType(Me.Invoke(New Func(Of Object())(AddressOf FiltrosCR)), Object())
+        Dim cnn As SqlConnection = DbConn()
+        If cnn Is Nothing Then Exit Sub
+        Dim cmd As New SqlCommand("", cnn)
+        Dim strSQL As String = "SELECT a.reemb_id, b.reembol_boleto, a.reemb_fecha_emision, c.conbsp_fecha_emision, " & _
+            "a.reemb_monto_cash, a.reemb_monto_tc_uno + a.reemb_monto_tc_dos AS reemb_credito, a.reemb_impuestos, a.reemb_pct_comision, a.reemb_comision, a.reemb_iva_comision, " & _
+            "c.conbsp_contado, c.conbsp_credito, c.conbsp_impuestos, c.conbsp_pct_comision, c.conbsp_comision, c.conbsp_iva_comision, c.conbsp_neto, a.iata, c.concil_id " & _
+            "FROM bsp.dbo.tsr_reembolso a " & _
+            "INNER JOIN bsp.dbo.tsr_reembolso_boleto b ON b.reemb_id = a.reemb_id AND b.iata = a.iata " & _
+            "LEFT OUTER JOIN tsr_conciliacion_bsp c ON c.conbsp_boleto = b.reembol_boleto AND ISNULL(c.conbsp_tipo_boleto, '') NOT LIKE '%REEMB%' " & _
+            "AND c.concil_id IN (SELECT d.concil_id FROM tsr_conciliacion d WHERE d.iata = a.iata) " & _
+            "WHERE a.reemb_fecha_emision BETWEEN @fec_ini AND @fec_fin "
+        cmd.Parameters.AddWithValue("@fec_ini", Format(CDate(f(0)), "yyyyMMdd"))
+        cmd.Parameters.AddWithValue("@fec_fin", Format(CDate(f(1)), "yyyyMMdd"))
+        Select Case CInt(f(2))
+            Case 0 : strSQL &= "AND a.reemb_domint LIKE 'DOM%' "
+            Case 1 : strSQL &= "AND a.reemb_domint LIKE 'INT%' "
+        End Select
+        If Len(f(3)) > 0 Then
+            strSQL &= "AND a.reemb_codigo = @la "
+            cmd.Parameters.AddWithValue("@la", f(3))
+        End If
+        If Not f(4) Is Nothing Then
+            Dim lstIatas As List(Of String) = f(4)
+            Dim strIn As String = "NULL"
+            For i As Integer = 0 To lstIatas.Count - 1
+                strIn = IIf(i = 0, "", strIn & ",") & "@iata" & i
+                cmd.Parameters.AddWithValue("@iata" & i, lstIatas(i))
+            Next
+            strSQL &= "AND a.iata IN (" & strIn & ") "
+        End If
+        Select Case CInt(f(5))
+            Case 1 : strSQL &= "AND c.conbsp_boleto IS NOT NULL "
+            Case 2 : strSQL &= "AND c.conbsp_boleto IS NULL "
+        End Select
+        cmd.CommandText = strSQL & "ORDER BY a.reemb_fecha_emision, a.reemb_id, b.reembol_boleto"
+        Dim dtSQL As New DataTable
+        Try
+            Dim da As New SqlDataAdapter(cmd)
+            da.Fill(dtSQL)
+        Finally
+            cnn.Close()
+        End Try
+
+        Dim dt As New DataTable
+        dt.Columns.Add("reembolso", GetType(Double))
+        dt.Columns.Add("boleto", GetType(Double))
+        dt.Columns.Add("fecha_reemb", GetType(Date))
+        dt.Columns.Add("fecha_bol", GetType(Date))
+        Dim strMontos() As String = {"contado", "credito", "impuestos", "pct_comision", "comision", "iva_comision", "neto"}
+        For Each strM As String In strMontos
+            dt.Columns.Add(strM & "_reemb", GetType(Double))
+            dt.Columns.Add(strM & "_bol", GetType(Double))
+            dt.Columns.Add("dif_" & strM, GetType(Double))
+        Next
+        dt.Columns.Add("iata", GetType(String))
+        dt.Columns.Add("concil_id", GetType(Double))
+        For Each dr As DataRow In dtSQL.Rows
+            Dim drCR As DataRow = dt.NewRow
+            drCR(0) = dr("reemb_id")
+            drCR(1) = dr("reembol_boleto")
+            drCR(2) = dr("reemb_fecha_emision")
+            drCR(3) = dr("conbsp_fecha_emision")
+            ' The refund's net is its cash less the commission and its VAT, as the BSP net of a sale.
+            Dim dblReemb() As Double = {Val(dr("reemb_monto_cash") & ""), Val(dr("reemb_credito") & ""), Val(dr("reemb_impuestos") & ""), Val(dr("reemb_pct_comision") & ""), Val(dr("reemb_comision") & ""), Val(dr("reemb_iva_comision") & ""), 0}
+            dblReemb(6) = dblReemb(0) - (dblReemb(4) + dblReemb(5))
+            For i As Integer = 0 To 6
+                drCR(4 + i * 3) = dblReemb(i)
+                If Not IsDBNull(dr("concil_id")) Then
+                    drCR(5 + i * 3) = Val(dr("conbsp_" & strMontos(i)) & "")
+                    drCR(6 + i * 3) = dblReemb(i) - CDbl(drCR(5 + i * 3))
+                End If
+            Next
+            drCR(25) = dr("iata")
+            drCR(26) = dr("concil_id")
+            dt.Rows.Add(drCR)
+        Next
+        e.Result = dt
+    End Sub
+
+    ''' <summary>
+    ''' The value of the current record row in column intCol (0 refund, 1 ticket); 0 when no record
+    ''' row is chosen.
+    ''' </summary>
+    Private Function ValorCR(ByVal intCol As Integer) As Double
+        If fgCR.Row < fgCR.Rows.Fixed Or fgCR.Row >= fgCR.Rows.Count Then Return 0
+        Return Val(fgCR.GetData(fgCR.Row, intCol) & "")
+    End Function
+
+    ' The refund of the row, as the listing's Detalles shows it.
+    Private Sub miConcilReemb_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miConcilReemb.Click
+        If ValorCR(0) = 0 Then Exit Sub
+        DetalleRegistro(1, ValorCR(0))
+    End Sub
+
+    ' The ticket of the row in the ticket information report (its BSP and back-office data).
+    Private Sub miConcilBol_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miConcilBol.Click
+        If ValorCR(1) = 0 Then Exit Sub
+        Dim frm As New frmInfoBoletos
+        frm.BolInfo = ValorCR(1)
+        bBusqueda = True
+        frm.MdiParent = Me.MdiParent
+        frm.Show()
+    End Sub
 #End Region
 End Class
