@@ -35,6 +35,30 @@ Partial Public Class frmListado
             Case 3 : tslTitulo.Text = "Listado de ACM's"
         End Select
         Me.Text = tslTitulo.Text
+        ' The filter lists: IATAs, airlines and the BSP periods the records of this listing carry.
+        Dim p As String = Choose(intListadoDe, "reemb", "adm", "acm")
+        LlenaCombo(cmbIata, "SELECT iata FROM tsr_iata ORDER BY iata", True)
+        LlenaCombo(cmbLA, "SELECT DISTINCT codbsp_codigo FROM tsr_codigo_bsp WHERE codbsp_codigo <> '' ORDER BY codbsp_codigo", True)
+        LlenaCombo(cmbPeriodos, "SELECT DISTINCT " & p & "_periodo FROM tsr_" & Choose(intListadoDe, "reembolso", "adm", "acm") & " WHERE " & p & "_periodo <> '' ORDER BY " & p & "_periodo DESC", False)
+    End Sub
+
+    ' Fills a filter combo with the first column of a query, after "TODAS" when bTodas.
+    Private Sub LlenaCombo(ByVal cmb As ComboBox, ByVal strSQL As String, ByVal bTodas As Boolean)
+        cmb.Items.Clear()
+        If bTodas Then cmb.Items.Add("TODAS")
+        Dim cnn As SqlConnection = DbConn()
+        If cnn Is Nothing Then Exit Sub
+        Try
+            Dim rd As SqlDataReader = New SqlCommand(strSQL, cnn).ExecuteReader()
+            While rd.Read()
+                cmb.Items.Add(rd.Item(0) & "")
+            End While
+            rd.Close()
+        Catch ex As Exception
+            MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+        cnn.Close()
+        If bTodas Then cmb.SelectedIndex = 0
     End Sub
 
     ''' <summary>
@@ -44,14 +68,14 @@ Partial Public Class frmListado
     ''' the "Filtrar por" list: 1 manual, 2 BSPLink, 3 pending, 4 applied, 5 letter, 6 rejected,
     ''' 7 under investigation.
     ''' </summary>
-    Friend Shared Function ConsultaListado(ByVal intTipo As Integer, ByVal strBD As String, ByVal dtIni As Date, ByVal dtFin As Date, ByVal bDom As Boolean, ByVal bInt As Boolean, ByVal strIata As String, ByVal strLa As String, ByVal intFiltro As Integer) As DataTable
+    Friend Shared Function ConsultaListado(ByVal intTipo As Integer, ByVal strBD As String, ByVal dtIni As Date, ByVal dtFin As Date, ByVal bDom As Boolean, ByVal bInt As Boolean, ByVal strIata As String, ByVal strLa As String, ByVal intFiltro As Integer, Optional ByVal strPeriodo As String = "") As DataTable
         Dim p As String = Choose(intTipo, "reemb", "adm", "acm")
         Dim strTabla As String = strBD & "tsr_" & Choose(intTipo, "reembolso", "adm", "acm")
         Dim strMonto As String = Choose(intTipo, "a.reemb_monto_cash + a.reemb_monto_tc_uno + a.reemb_monto_tc_dos", "(a.adm_tarifa_la + a.adm_impuestos_la - a.adm_comision_la - a.adm_iva_comision_la) - (a.adm_tarifa_ag + a.adm_impuestos_ag - a.adm_comision_ag - a.adm_iva_comision_ag)", "(a.acm_tarifa_ag + a.acm_impuestos_ag - a.acm_comision_ag - a.acm_iva_comision_ag) - (a.acm_tarifa_la + a.acm_impuestos_la - a.acm_comision_la - a.acm_iva_comision_la)")
         Dim strSQL As String = "SELECT a.iata + '/' + CAST(CAST(a." & p & "_folio_bsplink AS BIGINT) AS VARCHAR(20)) AS folio, a." & p & "_fecha_emision AS fecha, " & _
             "CASE a." & p & "_estatus WHEN 1 THEN 'PENDIENTE' WHEN 2 THEN 'APLICADO' WHEN 3 THEN 'MODIFICADO POR AGENTE' WHEN 4 THEN 'RECHAZADO' WHEN 5 THEN 'BAJO REVISIÓN' ELSE '' END AS estatus, " & _
             "a." & p & "_codigo AS linea_aerea, a." & p & "_domint AS domint, a." & p & "_pasajero AS pasajero, a." & p & "_periodo AS periodo, " & strMonto & " AS monto, a." & p & "_descripcion_razon AS razon, a.iata, a." & p & "_id AS id " & _
-            "FROM " & strTabla & " a WHERE a." & p & "_fecha_emision BETWEEN @fec_ini AND @fec_fin "
+            "FROM " & strTabla & " a WHERE " & IIf(Len(strPeriodo) > 0, "a." & p & "_periodo = @periodo ", "a." & p & "_fecha_emision BETWEEN @fec_ini AND @fec_fin ")
         If Not bDom Then strSQL &= "AND a." & p & "_domint <> 'DOM' "
         If Not bInt Then strSQL &= "AND a." & p & "_domint <> 'INT' "
         If Len(Trim(strIata)) > 0 Then strSQL &= "AND a.iata = @iata "
@@ -75,6 +99,7 @@ Partial Public Class frmListado
             cmd.Parameters.AddWithValue("@fec_fin", Format(dtFin, "yyyyMMdd"))
             cmd.Parameters.AddWithValue("@iata", Trim(strIata))
             cmd.Parameters.AddWithValue("@la", Trim(strLa))
+            cmd.Parameters.AddWithValue("@periodo", strPeriodo)
             Try
                 Dim da As New SqlDataAdapter(cmd)
                 da.Fill(dt)
@@ -92,18 +117,60 @@ Partial Public Class frmListado
 
     Private Sub ListadoReembolsos()
         Dim dtIni As Date = dtFecIni.Value.Date, dtFin As Date = dtFecFin.Value.Date
-        If rbPeriodos.Checked And IsNumeric(cmbPeriodos.Text) Then
-            ' A period is typed as yyyymmdd of its first day; it runs for the days up to the next one.
-            Dim strPer As String = Trim(cmbPeriodos.Text)
-            If Len(strPer) = 8 Then
-                dtIni = New Date(CInt(Mid(strPer, 1, 4)), CInt(Mid(strPer, 5, 2)), CInt(Mid(strPer, 7, 2)))
-                dtFin = dtIni.AddDays(6)
-            End If
-        End If
+        ' A period is the BSP period the records carry (the list cmbPeriodos holds); it replaces the dates.
+        Dim strPer As String = IIf(rbPeriodos.Checked, Trim(cmbPeriodos.Text), "")
         Me.Cursor = Cursors.WaitCursor
-        fgLis.DataSource = ConsultaListado(intListadoDe, "", dtIni, dtFin, chbDom.Checked, chbInt.Checked, IIf(cmbIata.Text = "TODAS" Or cmbIata.Text = "TODOS", "", cmbIata.Text), IIf(cmbLA.Text = "TODAS", "", cmbLA.Text), cmbFiltrar.SelectedIndex)
+        fgLis.DataSource = ConsultaListado(intListadoDe, "", dtIni, dtFin, chbDom.Checked, chbInt.Checked, IIf(cmbIata.Text = "TODAS" Or cmbIata.Text = "TODOS", "", cmbIata.Text), IIf(cmbLA.Text = "TODAS", "", cmbLA.Text), cmbFiltrar.SelectedIndex, strPer)
         fgLis.AutoSizeCols()
         Me.Cursor = Cursors.Default
+    End Sub
+
+    ' Id of the record in the current row of the listing (the last bound column), 0 when none.
+    Private Function IdActual() As Double
+        If fgLis.Row < fgLis.Rows.Fixed Or fgLis.Row >= fgLis.Rows.Count Then Return 0
+        Return Val(fgLis(fgLis.Row, "id") & "")
+    End Function
+
+    ' The record of the current row, read only in the capture form.
+    Private Sub tsbLisDetalles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbLisDetalles.Click
+        If IdActual() = 0 Then Exit Sub
+        Dim frmDet As New frmManual
+        frmDet.Origen = 3
+        frmDet.Tipo = intListadoDe
+        frmDet.Id = IdActual()
+        frmDet.MdiParent = Me.MdiParent
+        frmDet.Show()
+    End Sub
+
+    ' Deletes the record of the current row and its tickets, after asking, and lists again.
+    Private Sub tsbEliminar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbEliminar.Click
+        Dim dblId As Double = IdActual()
+        If dblId = 0 Then Exit Sub
+        Dim strPregunta As String
+        Select Case intIdioma
+            Case 2 : strPregunta = "Do you want to delete the selected record?"
+            Case 3 : strPregunta = "Deseja excluir o registro selecionado?"
+            Case Else : strPregunta = "¿Desea eliminar el registro seleccionado?"
+        End Select
+        If MessageBox.Show(strPregunta, tslTitulo.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> Windows.Forms.DialogResult.Yes Then Exit Sub
+        Dim p As String = Choose(intListadoDe, "reemb", "adm", "acm")
+        Dim strTabla As String = "tsr_" & Choose(intListadoDe, "reembolso", "adm", "acm")
+        Dim cnn As SqlConnection = DbConn()
+        If cnn Is Nothing Then Exit Sub
+        Dim trn As SqlTransaction = cnn.BeginTransaction()
+        Dim cmd As New SqlCommand("DELETE FROM " & strTabla & "_boleto WHERE " & p & "_id = @id", cnn, trn)
+        cmd.Parameters.AddWithValue("@id", dblId)
+        Try
+            cmd.ExecuteNonQuery()
+            cmd.CommandText = "DELETE FROM " & strTabla & " WHERE " & p & "_id = @id"
+            cmd.ExecuteNonQuery()
+            trn.Commit()
+        Catch ex As Exception
+            trn.Rollback()
+            MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+        cnn.Close()
+        ListadoReembolsos()
     End Sub
 
     Private Sub tsbOpciones_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbOpciones.Click
