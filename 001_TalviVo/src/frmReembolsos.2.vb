@@ -3,6 +3,8 @@ Imports TalviVo.ConstantesGlobales
 Imports System.ComponentModel
 Imports System.Drawing.Drawing2D
 Imports C1.Win
+Imports CrystalDecisions.CrystalReports.Engine
+Imports CrystalDecisions.Shared
 
 Partial Public Class frmReembolsos
     Inherits System.Windows.Forms.Form
@@ -585,6 +587,112 @@ Partial Public Class frmReembolsos
             tn.Checked = Not bRepCheckedIata
         Next
         bRepCheckedIata = Not bRepCheckedIata
+    End Sub
+
+    ''' <summary>
+    ''' Ver Reporte: the node's Tag gives the records (under 100 refunds, under 200 ADMs, else ACMs)
+    ''' and the report: x10 the general report (Crystal, Reportes\rptReembolsos.rpt), x20, x30 and x40
+    ''' the amounts and number of records grouped by airline, IATA and client or party charged (chart).
+    ''' </summary>
+    Private Sub tsbVerReporte_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbVerReporte.Click
+        If tvRep.SelectedNode Is Nothing OrElse tvRep.SelectedNode.Tag Is Nothing Then
+            AvisoRep("Seleccione un reporte.", "Select a report.", "Selecione um relatório.")
+            Exit Sub
+        End If
+        Dim strIatas As String = ""
+        For Each tn As TreeNode In tvIataRep.Nodes
+            If tn.Checked Then strIatas &= "," & CStr(tn.Tag)
+        Next
+        If Len(strIatas) = 0 Then
+            AvisoRep("Marque al menos una IATA.", "Check at least one IATA.", "Marque pelo menos uma IATA.")
+            Exit Sub
+        End If
+        Dim intTag As Integer = CInt(tvRep.SelectedNode.Tag)
+        Dim intTipo As Integer = intTag \ 100 + 1
+        Dim strLaRep As String = ""
+        If Not cmbLaRep.SelectedValue Is Nothing Then strLaRep = CStr(cmbLaRep.SelectedValue)
+        If strLaRep = "TODAS" Or strLaRep = "ALL" Then strLaRep = ""
+        Dim strDomInt As String = Choose(cmbRepDomInt.SelectedIndex + 2, "%", "DOM%", "INT%", "%")
+        Me.Cursor = Cursors.WaitCursor
+        Try
+            If intTag Mod 100 = 10 Then
+                ReporteGeneral(intTipo, strDomInt, strLaRep, strIatas & ",")
+            Else
+                ReporteAgrupado(intTipo, (intTag Mod 100) \ 10, tvRep.SelectedNode.Parent.Text & " - " & tvRep.SelectedNode.Text, strDomInt, strLaRep, strIatas & ",")
+            End If
+        Catch ex As Exception
+            MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+        Me.Cursor = Cursors.Default
+    End Sub
+
+    Private Sub AvisoRep(ByVal strEspanol As String, ByVal strIngles As String, ByVal strPortugues As String)
+        MessageBox.Show(Choose(IIf(intIdioma >= 1 And intIdioma <= 3, intIdioma, 1), strEspanol, strIngles, strPortugues), "ANT TSR", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+    End Sub
+
+    ' The general report of the records in the Crystal viewer.
+    Private Sub ReporteGeneral(ByVal intTipo As Integer, ByVal strDomInt As String, ByVal strLaRep As String, ByVal strIatas As String)
+        Dim crConInfo As New ConnectionInfo()
+        crConInfo.DatabaseName = "ant"
+        crConInfo.UserID = "ant"
+        crConInfo.Password = "<password>"
+        crConInfo.ServerName = strODBC
+        Dim crRep As New ReportDocument()
+        crRep.Load(Application.StartupPath & "\Reportes\rptReembolsos.rpt")
+        Dim strNombres() As String = {"tipo", "fecini", "fecfin", "domint", "la", "iatas"}
+        Dim objValores() As Object = {intTipo, Format(dtRepFecIni.Value, "yyyyMMdd"), Format(dtRepFecFin.Value, "yyyyMMdd"), strDomInt, strLaRep, strIatas}
+        For i As Integer = 0 To strNombres.Length - 1
+            Dim pVals As New ParameterValues
+            pVals.AddValue(objValores(i))
+            crRep.DataDefinition.ParameterFields(strNombres(i)).ApplyCurrentValues(pVals)
+        Next
+        For Each crTabla As CrystalDecisions.CrystalReports.Engine.Table In crRep.Database.Tables
+            Dim crLogon As TableLogOnInfo = crTabla.LogOnInfo
+            crLogon.ConnectionInfo = crConInfo
+            crTabla.ApplyLogOnInfo(crLogon)
+        Next
+        tsRepChart.Visible = False
+        tsGrid.Visible = False
+        fgRep.Visible = False
+        crvRep.Visible = True
+        crvRep.ReportSource = crRep
+        pnlVReportes.BringToFront()
+    End Sub
+
+    ' Amount (first series) and number of records (second series) per airline (2), IATA (3) or client/party (4).
+    Private Sub ReporteAgrupado(ByVal intTipo As Integer, ByVal intGrupo As Integer, ByVal strTitulo As String, ByVal strDomInt As String, ByVal strLaRep As String, ByVal strIatas As String)
+        Dim p As String = Choose(intTipo, "reemb", "adm", "acm")
+        Dim strGrupo As String = Choose(intGrupo - 1, "a." & p & "_codigo", "a.iata", Choose(intTipo, "a.reemb_id_cliente", "a.adm_debita", "a.acm_acredita"))
+        Dim strMonto As String = Choose(intTipo, "a.reemb_monto_cash + a.reemb_monto_tc_uno + a.reemb_monto_tc_dos", "(a.adm_tarifa_la + a.adm_impuestos_la - a.adm_comision_la - a.adm_iva_comision_la) - (a.adm_tarifa_ag + a.adm_impuestos_ag - a.adm_comision_ag - a.adm_iva_comision_ag)", "(a.acm_tarifa_ag + a.acm_impuestos_ag - a.acm_comision_ag - a.acm_iva_comision_ag) - (a.acm_tarifa_la + a.acm_impuestos_la - a.acm_comision_la - a.acm_iva_comision_la)")
+        Dim cnn As SqlConnection = DbConn()
+        If cnn Is Nothing Then Exit Sub
+        Dim cmd As New SqlCommand("SELECT ISNULL(" & strGrupo & ", '') AS grupo, SUM(" & strMonto & ") AS monto, COUNT(*) AS registros " & _
+            "FROM bsp.dbo.tsr_" & Choose(intTipo, "reembolso", "adm", "acm") & " a " & _
+            "WHERE a." & p & "_fecha_emision BETWEEN @fec_ini AND @fec_fin AND a." & p & "_domint LIKE @domint " & _
+            "AND (@la = '' OR a." & p & "_codigo = @la) AND @iatas LIKE '%,' + a.iata + ',%' " & _
+            "GROUP BY ISNULL(" & strGrupo & ", '') ORDER BY grupo", cnn)
+        cmd.Parameters.AddWithValue("@fec_ini", Format(dtRepFecIni.Value, "yyyyMMdd"))
+        cmd.Parameters.AddWithValue("@fec_fin", Format(dtRepFecFin.Value, "yyyyMMdd"))
+        cmd.Parameters.AddWithValue("@domint", strDomInt)
+        cmd.Parameters.AddWithValue("@la", strLaRep)
+        cmd.Parameters.AddWithValue("@iatas", strIatas)
+        Dim dt As New DataTable
+        Try
+            Dim da As New SqlDataAdapter(cmd)
+            da.Fill(dt)
+        Finally
+            cnn.Close()
+        End Try
+        chtRep.Titles.Clear()
+        chtRep.Titles.Add(strTitulo)
+        chtRep.Series(0).Type = Dundas.Charting.WinControl.SeriesChartType.Column
+        chtRep.Series(0).ShowLabelAsValue = True
+        chtRep.Series(0).LabelFormat = "c"
+        chtRep.Series(0).Points.DataBindXY(dt.Rows, "grupo", dt.Rows, "monto")
+        chtRep.Series(1).Type = Dundas.Charting.WinControl.SeriesChartType.Column
+        chtRep.Series(1).ShowLabelAsValue = True
+        chtRep.Series(1).Points.DataBindXY(dt.Rows, "grupo", dt.Rows, "registros")
+        pnlVChart.BringToFront()
     End Sub
 #End Region
 
