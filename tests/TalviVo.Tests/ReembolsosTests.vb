@@ -181,6 +181,12 @@ Public Class ReembolsosTests
             Assert.Equal(980100.0, CDbl(f.fgCR.GetData(r, 26)))  ' the statement that holds the ticket
             Dim s = filas.Single(Function(x) Val(f.fgCR.GetData(x, 0) & "") = 980008)
             Assert.True(IsDBNull(f.fgCR.GetData(s, 5)) OrElse f.fgCR.GetData(s, 5) Is Nothing)
+            ' The row's menu shows the refund behind it.
+            f.fgCR.Row = r
+            f.miConcilReemb.PerformClick()
+            Dim det = Application.OpenForms.OfType(Of frmManual)().Last()
+            Assert.Equal("PASAJERO CONCILIADO", det.txtPax.Text)
+            det.Close()
             f.Dispose()
         Finally
             Limpia()
