@@ -11,7 +11,7 @@ db=icaavcapa
 if ! psql -d postgres -Atqc "SELECT 1 FROM pg_database WHERE datname = '$db'" | grep -q 1; then
   psql -d postgres -qc "CREATE DATABASE $db"
 fi
-psql -d "$db" -q -v ON_ERROR_STOP=1 -f schema.sql
+psql -d "$db" -q -v ON_ERROR_STOP=1 -c "SET client_min_messages = warning" -f schema.sql
 psql -d "$db" -qc "ALTER DATABASE $db SET search_path = dba, public"
 
 # The driver as odbcinst knows it (Debian names it "PostgreSQL Unicode"), else the library itself.

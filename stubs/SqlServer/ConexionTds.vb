@@ -299,7 +299,8 @@ Partial Friend Class ConexionTds
             End If
             If p0.Es("SET") Then
                 ' SET TRANSACTION ISOLATION LEVEL ... y las opciones de sesión de T-SQL (NOCOUNT, DATEFORMAT...) se aceptan:
-                ' las lecturas entre conexiones del mismo cliente ya ven lo no confirmado (Transacciones.vb).
+                ' con READ UNCOMMITTED la conexión ve lo no confirmado de las otras del mismo cliente (Transacciones.vb).
+                If p1.Es("TRANSACTION") Then LeeSinConfirmar = sentencia.ToUpperInvariant().Contains("READ UNCOMMITTED")
                 salida.Hecho(DONE_FINAL, 0, 0)
                 Return
             End If

@@ -1,9 +1,9 @@
 ' Stand-in for SQL Server for local runs and tests (stubs/SqlServer): transactions, and the shared
 ' PostgreSQL session of one client process. While one TDS connection of a client process (same address,
-' same client PID from LOGIN7, same database) has a transaction open, every connection of that process
-' runs on that connection's PostgreSQL session, so they read (and write) what the open transaction has
-' written, as the program expects from SQL Server with READ UNCOMMITTED. A transaction begun on another
-' connection meanwhile becomes a savepoint inside it.
+' same client PID from LOGIN7, same database) has a transaction open, the connections of that process that
+' asked for READ UNCOMMITTED run on that connection's PostgreSQL session, so they read (and write) what the
+' open transaction has written, as the program expects from SQL Server. A transaction they begin meanwhile
+' becomes a savepoint inside it; the other connections keep their own sessions and transactions.
 Imports Npgsql
 
 Friend Enum ModoTransaccion
@@ -48,6 +48,8 @@ End Class
 
 Partial Friend Class ConexionTds
     Public Modo As ModoTransaccion = ModoTransaccion.Ninguna
+    ''' <summary>La conexión pidió SET TRANSACTION ISOLATION LEVEL READ UNCOMMITTED.</summary>
+    Public LeeSinConfirmar As Boolean
     Public Anidamiento As Integer
     Private ReadOnly idTransaccion As Long = Threading.Interlocked.Increment(contadorTransacciones)
     Private Shared contadorTransacciones As Long
@@ -68,7 +70,11 @@ Partial Friend Class ConexionTds
     ''' <summary>Sesión de PostgreSQL donde corre la próxima sentencia, y si está dentro de una transacción.</summary>
     Public Function SesionActual(ByRef enTransaccion As Boolean) As NpgsqlConnection
         SyncLock grupo
-            If grupo.Compartida IsNot Nothing Then
+            If Modo = ModoTransaccion.Duena Then
+                enTransaccion = True
+                Return pg
+            End If
+            If grupo.Compartida IsNot Nothing AndAlso (Modo = ModoTransaccion.Unida OrElse LeeSinConfirmar) Then
                 enTransaccion = True
                 Return grupo.Compartida
             End If
@@ -83,10 +89,12 @@ Partial Friend Class ConexionTds
                 Anidamiento += 1
                 Return
             End If
-            If grupo.Duena Is Nothing Then
+            If grupo.Duena Is Nothing OrElse Not LeeSinConfirmar Then
                 EjecutarControl(pg, "BEGIN")
-                grupo.Duena = Me
-                grupo.Compartida = pg
+                If grupo.Duena Is Nothing Then
+                    grupo.Duena = Me
+                    grupo.Compartida = pg
+                End If
                 Modo = ModoTransaccion.Duena
             Else
                 EjecutarControl(grupo.Compartida, "SAVEPOINT " & NombreSavepoint)
@@ -152,10 +160,11 @@ Partial Friend Class ConexionTds
 
     ''' <summary>Fin de la transacción dueña: las conexiones unidas quedan sin transacción.</summary>
     Private Sub Liberar()
-        grupo.Duena = Nothing
-        grupo.Compartida = Nothing
         Modo = ModoTransaccion.Ninguna
         Anidamiento = 0
+        If grupo.Duena IsNot Me Then Return
+        grupo.Duena = Nothing
+        grupo.Compartida = Nothing
         SyncLock conexiones
             For Each c As ConexionTds In conexiones
                 If c.grupo Is grupo AndAlso c.Modo = ModoTransaccion.Unida Then c.Modo = ModoTransaccion.Ninguna : c.Anidamiento = 0

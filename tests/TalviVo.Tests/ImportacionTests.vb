@@ -209,6 +209,25 @@ Public Class ImportacionTests
     End Sub
 
     <Fact>
+    Public Sub UnaCargaQueFallaNoDejaRenglones()
+        Const NOMBRE As String = "PRUEBA IMPORTACION FALLIDA"
+        Try
+            Prepara("PERU", IATA)
+            bAnt = False
+            Dim strPdf = EscribePdf("peru.pdf", {"ELECTRONIC TICKETING", DocumentoPeru("1234567890", 1000, 180, 50, 9, 1121)})
+            ' A back office without its [BO$] sheet: the statement's rows, written first in the same transaction, go back too.
+            Dim strXls = EscribeXls("bo.xls", "OTRA", {"numero_de_boleto"}, {New Object() {1234567890.0}})
+
+            Importa(NOMBRE, strPdf, strXls, "PTA (PERU)")
+
+            Assert.Equal(0, Consulta("SELECT b.conbsp_boleto FROM tsr_conciliacion_bsp b JOIN tsr_conciliacion c ON c.concil_id = b.concil_id WHERE c.concil_nombre = @p0", NOMBRE).Rows.Count)
+            Assert.Equal(0, Consulta("SELECT concil_id FROM tsr_conciliacion WHERE concil_nombre = @p0", NOMBRE).Rows.Count)
+        Finally
+            Limpia(NOMBRE)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ImportaRechazaIataSinLicencia()
         Const NOMBRE As String = "PRUEBA IMPORTACION SIN LICENCIA"
         Try
