@@ -428,7 +428,6 @@ CREATE TABLE tsr_conciliacion_backoffice_na (
 );
 
 CREATE TABLE tsr_conciliacion_bsp (
-    conbo_fecha_emision              timestamp,
     conbsp_boleto                    numeric(18,0),
     conbsp_codigo                    varchar(255) DEFAULT '',
     conbsp_comision                  numeric(18,2) DEFAULT 0,

@@ -436,15 +436,15 @@ END $$;
 -- Readers. Common rules, the same the program applies in its own listings (frmConciliacion.10):
 --   scope      rows of the reconciliations the caller put in tsr_conciliacion_consulta for usrid; the
 --              ...Fecha variants further keep tickets issued between fecini and fecfin;
---   pairs      (Todos) a BSP ticket and a back-office ticket with the same number; conciliado = 1 when
---              cash, credit and taxes agree (and in CC the commission percentage too, in ARG the
---              cancellation fee too), conciliado = 2 for a pair that differs where one side is still
---              marked pending (concil_num = 1 and concil_cant = 1);
+--   pairs      (Todos) a BSP ticket and a back-office ticket with the same number whose amounts differ:
+--              conciliado = 1 when cash, credit and taxes agree (and in CC the commission percentage too,
+--              in ARG the cancellation fee too), else 2; a pair is listed only when it differs and neither
+--              side is marked reconciled (concil_num = 1 and concil_cant = 1, as Conciliados Todos marks);
 --   SC / CC    commission differences ignored / the commission percentage must agree;
 --   CB         converted tickets: listed with the same rules as without CB;
 --   ARG        only tickets recorded in Argentine pesos (ARS) in tsr_informacion_adicional_argentina_bsp/_bo;
 --              ARGDolares the same in dollars (USD);
---   BSP / BO   pending tickets of one side with no ticket of the same number on the other side.
+--   BSP / BO   tickets of one side not marked reconciled with no ticket of the same number on the other side.
 
 CREATE FUNCTION tsr_sconcil_todos(p_usrid varchar, p_fecini timestamp, p_fecfin timestamp,
                                    p_cc boolean, p_moneda varchar)
@@ -536,10 +536,9 @@ BEGIN
                         WHERE c.boleto_iata = a.conbsp_boleto AND c.moneda = p_moneda)
                AND EXISTS (SELECT 1 FROM tsr_informacion_adicional_argentina_bo d
                             WHERE d.boleto_iata = b.conbo_boleto AND d.moneda = p_moneda)))
-      AND (NOT p_cc OR b.conbo_pct_comision = a.conbsp_pct_comision)
-      AND (x.conciliado = 1
-           OR (b.conbo_concil_num = 1 AND b.conbo_concil_cant = 1)
-           OR (a.conbsp_concil_num = 1 AND a.conbsp_concil_cant = 1))
+      AND x.conciliado = 2
+      AND NOT ((b.conbo_concil_num = 1 AND b.conbo_concil_cant = 1)
+               OR (a.conbsp_concil_num = 1 AND a.conbsp_concil_cant = 1))
     ORDER BY a.conbsp_boleto ASC, b.conbo_concil_num DESC, b.conbo_numfac DESC;
 END $$;
 
@@ -585,7 +584,7 @@ BEGIN
     SELECT a.concil_id, a.conbsp_boleto, a.conbsp_codigo, a.conbsp_comision, a.conbsp_concil_cant, a.conbsp_concil_num, a.conbsp_contado, a.conbsp_credito, a.conbsp_cupon, a.conbsp_digito, a.conbsp_domint, a.conbsp_estatus, a.conbsp_fecha_emision, a.conbsp_gto_anulacion, a.conbsp_id, a.conbsp_impuesto_credito, a.conbsp_impuestos, a.conbsp_iva_comision, a.conbsp_marcar, a.conbsp_neto, a.conbsp_numfac, a.conbsp_observaciones, a.conbsp_otro_cuatro, a.conbsp_otro_dos, a.conbsp_otro_tres, a.conbsp_otro_uno, a.conbsp_pagina, a.conbsp_pct_comision, a.conbsp_record, a.conbsp_seriefac, a.conbsp_tarjeta, a.conbsp_tipo_boleto
     FROM tsr_conciliacion_bsp a
     WHERE a.concil_id IN (SELECT q.concil_id FROM tsr_conciliacion_consulta q WHERE q.usr_id = p_usrid)
-      AND a.conbsp_concil_num = 1 AND a.conbsp_concil_cant = 1
+      AND NOT (a.conbsp_concil_num = 1 AND a.conbsp_concil_cant = 1)
       AND (p_fecini IS NULL OR a.conbsp_fecha_emision BETWEEN p_fecini AND p_fecfin)
       AND (p_moneda IS NULL
            OR EXISTS (SELECT 1 FROM tsr_informacion_adicional_argentina_bsp c
@@ -637,7 +636,7 @@ BEGIN
     SELECT b.concil_id, b.conbo_boleto, b.conbo_boleto_iwpro, b.conbo_codigo, b.conbo_comision, b.conbo_concil_cant, b.conbo_concil_num, b.conbo_contado, b.conbo_credito, b.conbo_domint, b.conbo_estatus, b.conbo_fecha_emision, b.conbo_id, b.conbo_impuestos, b.conbo_iva_comision, b.conbo_marcar, b.conbo_neto, b.conbo_numfac, b.conbo_observaciones, b.conbo_otro_cuatro, b.conbo_otro_dos, b.conbo_otro_tres, b.conbo_otro_uno, b.conbo_pct_comision, b.conbo_record, b.conbo_ruta, b.conbo_seriefac, b.conbo_tarjeta, b.iaic_agente, b.iaic_poliza
     FROM tsr_conciliacion_backoffice b
     WHERE b.concil_id IN (SELECT q.concil_id FROM tsr_conciliacion_consulta q WHERE q.usr_id = p_usrid)
-      AND b.conbo_concil_num = 1 AND b.conbo_concil_cant = 1
+      AND NOT (b.conbo_concil_num = 1 AND b.conbo_concil_cant = 1)
       AND (p_fecini IS NULL OR b.conbo_fecha_emision BETWEEN p_fecini AND p_fecfin)
       AND (p_moneda IS NULL
            OR EXISTS (SELECT 1 FROM tsr_informacion_adicional_argentina_bo d

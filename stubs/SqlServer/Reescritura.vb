@@ -272,6 +272,28 @@ Friend Module Reescritura
             k2 += 1
         End While
 
+        ' UNION ... ORDER BY a.col: SQL Server toma a.col como la columna del primer SELECT; PostgreSQL solo
+        ' admite el nombre de la columna de salida, así que en el ORDER BY final se quita el calificador.
+        Dim nivelU As Integer = 0, hayUnion As Boolean = False, ordenFinal As Integer = -1
+        For u As Integer = 0 To toks.Count - 1
+            If toks(u).EsSimbolo("(") Then nivelU += 1
+            If toks(u).EsSimbolo(")") Then nivelU -= 1
+            If nivelU = 0 AndAlso toks(u).Es("UNION") Then hayUnion = True
+            If nivelU = 0 AndAlso toks(u).Es("ORDER") AndAlso hayUnion Then ordenFinal = u
+        Next
+        If ordenFinal >= 0 Then
+            nivelU = 0
+            Dim u As Integer = ordenFinal
+            While u + 2 < toks.Count
+                If toks(u).EsSimbolo("(") Then nivelU += 1
+                If toks(u).EsSimbolo(")") Then nivelU -= 1
+                If nivelU = 0 AndAlso toks(u).Tipo = TipoToken.Palabra AndAlso toks(u + 1).EsSimbolo(".") AndAlso toks(u + 2).Tipo = TipoToken.Palabra Then
+                    toks.RemoveRange(u, 2)
+                End If
+                u += 1
+            End While
+        End If
+
         ' TOP n -> LIMIT n al final del SELECT de ese nivel de paréntesis
         Dim pendientes As New Dictionary(Of Integer, String)
         Dim nivel As Integer = 0
