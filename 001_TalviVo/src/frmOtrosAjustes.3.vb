@@ -13,6 +13,11 @@ Partial Public Class frmOtrosAjustes
         lblAjustando.Visible = False
         ' Restore the default text so the next run doesn't start showing the last message.
         lblAjustando.Text = "Ajustando.."
+        If TypeOf e.Result Is Exception Then
+            MessageBox.Show("Ocurrió el siguiente error: '" & CType(e.Result, Exception).Message & "'", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Else
+            MessageBox.Show("Los ajustes se realizaron correctamente.", "REALIZAR AJUSTES", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End If
     End Sub
 
     Private Sub tsbSalir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbSalir.Click

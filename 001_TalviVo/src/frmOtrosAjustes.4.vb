@@ -7,7 +7,8 @@ Partial Public Class frmOtrosAjustes
     ''' Runs the ticked options on reconciliation IdConcil in one transaction: the "Ajustar"
     ''' options give the back-office tickets the taxes, issue dates or status of the BSP ticket with
     ''' the same number, and the "Contabilizar" options mark their part of the period as posted in
-    ''' tsr_contabilizacion, which is what blocks them afterwards (PeriodoContabilizado).
+    ''' tsr_contabilizacion, which is what blocks them afterwards (PeriodoContabilizado). A failure
+    ''' is handed to RunWorkerCompleted in e.Result.
     ''' </summary>
     Private Sub bgwAjustes_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bgwAjustes.DoWork
         Dim cn As SqlConnection = DbConn()
@@ -34,10 +35,10 @@ Partial Public Class frmOtrosAjustes
                 Paso(cmd, "Contabilizando..", "UPDATE tsr_contabilizacion SET " & String.Join(" = 1, ", lstCont.ToArray()) & " = 1 WHERE concil_id = @concil_id")
             End If
             tr.Commit()
-            MessageBox.Show("Los ajustes se realizaron correctamente.", "REALIZAR AJUSTES", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch ex As Exception
             tr.Rollback()
-            MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            ' The message is shown by RunWorkerCompleted, on the form's thread.
+            e.Result = ex
         End Try
         cn.Close()
     End Sub
