@@ -208,8 +208,9 @@ Partial Public Class frmConciliacion
                 selCmd.Parameters.AddWithValue("@idconcil" & i, arrIdConcil(i).Trim())
             Next
             ' @iata appears only in the date-range branch, so it is bound only there.
+            ' strIata is a quoted list ('1234567','7654321'), so each code gets its own parameter.
             If IdConcil = 0 AndAlso Len(strIdConcil) = 0 Then
-                selCmd.Parameters.AddWithValue("@iata", strIata)
+                selCmd.CommandText = Replace(Replace(Replace(strSel, "iata = (@iata)", "iata IN(@iata)"), "iata = @iata", "iata IN(@iata)"), "IN(@iata)", "IN(" & ParametrosLista(selCmd, "iata", strIata) & ")")
             End If
 
             ' Holds the last ticket number shown. It starts at 0, so any nonzero first ticket

@@ -58,7 +58,8 @@ Partial Public Class frmConciliacion
         If frmDlg.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
         ' frmConsulta gives a quoted list ('1234567','7654321'), frmCaptura the bare code.
         strIata = If(InStr(strIataConsulta, "'") > 0, strIataConsulta, "'" & strIataConsulta & "'")
-        IdConcil = dblIdConcilConsulta
+        ' One period ticked in the listing comes back alone in strIdConcilConsulta.
+        IdConcil = If(dblIdConcilConsulta = 0 AndAlso IsNumeric(strIdConcilConsulta), CDbl(strIdConcilConsulta), dblIdConcilConsulta)
         strIdConcil = strIdConcilConsulta
         tslRepNom.Text = strRepNomConsulta
         tvVis_NodeMouseClick(tvVis, New TreeNodeMouseClickEventArgs(tvVis.Nodes(0), MouseButtons.Left, 1, 0, 0))

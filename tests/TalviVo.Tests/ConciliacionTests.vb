@@ -423,4 +423,30 @@ Public Class ConciliacionTests
             If IO.File.Exists(ruta) Then IO.File.Delete(ruta)
         End Try
     End Sub
+    ' A date range instead of a stored period (frmConsulta, Rango de fechas): the views reach the chosen IATA's
+    ' tickets issued in the range, the commission adjustment view too; the forms that work on one period refuse.
+    <Fact>
+    Public Sub RangoDeFechasAlcanzaLosBoletosDelIata()
+        Sesion()
+        Sembrar()
+        Dim frm = AbreConciliacion()
+        Try
+            AlAbrirUnaVez(Of frmConsulta)(Sub(f)
+                                             Control(Of TreeView)(f, "tvIata").Nodes.Cast(Of TreeNode)().Single(Function(n) CStr(n.Tag) = Iata).Checked = True
+                                             Control(Of ToolStripButton)(f, "tsbRangoFechas").PerformClick()
+                                             Control(Of DateTimePicker)(f, "dtFecIni").Value = Inicio
+                                             Control(Of DateTimePicker)(f, "dtFecFin").Value = Inicio.AddDays(6)
+                                             Control(Of ToolStripButton)(f, "tsbConsultar").PerformClick()
+                                         End Sub)
+            Clic(frm, "tvCap", "2")
+            Assert.Equal(New Double() {1000000001, 1000000002, 1000000003}, Boletos(frm).ToArray())
+            Clic(frm, "tvConcil", "9")
+            SinErrores()
+            Assert.Equal(New Double() {1000000002}, Boletos(frm).ToArray())
+            Clic(frm, "tvConcil", "15")
+            Assert.Contains("Seleccione un solo periodo.", Mensajes)
+        Finally
+            Cierra(frm)
+        End Try
+    End Sub
 End Class
