@@ -63,8 +63,9 @@ CREATE TABLE documento_servicio (
     docserv_intnal                   varchar(255),
     docserv_ivacom                   numeric(18,2) DEFAULT 0,
     docserv_monto_credito            numeric(18,2) DEFAULT 0,
-    docserv_pct_ivacom               numeric(18,4) DEFAULT 0,
-    docserv_pctcom_agencia           numeric(18,4) DEFAULT 0,
+    -- two decimals: the back-office loaders read these through NormalizarCantidad, which takes two
+    docserv_pct_ivacom               numeric(18,2) DEFAULT 0,
+    docserv_pctcom_agencia           numeric(18,2) DEFAULT 0,
     docserv_tarifa_nacional          numeric(18,2) DEFAULT 0,
     fv_numero                        numeric(18,0),
     prov_id                          integer,

@@ -314,13 +314,15 @@ Partial Public Class frmCaptura
                         Exit Function
                     End Try
 
-                    If intContCodigoBSP > 0 Or InStr(1, strRegPDF, "CNJ", vbBinaryCompare) > 0 Then
+                    ' The statement's last line closes the pending document as well, so its last
+                    ' document is written too.
+                    If intContCodigoBSP > 0 Or InStr(1, strRegPDF, "CNJ", vbBinaryCompare) > 0 Or InStr(1, strPDF, vbLf, vbBinaryCompare) = Len(strPDF) Then
                         blnCB4dig = True
                     Else
                         blnCB4dig = False
                     End If
 
-                    ' A document is written only when the next document line arrives. The lines in
+                    ' A document is written when the next document line (or the last line) arrives. The lines in
                     ' between are continuation lines that add card text and remarks to the pending
                     ' document, so the values inserted here belong to the previous document, not
                     ' to strRegPDF.

@@ -257,21 +257,56 @@ Public Class ImportacionTests
         Return Renglon(lst.ToArray())
     End Function
 
+    ''' <summary>
+    ''' The ANT back office of ticket 1234567890 as the program's own tables hold it (documento, documento_servicio,
+    ''' boleto_informacion...), sold by agency IATA on 5 March 2024 for fare 1000, taxes 160, commission 50 and IVA 8.
+    ''' </summary>
+    Private Sub SiembraBackOfficeAnt()
+        Ejecuta("INSERT INTO tipo_proveedor (tiprov_id, tiprov_nombre, tiprov_bsp, tiprov_estatus, tiprov_lowcost) VALUES (@p0, 'PRUEBA IMPORTACION', 1, 1, 0)", 9901)
+        Ejecuta("INSERT INTO proveedor (prov_id, prov_codigo_bsp, prov_razon_social, tiprov_id) VALUES (@p0, @p1, 'PRUEBA IMPORTACION', @p0)", 9901, CODIGO)
+        Ejecuta("INSERT INTO tipo_documento (tipdoc_id, tipdoc_nombre, tipdoc_tipo) VALUES ('ZPI', 'FACTURA PRUEBA', 2)")
+        Ejecuta("INSERT INTO documento (suc_id, tipdoc_id, doc_folio, doc_estatus, doc_iata, doc_fecha) VALUES ('1', 'ZPI', 8801, 1, @p0, @p1)", IATA, New Date(2024, 3, 5))
+        Ejecuta("INSERT INTO documento_servicio (suc_id, tipdoc_id, doc_folio, docserv_id, fv_numero, prov_id, docserv_tarifa_nacional, docserv_monto_credito, docserv_pctcom_agencia, docserv_comision_agencia, docserv_pct_ivacom, docserv_ivacom, docserv_intnal, docserv_concepto) " &
+                "VALUES ('1', 'ZPI', 8801, 1, @p0, 9901, 1000, 0, 5, 50, 16, 8, 'I', 'MEX/MAD/MEX')", 1234567890D)
+        Ejecuta("INSERT INTO boleto_informacion (fv_numero, bolinfo_estatus, bolinfo_fecha_emision, bolinfo_tarifa_contado, bolinfo_tarifa_credito) VALUES (@p0, 1, @p1, 0, 0)", 1234567890D, New Date(2024, 3, 5))
+        Ejecuta("INSERT INTO impuesto (imp_id, tipimp_id) VALUES (9901, 'IVA')")
+        Ejecuta("INSERT INTO documento_impuesto (suc_id, tipdoc_id, doc_folio, docserv_id, imp_id, docimp_monto) VALUES ('1', 'ZPI', 8801, 1, 9901, 100), ('1', 'ZPI', 8801, 1, 9901, 60)")
+        Ejecuta("INSERT INTO forma_pago (fp_id, fp_tipo) VALUES (9901, 1)")
+        Ejecuta("INSERT INTO documento_forma_pago (suc_id, tipdoc_id, doc_folio, fp_id, docfp_concepto, docfp_monto) VALUES ('1', 'ZPI', 8801, 9901, 'EFECTIVO', 1160)")
+    End Sub
+
+    Private Sub LimpiaBackOfficeAnt()
+        Ejecuta("DELETE FROM documento_forma_pago WHERE tipdoc_id = 'ZPI'")
+        Ejecuta("DELETE FROM forma_pago WHERE fp_id = 9901")
+        Ejecuta("DELETE FROM documento_impuesto WHERE tipdoc_id = 'ZPI'")
+        Ejecuta("DELETE FROM impuesto WHERE imp_id = 9901")
+        Ejecuta("DELETE FROM boleto_informacion WHERE fv_numero = @p0", 1234567890D)
+        Ejecuta("DELETE FROM documento_servicio WHERE tipdoc_id = 'ZPI'")
+        Ejecuta("DELETE FROM documento WHERE tipdoc_id = 'ZPI'")
+        Ejecuta("DELETE FROM tipo_documento WHERE tipdoc_id = 'ZPI'")
+        Ejecuta("DELETE FROM proveedor WHERE prov_id = 9901")
+        Ejecuta("DELETE FROM tipo_proveedor WHERE tiprov_id = 9901")
+    End Sub
+
     <Fact>
-    Public Sub ImportaMexicoDesdePdf()
+    Public Sub ImportaMexicoDesdePdfYBackOfficeAnt()
         Const NOMBRE As String = "PRUEBA IMPORTACION MEXICO"
         Dim strSep As String = strSepDecimales
+        Dim cultura = Threading.Thread.CurrentThread.CurrentCulture
         Try
             Prepara("MEXICO", IATA)
+            bAnt = True
+            ' A Mexican agency's machine: the statement's dd/mm/yy dates and its decimal point read as there.
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-MX")
             strSepDecimales = "."
             Ejecuta("INSERT INTO tsr_tipo_boleto (tipbol_tipo, tipbol_pais, tipbol_alerta, tipbol_alerta_boletos) VALUES ('EMISIONES PRUEBA', 'PRUEBA IMPORTACION', 0, 0)")
-            ' The conjunction line (CNJ) of the second ticket closes it, as the statement prints it.
+            SiembraBackOfficeAnt()
+            ' As a statement ends: the section's totals line follows its last document.
             Dim strPdf = EscribePdf("mexico.pdf", {
                 "PERIODO: 04/03/2024",
                 "EMISIONES PRUEBA",
                 DocumentoMexico("1234567890", 1000, 160, 50, 8, 1102),
                 DocumentoMexico("1234567891", 2000, 320, 100, 16, 2204),
-                Renglon(1, "CNJ", 6, "1234567892"),
                 "TOT. EMISIONES PRUEBA"})
 
             Importa(NOMBRE, strPdf, Nothing, Nothing)
@@ -279,8 +314,9 @@ Public Class ImportacionTests
             Assert.Empty(Errores)
             Dim dtC = Consulta("SELECT concil_id, concil_periodo_bsp FROM tsr_conciliacion WHERE concil_nombre = @p0", NOMBRE)
             Assert.True(dtC.Rows.Count = 1, "no period stored; messages: " & String.Join(" | ", Mensajes))
+            Dim id = dtC.Rows(0)("concil_id")
             Assert.Equal("04032024", CStr(dtC.Rows(0)("concil_periodo_bsp")))
-            Dim dtB = Consulta("SELECT conbsp_boleto, conbsp_codigo, conbsp_contado, conbsp_impuestos, conbsp_comision, conbsp_iva_comision, conbsp_neto, conbsp_tipo_boleto FROM tsr_conciliacion_bsp WHERE concil_id = @p0 ORDER BY conbsp_boleto", dtC.Rows(0)("concil_id"))
+            Dim dtB = Consulta("SELECT conbsp_boleto, conbsp_codigo, conbsp_contado, conbsp_impuestos, conbsp_comision, conbsp_iva_comision, conbsp_neto, conbsp_tipo_boleto, conbsp_fecha_emision FROM tsr_conciliacion_bsp WHERE concil_id = @p0 ORDER BY conbsp_boleto", id)
             Assert.Equal(2, dtB.Rows.Count)
             Assert.Equal(1234567890.0, CDbl(dtB.Rows(0)("conbsp_boleto")))
             Assert.Equal(CODIGO, CStr(dtB.Rows(0)("conbsp_codigo")))
@@ -290,9 +326,33 @@ Public Class ImportacionTests
             Assert.Equal(8.0, CDbl(dtB.Rows(0)("conbsp_iva_comision")))
             Assert.Equal(1102.0, CDbl(dtB.Rows(0)("conbsp_neto")))
             Assert.Equal("EMISIONES PRUEBA", CStr(dtB.Rows(0)("conbsp_tipo_boleto")))
+            Assert.Equal(New Date(2024, 3, 4), CDate(dtB.Rows(0)("conbsp_fecha_emision")))
+            ' The statement's last document, closed by the end of the statement.
+            Assert.Equal(1234567891.0, CDbl(dtB.Rows(1)("conbsp_boleto")))
             Assert.Equal(2204.0, CDbl(dtB.Rows(1)("conbsp_neto")))
+
+            ' The back office: the cash fare comes from the statement's row of the same ticket and date.
+            Dim dtO = Consulta("SELECT conbo_boleto, conbo_codigo, conbo_contado, conbo_impuestos, conbo_pct_comision, conbo_comision, conbo_iva_comision, conbo_neto, conbo_estatus, conbo_domint, conbo_seriefac, conbo_numfac, conbo_ruta, conbo_tarjeta FROM tsr_conciliacion_backoffice WHERE concil_id = @p0", id)
+            Assert.Equal(1, dtO.Rows.Count)
+            Dim o = dtO.Rows(0)
+            Assert.Equal(1234567890.0, CDbl(o("conbo_boleto")))
+            Assert.Equal(CODIGO, CStr(o("conbo_codigo")))
+            Assert.Equal(1000.0, CDbl(o("conbo_contado")))
+            Assert.Equal(160.0, CDbl(o("conbo_impuestos")))
+            Assert.Equal(5.0, CDbl(o("conbo_pct_comision")))
+            Assert.Equal(50.0, CDbl(o("conbo_comision")))
+            Assert.Equal(8.0, CDbl(o("conbo_iva_comision")))
+            Assert.Equal(1102.0, CDbl(o("conbo_neto")))
+            Assert.Equal("ACTIVO", CStr(o("conbo_estatus")))
+            Assert.Equal("INTERNACIONAL", CStr(o("conbo_domint")))
+            Assert.Equal("FACTURA PRUEBA", CStr(o("conbo_seriefac")))
+            Assert.Equal(8801.0, CDbl(o("conbo_numfac")))
+            Assert.Equal("MEX/MAD/MEX", CStr(o("conbo_ruta")))
+            Assert.Equal("EFECTIVO", CStr(o("conbo_tarjeta")))
         Finally
+            Threading.Thread.CurrentThread.CurrentCulture = cultura
             strSepDecimales = strSep
+            LimpiaBackOfficeAnt()
             Limpia(NOMBRE)
         End Try
     End Sub
