@@ -360,6 +360,8 @@ Friend Module Reescritura
     Private Function Unir(toks As List(Of Token), desde As Integer, hasta As Integer) As String
         Dim sb As New StringBuilder()
         For x As Integer = desde To hasta
+            ' SQL Server lee "501WHERE" como 501 y WHERE; PostgreSQL pide un espacio entre el número y la palabra.
+            If x > desde AndAlso toks(x).Tipo = TipoToken.Palabra AndAlso toks(x - 1).Tipo = TipoToken.Numero Then sb.Append(" "c)
             sb.Append(TextoDe(toks(x)))
         Next
         Return sb.ToString()

@@ -246,8 +246,9 @@ Public Class ImportacionTests
 
     ''' <summary>A MEXICO statement document line (the columns InfoPDF2 reads).</summary>
     Private Shared Function DocumentoMexico(ByVal strBoleto As String, ByVal dblContado As Double, ByVal dblImpuestos As Double,
-                                            ByVal dblComision As Double, ByVal dblIvaCom As Double, ByVal dblNeto As Double) As String
-        Dim lst As New List(Of Object) From {1, CODIGO, 6, strBoleto, 18, "0", 23, "1", 24, "04/03/24"}
+                                            ByVal dblComision As Double, ByVal dblIvaCom As Double, ByVal dblNeto As Double,
+                                            Optional ByVal strObservaciones As String = "") As String
+        Dim lst As New List(Of Object) From {1, CODIGO, 6, strBoleto, 18, "0", 23, "1", 24, "04/03/24", 114, strObservaciones}
         lst.AddRange(Cifra(42, dblContado))
         lst.AddRange(Cifra(62, dblImpuestos))
         lst.AddRange(Cifra(68, 5))
@@ -356,6 +357,74 @@ Public Class ImportacionTests
             Threading.Thread.CurrentThread.CurrentCulture = cultura
             strSepDecimales = strSep
             LimpiaBackOfficeAnt()
+            Limpia(NOMBRE)
+        End Try
+    End Sub
+    ''' <summary>Runs a statement on the IcaavWin back office (ODBC DSN icaavcapa), with the values as ? parameters.</summary>
+    Private Shared Sub EjecutaIW(ByVal sql As String, ByVal ParamArray valores() As Object)
+        Using cn As New Odbc.OdbcConnection("Dsn=icaavcapa")
+            cn.Open()
+            Dim cmd As New Odbc.OdbcCommand(sql, cn)
+            For Each v In valores
+                cmd.Parameters.AddWithValue("?", v)
+            Next
+            cmd.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ImportaMexicoConIcaavWinMarcaRefacturadosYReembolsos()
+        Const NOMBRE As String = "PRUEBA IMPORTACION ICAAV"
+        Dim strSep As String = strSepDecimales
+        Dim cultura = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Prepara("MEXICO", IATA)
+            bAnt = False
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-MX")
+            strSepDecimales = "."
+            For Each t In {"EMISIONES PRUEBA", "AUTO REEMBOLSOS GDS"}
+                Ejecuta("INSERT INTO tsr_tipo_boleto (tipbol_tipo, tipbol_pais, tipbol_alerta, tipbol_alerta_boletos) VALUES (@p0, 'PRUEBA IMPORTACION', 0, 0)", t)
+            Next
+            ' In IcaavWin, ticket 1234567890 is billed on invoice A 501 of client CTE9, agent VEN7, class Y.
+            EjecutaIW("INSERT INTO dba.datos_factura (id_sucursal, id_serie, fac_numero, id_cliente, id_vendedor_tit, id_stat) VALUES (1, 'ZP', 501, 'CTE9', 'VEN7', 1)")
+            EjecutaIW("INSERT INTO dba.detalle_factura (id_sucursal, id_serie, fac_numero, id_boleto, numero_bol, id_stat) VALUES (1, 'ZP', 501, 77, ?, 1)", 1234567890D)
+            EjecutaIW("INSERT INTO dba.concecutivo_boletos (id_boleto, numero_bol, cla_fac) VALUES (77, ?, 'Y')", 1234567890D)
+            ' A sale, and the refund of that sale, whose remarks name the ticket refunded.
+            Dim strPdf = EscribePdf("mexico.pdf", {
+                "PERIODO: 04/03/2024",
+                "EMISIONES PRUEBA",
+                DocumentoMexico("1234567890", 1000, 160, 50, 8, 1102),
+                "TOT. EMISIONES PRUEBA",
+                "AUTO REFUNDS GDS",
+                DocumentoMexico("1234567895", 1000, 160, 50, 8, 1102, "REEMB 1234567890"),
+                "TOT. AUTO REFUNDS GDS"})
+
+            Importa(NOMBRE, strPdf, Nothing, "ICAAV-WIN")
+
+            Assert.Empty(Errores)
+            Dim dtC = Consulta("SELECT concil_id FROM tsr_conciliacion WHERE concil_nombre = @p0", NOMBRE)
+            Assert.True(dtC.Rows.Count = 1, "no period stored; messages: " & String.Join(" | ", Mensajes))
+            Dim dtB = Consulta("SELECT conbsp_id, conbsp_boleto, conbsp_tipo_boleto, conbsp_observaciones, conbsp_seriefac, conbsp_numfac FROM tsr_conciliacion_bsp WHERE concil_id = @p0 ORDER BY conbsp_boleto", dtC.Rows(0)("concil_id"))
+            Assert.Equal(2, dtB.Rows.Count)
+            ' The sale has no back-office row in this period: it is marked with the invoice that bills it.
+            Assert.Equal("/ESTE BOLETO ESTA REFACTURADO EN ZP 501", CStr(dtB.Rows(0)("conbsp_observaciones")))
+            ' The refund takes the invoice of the ticket it refunds.
+            Assert.Equal("AUTO REEMBOLSOS GDS", CStr(dtB.Rows(1)("conbsp_tipo_boleto")))
+            Assert.Equal("ZP", CStr(dtB.Rows(1)("conbsp_seriefac")))
+            Assert.Equal(501.0, CDbl(dtB.Rows(1)("conbsp_numfac")))
+            ' The additional information is rebuilt from the invoice of each ticket the back office has.
+            Dim dtI = Consulta("SELECT conbsp_id, ia_clase, ia_tourcode, ia_cteid FROM tsr_informacion_adicional WHERE concil_id = @p0", dtC.Rows(0)("concil_id"))
+            Assert.Equal(1, dtI.Rows.Count)
+            Assert.Equal(CDbl(dtB.Rows(0)("conbsp_id")), CDbl(dtI.Rows(0)("conbsp_id")))
+            Assert.Equal("Y", CStr(dtI.Rows(0)("ia_clase")))
+            Assert.Equal("VEN7", CStr(dtI.Rows(0)("ia_tourcode")))
+            Assert.Equal("CTE9", CStr(dtI.Rows(0)("ia_cteid")))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = cultura
+            strSepDecimales = strSep
+            EjecutaIW("DELETE FROM dba.concecutivo_boletos WHERE id_boleto = 77")
+            EjecutaIW("DELETE FROM dba.detalle_factura WHERE id_serie = 'ZP'")
+            EjecutaIW("DELETE FROM dba.datos_factura WHERE id_serie = 'ZP'")
             Limpia(NOMBRE)
         End Try
     End Sub
