@@ -61,12 +61,17 @@ Public Class ImportacionTests
         f.dtFecIni.Value = dtIni
         f.dtFecFin.Value = dtFin
         f.txtNombre.Text = strNombre
+        Carga(f)
+        Return f
+    End Function
+
+    ''' <summary>Runs the worker's load of the form as filled, answering "load another?" No.</summary>
+    Private Shared Sub Carga(ByVal f As frmCaptura)
         Respuesta = DialogResult.No
         GetType(frmCaptura).GetMethod("bgwCaptura_DoWork", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
             Invoke(f, {f.bgwCaptura, New ComponentModel.DoWorkEventArgs(Nothing)})
         Espera()
-        Return f
-    End Function
+    End Sub
 
     ''' <summary>A one-page statement in a fixed-pitch font, one text line a report line, as BSPlink prints it.</summary>
     Private Function EscribePdf(ByVal strArchivo As String, ByVal lineas As IEnumerable(Of String)) As String
@@ -83,7 +88,7 @@ Public Class ImportacionTests
         Return strRuta
     End Function
 
-    ''' <summary>An Excel 97-2003 book with one sheet: a header row and the rows given (dates formatted as dates).</summary>
+    ''' <summary>An Excel 97-2003 book with one sheet: a header row and the rows given (dates formatted as dates, Nothing left blank).</summary>
     Private Function EscribeXls(ByVal strArchivo As String, ByVal strHoja As String, ByVal encabezados As String(), ByVal renglones As Object()()) As String
         Dim libro As New HSSFWorkbook()
         Dim hoja = libro.CreateSheet(strHoja)
@@ -97,6 +102,7 @@ Public Class ImportacionTests
             r = hoja.CreateRow(j + 1)
             For i As Integer = 0 To renglones(j).Length - 1
                 Dim v As Object = renglones(j)(i)
+                If v Is Nothing Then Continue For
                 Dim c = r.CreateCell(i)
                 If TypeOf v Is Date Then
                     c.SetCellValue(CDate(v))
@@ -426,6 +432,96 @@ Public Class ImportacionTests
             EjecutaIW("DELETE FROM dba.detalle_factura WHERE id_serie = 'ZP'")
             EjecutaIW("DELETE FROM dba.datos_factura WHERE id_serie = 'ZP'")
             Limpia(NOMBRE)
+        End Try
+    End Sub
+    ''' <summary>A row of the preview sheet: column letter, value, column letter, value...; the other cells left blank.</summary>
+    Private Shared Function Fila(ByVal ParamArray pares() As Object) As Object()
+        Dim r(19) As Object
+        For i As Integer = 0 To pares.Length - 1 Step 2
+            r(AscW(CStr(pares(i))(0)) - AscW("A"c)) = pares(i + 1)
+        Next
+        Return r
+    End Function
+
+    <Fact>
+    Public Sub ImportaPeruPrevioDesdeXls()
+        Dim strNombre As String = ""
+        Try
+            Prepara("PERU", IATA)
+            bAnt = False
+            Ejecuta("INSERT INTO tsr_iata (iata, iata_pais, iata_nombre_comercial) VALUES (@p0, 'PERU', 'PRUEBA IMPORTACION')", IATA)
+            ' The BSPlink preview sheet: headers A..T, the airline, the sale type, and each ticket with its second (tax) row.
+            Dim encabezados = Enumerable.Range(0, 20).Select(Function(i) ChrW(AscW("A"c) + i).ToString()).ToArray()
+            Dim strXls = EscribeXls("previo.xls", "Previo", encabezados, {
+                Fila("A", "Línea Aérea:", "B", CODIGO & " PRUEBA"),
+                Fila("A", "INTERNACIONAL"),
+                Fila("A", "ELECTRONIC TICKETING"),
+                Fila("A", "1234567890 3", "C", New Date(2024, 3, 4), "G", "FVVV", "H", 1000, "J", "180.00CA", "K", "5.00%", "L", 50, "N", 9, "Q", 1121),
+                Fila("J", "12.00CA"),
+                Fila("A", "1234567891 4", "C", New Date(2024, 3, 5), "G", "FFVV", "I", 500, "J", "90.00", "K", "5.00%", "L", 25, "N", 4.5, "Q", -29.5, "T", "VI"),
+                Fila("J", "0.00"),
+                Fila("A", "TOTAL ELECTRONIC TICKETING", "Q", 1091.5)})
+
+            Dim f As New frmCaptura()
+            f.Show()
+            Espera()
+            f.rbPrevio.Checked = True
+            ' The user picks the preview file, then gives its IATA and period in Datos del previo.
+            AlAbrir = Sub(dlg)
+                          Dim previo = TryCast(dlg, frmDatosPrevio)
+                          If previo IsNot Nothing Then
+                              previo.cmbIata.SelectedValue = IATA
+                              previo.dtFecIni.Value = dtIni
+                              previo.dtFecFin.Value = dtFin
+                              previo.btnAceptar.PerformClick()
+                              Exit Sub
+                          End If
+                          Dim nombre As Control = Nothing, abrir As Button = Nothing
+                          Dim pendientes As New Stack(Of Control)(dlg.Controls.Cast(Of Control)())
+                          Do While pendientes.Count > 0
+                              Dim c As Control = pendientes.Pop()
+                              If TypeOf c Is ComboBox AndAlso nombre Is Nothing AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then nombre = c
+                              If TypeOf c Is Button AndAlso (c.Text.Replace("&", "") = "Open" OrElse c.Text.Replace("&", "") = "Abrir") Then abrir = CType(c, Button)
+                              For Each h As Control In c.Controls : pendientes.Push(h) : Next
+                          Loop
+                          If nombre Is Nothing OrElse abrir Is Nothing Then Exit Sub
+                          nombre.Text = strXls
+                          abrir.PerformClick()
+                      End Sub
+            f.btnBSP.PerformClick()
+            Espera()
+            Assert.Equal(strXls, f.txtBSP.Text)
+            Assert.Equal(IATA, f.txtIata.Text)
+            strNombre = f.txtNombre.Text
+            Assert.Equal("IATA: " & IATA & " Previo del 04/03/2024 al 10/03/2024", strNombre)
+
+            Carga(f)
+
+            Assert.Empty(Errores)
+            Dim dtC = Consulta("SELECT concil_id FROM tsr_conciliacion WHERE concil_nombre = @p0", strNombre)
+            Assert.True(dtC.Rows.Count = 1, "no period stored; messages: " & String.Join(" | ", Mensajes))
+            Dim dtB = Consulta("SELECT conbsp_boleto, conbsp_codigo, conbsp_digito, conbsp_cupon, conbsp_contado, conbsp_credito, conbsp_impuestos, conbsp_comision, conbsp_neto, conbsp_tarjeta, conbsp_domint, conbsp_tipo_boleto FROM tsr_conciliacion_bsp WHERE concil_id = @p0 ORDER BY conbsp_boleto", dtC.Rows(0)("concil_id"))
+            Assert.Equal(2, dtB.Rows.Count)
+            Dim b = dtB.Rows(0)
+            Assert.Equal(1234567890.0, CDbl(b("conbsp_boleto")))
+            Assert.Equal(CODIGO, CStr(b("conbsp_codigo")))
+            Assert.Equal(3, CInt(b("conbsp_digito")))
+            Assert.Equal(1, CInt(b("conbsp_cupon")))
+            Assert.Equal(1000.0, CDbl(b("conbsp_contado")))
+            ' The second row's tax is added to the ticket's.
+            Assert.Equal(192.0, CDbl(b("conbsp_impuestos")))
+            Assert.Equal(1121.0, CDbl(b("conbsp_neto")))
+            Assert.Equal("INTERNACIONAL", CStr(b("conbsp_domint")))
+            Assert.Equal("ELECTRONIC TICKETING", CStr(b("conbsp_tipo_boleto")))
+            b = dtB.Rows(1)
+            Assert.Equal(1234567891.0, CDbl(b("conbsp_boleto")))
+            Assert.Equal(12, CInt(b("conbsp_cupon")))
+            Assert.Equal(500.0, CDbl(b("conbsp_credito")))
+            Assert.Equal("VI", CStr(b("conbsp_tarjeta")))
+            Assert.Equal(-29.5, CDbl(b("conbsp_neto")))
+        Finally
+            Ejecuta("DELETE FROM tsr_iata WHERE iata = @p0 AND iata_nombre_comercial = 'PRUEBA IMPORTACION'", IATA)
+            Limpia(strNombre)
         End Try
     End Sub
 End Class
