@@ -268,31 +268,37 @@ Public Class ImportacionTests
     ''' The ANT back office of ticket 1234567890 as the program's own tables hold it (documento, documento_servicio,
     ''' boleto_informacion...), sold by agency IATA on 5 March 2024 for fare 1000, taxes 160, commission 50 and IVA 8.
     ''' </summary>
+    Private Const TIPDOC As String = "ZPI"
+    Private Const ID_PRUEBA As Integer = 9901
+    Private Const FOLIO As Integer = 8801
+
     Private Sub SiembraBackOfficeAnt()
-        Ejecuta("INSERT INTO tipo_proveedor (tiprov_id, tiprov_nombre, tiprov_bsp, tiprov_estatus, tiprov_lowcost) VALUES (@p0, 'PRUEBA IMPORTACION', 1, 1, 0)", 9901)
-        Ejecuta("INSERT INTO proveedor (prov_id, prov_codigo_bsp, prov_razon_social, tiprov_id) VALUES (@p0, @p1, 'PRUEBA IMPORTACION', @p0)", 9901, CODIGO)
-        Ejecuta("INSERT INTO tipo_documento (tipdoc_id, tipdoc_nombre, tipdoc_tipo) VALUES ('ZPI', 'FACTURA PRUEBA', 2)")
-        Ejecuta("INSERT INTO documento (suc_id, tipdoc_id, doc_folio, doc_estatus, doc_iata, doc_fecha) VALUES ('1', 'ZPI', 8801, 1, @p0, @p1)", IATA, New Date(2024, 3, 5))
+        Dim dtVenta As New Date(2024, 3, 5)
+        Ejecuta("INSERT INTO tipo_proveedor (tiprov_id, tiprov_nombre, tiprov_bsp, tiprov_estatus, tiprov_lowcost) VALUES (@p0, @p1, @p2, @p2, @p3)", ID_PRUEBA, "PRUEBA IMPORTACION", 1, 0)
+        Ejecuta("INSERT INTO proveedor (prov_id, prov_codigo_bsp, prov_razon_social, tiprov_id) VALUES (@p0, @p1, @p2, @p0)", ID_PRUEBA, CODIGO, "PRUEBA IMPORTACION")
+        Ejecuta("INSERT INTO tipo_documento (tipdoc_id, tipdoc_nombre, tipdoc_tipo) VALUES (@p0, @p1, @p2)", TIPDOC, "FACTURA PRUEBA", 2)
+        Ejecuta("INSERT INTO documento (suc_id, tipdoc_id, doc_folio, doc_estatus, doc_iata, doc_fecha) VALUES (@p0, @p1, @p2, @p3, @p4, @p5)", "1", TIPDOC, FOLIO, 1, IATA, dtVenta)
         Ejecuta("INSERT INTO documento_servicio (suc_id, tipdoc_id, doc_folio, docserv_id, fv_numero, prov_id, docserv_tarifa_nacional, docserv_monto_credito, docserv_pctcom_agencia, docserv_comision_agencia, docserv_pct_ivacom, docserv_ivacom, docserv_intnal, docserv_concepto) " &
-                "VALUES ('1', 'ZPI', 8801, 1, @p0, 9901, 1000, 0, 5, 50, 16, 8, 'I', 'MEX/MAD/MEX')", 1234567890D)
-        Ejecuta("INSERT INTO boleto_informacion (fv_numero, bolinfo_estatus, bolinfo_fecha_emision, bolinfo_tarifa_contado, bolinfo_tarifa_credito) VALUES (@p0, 1, @p1, 0, 0)", 1234567890D, New Date(2024, 3, 5))
-        Ejecuta("INSERT INTO impuesto (imp_id, tipimp_id) VALUES (9901, 'IVA')")
-        Ejecuta("INSERT INTO documento_impuesto (suc_id, tipdoc_id, doc_folio, docserv_id, imp_id, docimp_monto) VALUES ('1', 'ZPI', 8801, 1, 9901, 100), ('1', 'ZPI', 8801, 1, 9901, 60)")
-        Ejecuta("INSERT INTO forma_pago (fp_id, fp_tipo) VALUES (9901, 1)")
-        Ejecuta("INSERT INTO documento_forma_pago (suc_id, tipdoc_id, doc_folio, fp_id, docfp_concepto, docfp_monto) VALUES ('1', 'ZPI', 8801, 9901, 'EFECTIVO', 1160)")
+                "VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11, @p12, @p13)",
+                "1", TIPDOC, FOLIO, 1, 1234567890D, ID_PRUEBA, 1000, 0, 5, 50, 16, 8, "I", "MEX/MAD/MEX")
+        Ejecuta("INSERT INTO boleto_informacion (fv_numero, bolinfo_estatus, bolinfo_fecha_emision, bolinfo_tarifa_contado, bolinfo_tarifa_credito) VALUES (@p0, @p1, @p2, @p3, @p3)", 1234567890D, 1, dtVenta, 0)
+        Ejecuta("INSERT INTO impuesto (imp_id, tipimp_id) VALUES (@p0, @p1)", ID_PRUEBA, "IVA")
+        For Each dblMonto In {100, 60}
+            Ejecuta("INSERT INTO documento_impuesto (suc_id, tipdoc_id, doc_folio, docserv_id, imp_id, docimp_monto) VALUES (@p0, @p1, @p2, @p3, @p4, @p5)", "1", TIPDOC, FOLIO, 1, ID_PRUEBA, dblMonto)
+        Next
+        Ejecuta("INSERT INTO forma_pago (fp_id, fp_tipo) VALUES (@p0, @p1)", ID_PRUEBA, 1)
+        Ejecuta("INSERT INTO documento_forma_pago (suc_id, tipdoc_id, doc_folio, fp_id, docfp_concepto, docfp_monto) VALUES (@p0, @p1, @p2, @p3, @p4, @p5)", "1", TIPDOC, FOLIO, ID_PRUEBA, "EFECTIVO", 1160)
     End Sub
 
     Private Sub LimpiaBackOfficeAnt()
-        Ejecuta("DELETE FROM documento_forma_pago WHERE tipdoc_id = 'ZPI'")
-        Ejecuta("DELETE FROM forma_pago WHERE fp_id = 9901")
-        Ejecuta("DELETE FROM documento_impuesto WHERE tipdoc_id = 'ZPI'")
-        Ejecuta("DELETE FROM impuesto WHERE imp_id = 9901")
+        For Each t In {"documento_forma_pago", "documento_impuesto", "documento_servicio", "documento", "tipo_documento"}
+            Ejecuta("DELETE FROM " & t & " WHERE tipdoc_id = @p0", TIPDOC)
+        Next
+        Ejecuta("DELETE FROM forma_pago WHERE fp_id = @p0", ID_PRUEBA)
+        Ejecuta("DELETE FROM impuesto WHERE imp_id = @p0", ID_PRUEBA)
         Ejecuta("DELETE FROM boleto_informacion WHERE fv_numero = @p0", 1234567890D)
-        Ejecuta("DELETE FROM documento_servicio WHERE tipdoc_id = 'ZPI'")
-        Ejecuta("DELETE FROM documento WHERE tipdoc_id = 'ZPI'")
-        Ejecuta("DELETE FROM tipo_documento WHERE tipdoc_id = 'ZPI'")
-        Ejecuta("DELETE FROM proveedor WHERE prov_id = 9901")
-        Ejecuta("DELETE FROM tipo_proveedor WHERE tiprov_id = 9901")
+        Ejecuta("DELETE FROM proveedor WHERE prov_id = @p0", ID_PRUEBA)
+        Ejecuta("DELETE FROM tipo_proveedor WHERE tiprov_id = @p0", ID_PRUEBA)
     End Sub
 
     <Fact>
@@ -306,7 +312,7 @@ Public Class ImportacionTests
             ' A Mexican agency's machine: the statement's dd/mm/yy dates and its decimal point read as there.
             Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-MX")
             strSepDecimales = "."
-            Ejecuta("INSERT INTO tsr_tipo_boleto (tipbol_tipo, tipbol_pais, tipbol_alerta, tipbol_alerta_boletos) VALUES ('EMISIONES PRUEBA', 'PRUEBA IMPORTACION', 0, 0)")
+            Ejecuta("INSERT INTO tsr_tipo_boleto (tipbol_tipo, tipbol_pais, tipbol_alerta, tipbol_alerta_boletos) VALUES (@p0, @p1, @p2, @p2)", "EMISIONES PRUEBA", "PRUEBA IMPORTACION", 0)
             SiembraBackOfficeAnt()
             ' As a statement ends: the section's totals line follows its last document.
             Dim strPdf = EscribePdf("mexico.pdf", {
@@ -389,12 +395,12 @@ Public Class ImportacionTests
             Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-MX")
             strSepDecimales = "."
             For Each t In {"EMISIONES PRUEBA", "AUTO REEMBOLSOS GDS"}
-                Ejecuta("INSERT INTO tsr_tipo_boleto (tipbol_tipo, tipbol_pais, tipbol_alerta, tipbol_alerta_boletos) VALUES (@p0, 'PRUEBA IMPORTACION', 0, 0)", t)
+                Ejecuta("INSERT INTO tsr_tipo_boleto (tipbol_tipo, tipbol_pais, tipbol_alerta, tipbol_alerta_boletos) VALUES (@p0, @p1, @p2, @p2)", t, "PRUEBA IMPORTACION", 0)
             Next
             ' In IcaavWin, ticket 1234567890 is billed on invoice A 501 of client CTE9, agent VEN7, class Y.
-            EjecutaIW("INSERT INTO dba.datos_factura (id_sucursal, id_serie, fac_numero, id_cliente, id_vendedor_tit, id_stat) VALUES (1, 'ZP', 501, 'CTE9', 'VEN7', 1)")
-            EjecutaIW("INSERT INTO dba.detalle_factura (id_sucursal, id_serie, fac_numero, id_boleto, numero_bol, id_stat) VALUES (1, 'ZP', 501, 77, ?, 1)", 1234567890D)
-            EjecutaIW("INSERT INTO dba.concecutivo_boletos (id_boleto, numero_bol, cla_fac) VALUES (77, ?, 'Y')", 1234567890D)
+            EjecutaIW("INSERT INTO dba.datos_factura (id_sucursal, id_serie, fac_numero, id_cliente, id_vendedor_tit, id_stat) VALUES (?, ?, ?, ?, ?, ?)", 1, "ZP", 501, "CTE9", "VEN7", 1)
+            EjecutaIW("INSERT INTO dba.detalle_factura (id_sucursal, id_serie, fac_numero, id_boleto, numero_bol, id_stat) VALUES (?, ?, ?, ?, ?, ?)", 1, "ZP", 501, 77, 1234567890D, 1)
+            EjecutaIW("INSERT INTO dba.concecutivo_boletos (id_boleto, numero_bol, cla_fac) VALUES (?, ?, ?)", 77, 1234567890D, "Y")
             ' A sale, and the refund of that sale, whose remarks name the ticket refunded.
             Dim strPdf = EscribePdf("mexico.pdf", {
                 "PERIODO: 04/03/2024",
@@ -428,9 +434,9 @@ Public Class ImportacionTests
         Finally
             Threading.Thread.CurrentThread.CurrentCulture = cultura
             strSepDecimales = strSep
-            EjecutaIW("DELETE FROM dba.concecutivo_boletos WHERE id_boleto = 77")
-            EjecutaIW("DELETE FROM dba.detalle_factura WHERE id_serie = 'ZP'")
-            EjecutaIW("DELETE FROM dba.datos_factura WHERE id_serie = 'ZP'")
+            EjecutaIW("DELETE FROM dba.concecutivo_boletos WHERE id_boleto = ?", 77)
+            EjecutaIW("DELETE FROM dba.detalle_factura WHERE id_serie = ?", "ZP")
+            EjecutaIW("DELETE FROM dba.datos_factura WHERE id_serie = ?", "ZP")
             Limpia(NOMBRE)
         End Try
     End Sub
@@ -449,7 +455,7 @@ Public Class ImportacionTests
         Try
             Prepara("PERU", IATA)
             bAnt = False
-            Ejecuta("INSERT INTO tsr_iata (iata, iata_pais, iata_nombre_comercial) VALUES (@p0, 'PERU', 'PRUEBA IMPORTACION')", IATA)
+            Ejecuta("INSERT INTO tsr_iata (iata, iata_pais, iata_nombre_comercial) VALUES (@p0, @p1, @p2)", IATA, "PERU", "PRUEBA IMPORTACION")
             ' The BSPlink preview sheet: headers A..T, the airline, the sale type, and each ticket with its second (tax) row.
             Dim encabezados = Enumerable.Range(0, 20).Select(Function(i) ChrW(AscW("A"c) + i).ToString()).ToArray()
             Dim strXls = EscribeXls("previo.xls", "Previo", encabezados, {
@@ -520,7 +526,7 @@ Public Class ImportacionTests
             Assert.Equal("VI", CStr(b("conbsp_tarjeta")))
             Assert.Equal(-29.5, CDbl(b("conbsp_neto")))
         Finally
-            Ejecuta("DELETE FROM tsr_iata WHERE iata = @p0 AND iata_nombre_comercial = 'PRUEBA IMPORTACION'", IATA)
+            Ejecuta("DELETE FROM tsr_iata WHERE iata = @p0 AND iata_nombre_comercial = @p1", IATA, "PRUEBA IMPORTACION")
             Limpia(strNombre)
         End Try
     End Sub
