@@ -74,7 +74,7 @@ Friend Class ConjuntoResultado
             End Select
             c.Columnas.Add(col)
         Next
-        ' Scale and integer digits are taken per column, so a numeric(18,0) column keeps no decimals beside a money column.
+        ' Escala y dígitos enteros de cada columna decimal, por lo que traen sus valores.
         Dim escalaMax(r.FieldCount - 1) As Integer, enterosMax(r.FieldCount - 1) As Integer
         While r.Read()
             Dim fila(r.FieldCount - 1) As Object
@@ -109,7 +109,7 @@ Friend Class ConjuntoResultado
             c.Filas.Add(fila)
         End While
         For i As Integer = 0 To c.Columnas.Count - 1
-            If c.Columnas(i).Tipo = TipoColumna.Decimal Then c.Columnas(i).Escala = Math.Min(escalaMax(i), 38 - Math.Max(enterosMax(i), 1))
+            If c.Columnas(i).Tipo = TipoColumna.Decimal Then c.Columnas(i).Escala = Math.Min(escalaMax(i), 38 - Math.Max(1, enterosMax(i)))
         Next
         Return c
     End Function
