@@ -14,6 +14,6 @@ fi
 stubs/IcaavWin/setup.sh
 exe=$(ls stubs/SqlServer/bin/*/net48/SqlServer.exe 2>/dev/null | head -1 || true)
 if [ -n "$exe" ] && ! (echo > /dev/tcp/127.0.0.1/14330) 2>/dev/null; then
-  nohup mono "$exe" >/tmp/sqlserver-standin.log 2>&1 &
+  setsid nohup mono "$exe" >/tmp/sqlserver-standin.log 2>&1 &
   for i in $(seq 1 30); do (echo > /dev/tcp/127.0.0.1/14330) 2>/dev/null && break; sleep 1; done
 fi

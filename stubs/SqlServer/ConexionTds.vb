@@ -148,7 +148,10 @@ Partial Friend Class ConexionTds
 
     ''' <summary>Una conexión devuelta al pool llega con el bit RESETCONNECTION: se deshace lo que dejó abierto.</summary>
     Private Sub Reinicio(m As TdsMensaje)
-        If (m.Estado And EST_RESET) <> 0 Then DeshacerSiAbierta()
+        If (m.Estado And EST_RESET) = 0 Then Return
+        ' La conexión vuelve del pool: como SQL Server, sin transacción abierta y con el aislamiento por omisión.
+        DeshacerSiAbierta()
+        LeeSinConfirmar = False
     End Sub
 
     ' ---------------------------------------------------------------- SQL batch

@@ -74,7 +74,8 @@ Friend Class ConjuntoResultado
             End Select
             c.Columnas.Add(col)
         Next
-        Dim escalaMax As Integer = 0, enterosMax As Integer = 1
+        ' Escala y dígitos enteros de cada columna decimal, por lo que traen sus valores.
+        Dim escalaMax(r.FieldCount - 1) As Integer, enterosMax(r.FieldCount - 1) As Integer
         While r.Read()
             Dim fila(r.FieldCount - 1) As Object
             For i As Integer = 0 To r.FieldCount - 1
@@ -93,8 +94,8 @@ Friend Class ConjuntoResultado
                             Dim d As Decimal = r.GetDecimal(i)
                             v = d
                             Dim bits As Integer() = Decimal.GetBits(d)
-                            escalaMax = Math.Max(escalaMax, (bits(3) >> 16) And &HFF)
-                            enterosMax = Math.Max(enterosMax, Decimal.Truncate(Math.Abs(d)).ToString(Globalization.CultureInfo.InvariantCulture).Length)
+                            escalaMax(i) = Math.Max(escalaMax(i), (bits(3) >> 16) And &HFF)
+                            enterosMax(i) = Math.Max(enterosMax(i), Decimal.Truncate(Math.Abs(d)).ToString(Globalization.CultureInfo.InvariantCulture).Length)
                         Case TipoColumna.FechaHora
                             Dim o As Object = r.GetValue(i)
                             If TypeOf o Is DateTimeOffset Then o = CType(o, DateTimeOffset).LocalDateTime
@@ -107,8 +108,8 @@ Friend Class ConjuntoResultado
             Next
             c.Filas.Add(fila)
         End While
-        For Each col As Columna In c.Columnas
-            If col.Tipo = TipoColumna.Decimal Then col.Escala = Math.Min(escalaMax, 38 - enterosMax)
+        For i As Integer = 0 To c.Columnas.Count - 1
+            If c.Columnas(i).Tipo = TipoColumna.Decimal Then c.Columnas(i).Escala = Math.Min(escalaMax(i), 38 - Math.Max(1, enterosMax(i)))
         Next
         Return c
     End Function

@@ -363,9 +363,6 @@ Public Class ImportacionTests
             Assert.Equal("MEX/MAD/MEX", CStr(o("conbo_ruta")))
             Assert.Equal("EFECTIVO", CStr(o("conbo_tarjeta")))
         Finally
-            ' InfoBO leaves its reading connection READ UNCOMMITTED; SQL Server (2014 on) resets that when the pool hands
-            ' the connection out again, the stand-in does not yet, so the pool is emptied here.
-            SqlClient.SqlConnection.ClearAllPools()
             Threading.Thread.CurrentThread.CurrentCulture = cultura
             strSepDecimales = strSep
             LimpiaBackOfficeAnt()
