@@ -6,7 +6,8 @@
 --     item's drop-down, _nivel_dos = the buttons that frmAlertas, frmPerfiles, frmDotBol, frmCodigosBSP
 --     and frmDirIatas show or hide (mond_id 10 New/Save, 20 Edit, 30 Delete); frmPerfilesMod lists the
 --     same tree to edit a role's permissions, which go to rol_modulo* with *_mostrar = 1;
---   * one office, the agency's name (personalizacion), the countries of the office form, the filter
+--   * one office, the agency's name (personalizacion), the countries of the office form, the ticket type
+--     of its country (tsr_tipo_boleto), the filter
 --     fields of frmInfoBoletos, the version row read by frmAcercaDe and the document type of the
 --     commission invoices written by GeneraFacturaComisionBSP.
 
@@ -56,6 +57,7 @@ INSERT INTO modulo_opcion_nivel_uno (prod_id, mod_id, op_id, monu_id, monu_descr
     (2, 1, 10, 30, 'Alertas'),
     (2, 1, 20, 10, 'Perfiles'),
     (2, 1, 20, 20, 'Usuarios'),
+    (2, 1, 20, 30, 'Oficinas'),
     (2, 1, 30, 10, 'Dotación de boletos'),
     (2, 1, 30, 20, 'Directorio código IATA'),
     (2, 1, 30, 30, 'Directorio IATAS');
@@ -120,6 +122,9 @@ INSERT INTO personalizacion (per_razon_social, per_usuario_tech) VALUES ('AGENCI
 
 -- Version row of the self-updater (frmAcercaDe reads it for product 2) ----------------------------------
 INSERT INTO update_info (ui_id, prod_id, ui_fecha, usr_id) VALUES (0, 2, now(), 'ADMIN');
+
+-- Ticket type of the seeded office's country, whose stock frmDotBolMod records and frmAlertas watches ---
+INSERT INTO tsr_tipo_boleto (tipbol_tipo, tipbol_pais, tipbol_alerta, tipbol_alerta_boletos) VALUES ('TKTT', 'MEXICO', 0, 0);
 
 -- Document type of the commission invoices (GeneraFacturaComisionBSP) -----------------------------------
 INSERT INTO tipo_documento (tipdoc_id, tipdoc_nombre, tipdoc_tipo) VALUES ('FCB', 'FACTURA DE COMISION BSP', 1);

@@ -41,12 +41,15 @@ Public Class frmAlertas
         sSQL = sSQL & "FROM "
         sSQL = sSQL & "rol_modulo_opcion_nivel_dos "
         sSQL = sSQL & "WHERE "
+        ' Only the rows of the user's own role, as frmPerfiles reads them; without it any role's rows decided.
+        sSQL = sSQL & "rol_id = (SELECT rol_id FROM usuario WHERE usr_id = @usr_id) AND "
         sSQL = sSQL & "prod_id = " & intProducto & " AND "
         sSQL = sSQL & "mod_id = 1 AND "
         sSQL = sSQL & "op_id = 10 AND "
         sSQL = sSQL & "monu_id = 30"
 
         objCmd.CommandText = sSQL
+        objCmd.Parameters.AddWithValue("@usr_id", strUsrId & "")
 
         Try
             dr = objCmd.ExecuteReader

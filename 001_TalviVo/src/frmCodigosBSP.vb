@@ -26,11 +26,14 @@ Public Class frmCodigosBSP
             strsql = strsql & "FROM "
             strsql = strsql & "rol_modulo_opcion_nivel_dos "
             strsql = strsql & "WHERE "
+            ' Only the rows of the user's own role, as frmPerfiles reads them; without it any role's rows decided.
+            strsql = strsql & "rol_id = (SELECT rol_id FROM usuario WHERE usr_id = @usr_id) AND "
             strsql = strsql & "prod_id = " & intProducto & " AND "
             strsql = strsql & "mod_id = 1 AND "
             strsql = strsql & "op_id = 30 AND "
             strsql = strsql & "monu_id = 20"
             command.CommandText = strsql
+            command.Parameters.AddWithValue("@usr_id", strUsrId & "")
             Try
                 result = command.ExecuteReader()
 

@@ -34,12 +34,15 @@ Public Class frmDirIatas
             strSQL = strSQL & "FROM "
             strSQL = strSQL & "rol_modulo_opcion_nivel_dos "
             strSQL = strSQL & "WHERE "
+            ' Only the rows of the user's own role, as frmPerfiles reads them; without it any role's rows decided.
+            strSQL = strSQL & "rol_id = (SELECT rol_id FROM usuario WHERE usr_id = @usr_id) AND "
             strSQL = strSQL & "prod_id = " & intProducto & " AND "
             strSQL = strSQL & "mod_id = 1 AND "
             strSQL = strSQL & "op_id = 30 AND "
             strSQL = strSQL & "monu_id = 30"
 
             cmm.CommandText = strSQL
+            cmm.Parameters.AddWithValue("@usr_id", strUsrId & "")
 
             Try
                 dr = cmm.ExecuteReader
@@ -300,8 +303,8 @@ Public Class frmDirIatas
         ' Available is false while the button is hidden, so a user without edit rights cannot open
         ' the dialog by double-click or menu either.
         If fgCat.Row > 0 AndAlso tsbEdit.Available Then
-            Dim frmEdit As New frmCodigosBSPMod
-            ' The key is set on the dialog before it is shown, so it opens on the selected code.
+            Dim frmDirIatasMod As New frmDirIatasMod
+            ' The key is set on the dialog before it is shown, so it opens on the selected IATA.
             frmDirIatasMod.Clave = CStr(fgCat.GetData(fgCat.Row, 0))
             frmDirIatasMod.ShowDialog()
             ' Reloads with the current filter so changes made in the dialog appear.

@@ -82,8 +82,8 @@ Public Class frmDirIatasMod
                         txtRfc.Text = ""
                     End If
                     txtIataCC.Text = dbRd.Item("iata_centro_costo") & ""
-                    txtUsrBSPLink.Text = dbRd.Item("iata_usr_bsplink")
-                    txtPwdBSPLink.Text = dbRd.Item("iata_pwd_bsplink")
+                    txtUsrBSPLink.Text = dbRd.Item("iata_usr_bsplink") & ""
+                    txtPwdBSPLink.Text = dbRd.Item("iata_pwd_bsplink") & ""
                 End While
                 dbRd.Close()
             Catch ex As Exception

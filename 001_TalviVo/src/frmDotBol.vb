@@ -38,11 +38,14 @@ Public Class frmDotBol
             strQuery += "FROM "
             strQuery += "rol_modulo_opcion_nivel_dos "
             strQuery += "WHERE "
+            ' Only the rows of the user's own role, as frmPerfiles reads them; without it any role's rows decided.
+            strQuery += "rol_id = (SELECT rol_id FROM usuario WHERE usr_id = @usr_id) AND "
             strQuery += "prod_id = " & intProducto & " AND "
             strQuery += "mod_id = 1 AND "
             strQuery += "op_id = 30 AND "
             strQuery += "monu_id = 10"
             dbCmd.CommandText = strQuery
+            dbCmd.Parameters.AddWithValue("@usr_id", strUsrId & "")
             Try
                 dbRead = dbCmd.ExecuteReader
                 Do While dbRead.Read
@@ -288,11 +291,11 @@ Public Class frmDotBol
                     dbl = 0
                     Do While dbRead2.Read
                         If IsNumeric(dbRead2.Item("numbols")) Then
-                            If CDbl(dbRead2.Item("numbols")) > 0 Then
+                            If CDbl(dbRead2.Item("numbols")) >= 0 Then
                                 ' Ranges are inclusive, so 1 is added back to the difference. For
                                 ' example, a report of 1001 to 1010 gives numbols 9 and counts as
-                                ' 10 tickets. Null or non-numeric results, and differences of 0 or
-                                ' less, add nothing.
+                                ' 10 tickets, and a one-ticket report (difference 0) counts 1. Null
+                                ' or non-numeric results, and negative differences, add nothing.
                                 dbl = dbl + (CDbl(dbRead2.Item("numbols")) + 1)
                             End If
                         End If

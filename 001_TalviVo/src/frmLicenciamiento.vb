@@ -72,7 +72,8 @@ Public Class frmLicenciamiento
                     dtFecIniVal = Replace(Replace(Replace(Replace(Replace(Replace(Replace(Replace(Replace(Replace(Replace(GetSetting("ANT", strLlave, "PI", ""), ")", "0"), "!", "1"), "@", "2"), "#", "3"), "$", "4"), "%", "5"), "^", "6"), "&", "7"), "*", "8"), "(", "9"), "-", "/")
                     dtFecFinVal = Replace(Replace(Replace(Replace(Replace(Replace(Replace(Replace(Replace(Replace(Replace(GetSetting("ANT", strLlave, "PP", ""), ")", "0"), "!", "1"), "@", "2"), "#", "3"), "$", "4"), "%", "5"), "^", "6"), "&", "7"), "*", "8"), "(", "9"), "-", "/")
                 Else
-                    SaveSetting("ANT", strLlave, "CI", CStr(intNumIatas))
+                    ' The licensed count goes back to the numbers already entered; the IATA list "CI" stays.
+                    SaveSetting("ANT", strLlave, "NI", CStr(intNumIatas))
                 End If
             Else
                 ' With no new numbers, the reloaded settings are taken as they stand.

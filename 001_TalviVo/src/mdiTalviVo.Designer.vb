@@ -73,6 +73,7 @@ Partial Class mdiTalviVo
         Me.tsmSeguridad = New System.Windows.Forms.ToolStripMenuItem
         Me.tsmiPerfiles = New System.Windows.Forms.ToolStripMenuItem
         Me.tsmiUsuarios = New System.Windows.Forms.ToolStripMenuItem
+        Me.tsmiOficinas = New System.Windows.Forms.ToolStripMenuItem
         Me.tsmCatalogos = New System.Windows.Forms.ToolStripMenuItem
         Me.tsmiDotacionDeBoletos = New System.Windows.Forms.ToolStripMenuItem
         Me.tsmiDirectorioCodigoIATA = New System.Windows.Forms.ToolStripMenuItem
@@ -551,7 +552,7 @@ Partial Class mdiTalviVo
         '
         'tsmSeguridad
         '
-        Me.tsmSeguridad.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmiPerfiles, Me.tsmiUsuarios})
+        Me.tsmSeguridad.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmiPerfiles, Me.tsmiUsuarios, Me.tsmiOficinas})
         Me.tsmSeguridad.ForeColor = System.Drawing.Color.Black
         Me.tsmSeguridad.Image = CType(resources.GetObject("tsmSeguridad.Image"), System.Drawing.Image)
         Me.tsmSeguridad.Name = "tsmSeguridad"
@@ -576,6 +577,13 @@ Partial Class mdiTalviVo
         Me.tsmiUsuarios.Size = New System.Drawing.Size(137, 22)
         Me.tsmiUsuarios.Tag = "20"
         Me.tsmiUsuarios.Text = "Usuarios"
+        '
+        'tsmiOficinas
+        '
+        Me.tsmiOficinas.Name = "tsmiOficinas"
+        Me.tsmiOficinas.Size = New System.Drawing.Size(137, 22)
+        Me.tsmiOficinas.Tag = "30"
+        Me.tsmiOficinas.Text = "Oficinas"
         '
         'tsmCatalogos
         '
@@ -1011,6 +1019,7 @@ Partial Class mdiTalviVo
     Friend WithEvents tsmSeguridad As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents tsmiPerfiles As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents tsmiUsuarios As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiOficinas As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents tsmCatalogos As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents tsmiDotacionDeBoletos As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents tsmiDirectorioCodigoIATA As System.Windows.Forms.ToolStripMenuItem

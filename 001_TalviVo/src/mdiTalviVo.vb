@@ -341,6 +341,12 @@ Public Class mdiTalviVo
             tmrVentanaOficinas.Enabled = False
             Oficinas()
             Inicializar()
+            'Alerta de boletos por agotarse, una vez elegida la oficina
+            If DesplegarAlertaBoletos() Then
+                Dim frmAlertaBoletos As New frmAlertaBoletos
+                frmAlertaBoletos.MdiParent = Me
+                frmAlertaBoletos.Show()
+            End If
             bActualizando = True
             Dim frmActualizando As New frmActualizando
             frmActualizando.Show()
@@ -766,7 +772,7 @@ Public Class mdiTalviVo
             frmUsuarios.Show()
         End If
     End Sub
-    Private Sub tsmiOficinas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsmiOficinas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiOficinas.Click
         If bPermiteAccesoOpciones Then
             Dim frmOficinas As New frmOficinas
             frmOficinas.MdiParent = Me
