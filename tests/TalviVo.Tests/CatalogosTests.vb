@@ -1,0 +1,303 @@
+' Configuración › Catálogos and Sistema › Alertas, Seguridad › Oficinas, and Utilerías (language, configuration
+' behind its password, about, news and update on their offline paths), each opened from its menu entry.
+Imports System.Reflection
+
+''' <summary>What the tests of the menu entries share: the forms' own members, reached as the program reaches them.</summary>
+Public Module Formas
+    Private Const Miembros As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly
+
+    ''' <summary>A control, menu item or field of a form (the designer declares them Friend).</summary>
+    Public Function M(ByVal o As Object, ByVal nombre As String) As Object
+        Dim t As Type = o.GetType()
+        Do While t IsNot Nothing
+            Dim p = t.GetProperty(nombre, Miembros)
+            If p IsNot Nothing AndAlso p.GetIndexParameters().Length = 0 Then Return p.GetValue(o, Nothing)
+            Dim c = t.GetField(nombre, Miembros)
+            If c IsNot Nothing Then Return c.GetValue(o)
+            t = t.BaseType
+        Loop
+        Throw New MissingMemberException(o.GetType().Name, nombre)
+    End Function
+
+    ''' <summary>Runs a form's own (private) handler or routine.</summary>
+    Public Function Llama(ByVal o As Object, ByVal nombre As String, ByVal ParamArray args() As Object) As Object
+        Return o.GetType().GetMethod(nombre, Miembros).Invoke(o, args)
+    End Function
+
+    ''' <summary>Clicks a toolbar button or menu item as a user would.</summary>
+    Public Sub Clic(ByVal o As Object, ByVal nombre As String)
+        CType(M(o, nombre), ToolStripItem).PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' The main window as the session leaves it: its Load (licence check, login, office) is what Sesion() stands for,
+    ''' so it is taken off before the window shows; the windows its menus open are then its MDI children.
+    ''' </summary>
+    Public Function Principal() As mdiTalviVo
+        Dim mdi As New mdiTalviVo()
+        Dim lista As ComponentModel.EventHandlerList = CType(GetType(ComponentModel.Component).GetProperty("Events", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(mdi, Nothing), ComponentModel.EventHandlerList)
+        For Each clave In GetType(Form).GetFields(BindingFlags.Static Or BindingFlags.NonPublic).Where(Function(c) c.Name.ToUpperInvariant().Contains("LOAD"))
+            Dim llave As Object = clave.GetValue(Nothing)
+            If llave IsNot Nothing AndAlso lista(llave) IsNot Nothing Then lista.RemoveHandler(llave, lista(llave))
+        Next
+        mdi.Show()
+        Espera(100)
+        Return mdi
+    End Function
+
+    ''' <summary>Chooses a menu entry of the main window and returns the window it opened in it.</summary>
+    Public Function Abre(Of T As Form)(ByVal mdi As mdiTalviVo, ByVal manejador As String) As T
+        Llama(mdi, manejador, Nothing, EventArgs.Empty)
+        Espera(100)
+        Return mdi.MdiChildren.OfType(Of T)().Last()
+    End Function
+
+    ''' <summary>
+    ''' Drives the next dialog of type T, once, when it opens. The action is posted to the dialog's own loop, so the
+    ''' message boxes it raises are answered by the watcher's next ticks.
+    ''' </summary>
+    Public Sub AlAbrirUna(Of T As Form)(ByVal accion As Action(Of T))
+        Dim vistos As New HashSet(Of Form)
+        AlAbrir = Sub(f)
+                      If TypeOf f Is T AndAlso vistos.Add(f) Then f.BeginInvoke(accion, CType(f, T))
+                  End Sub
+    End Sub
+
+    ''' <summary>The texts of one column of a grid's data rows.</summary>
+    Public Function Columna(ByVal grid As Object, ByVal col As Integer) As List(Of String)
+        Dim l As New List(Of String)
+        For i As Integer = 1 To CInt(grid.Rows.Count) - 1
+            l.Add(CStr(grid.GetData(i, col) & ""))
+        Next
+        Return l
+    End Function
+End Module
+
+Public Class CatalogosTests
+    <Fact>
+    Public Sub DotacionGuardadaYAlertaAlPasarSuUmbral()
+        Sesion()
+        Try
+            Ejecuta("INSERT INTO tsr_iata (iata, iata_pais) VALUES ('9999901', 'MEXICO')")
+            Dim mdi As mdiTalviVo = Principal()
+            Dim dotaciones As frmDotBol = Abre(Of frmDotBol)(mdi, "tsmiDotacionDeBoletos_Click")
+            AlAbrirUna(Of frmDotBolMod)(
+                Sub(f)
+                    CType(M(f, "cmbIata"), ComboBox).SelectedValue = "9999901"
+                    CType(M(f, "cmbTipBol"), ComboBox).SelectedValue = "TKTT"
+                    CType(M(f, "txtNumInicia"), TextBox).Text = "5000"
+                    CType(M(f, "txtNumTermina"), TextBox).Text = "5009"
+                    CType(M(f, "txtCantidad"), TextBox).Text = "10"
+                    Respuesta = DialogResult.Yes
+                    Clic(f, "tsbGuardarCerrar")
+                End Sub)
+            Clic(dotaciones, "tsbNew")
+            Dim fila As Integer = Columna(M(dotaciones, "fgCat"), 0).IndexOf("9999901") + 1
+            Assert.True(fila > 0, String.Join(" | ", Mensajes))
+            Assert.Equal(10.0, CDbl(M(dotaciones, "fgCat").GetData(fila, 5)))
+
+            ' Sistema › Alertas: alert on TKTT when 5 tickets or fewer remain.
+            Dim alertas As frmAlertas = Abre(Of frmAlertas)(mdi, "tsmiAlertas_Click")
+            Dim g As Object = M(alertas, "fgCat")
+            Dim tipo As Integer = Columna(g, 0).IndexOf("TKTT") + 1
+            g.SetData(tipo, 1, True)
+            g.SetData(tipo, 2, 5)
+            Clic(alertas, "tsbGuardar")
+
+            ' 4 of 10 used: no alert; a one-ticket report more leaves 5, the threshold.
+            Ejecuta("INSERT INTO tsr_reporte_boleto (iata, repbol_numero_inicia, repbol_numero_termina) VALUES ('9999901', 5000, 5003)")
+            Assert.False(DesplegarAlertaBoletos())
+            Ejecuta("INSERT INTO tsr_reporte_boleto (iata, repbol_numero_inicia, repbol_numero_termina) VALUES ('9999901', 5004, 5004)")
+            Clic(dotaciones, "tsbFiltrar")
+            Assert.Equal(5.0, CDbl(M(dotaciones, "fgCat").GetData(fila, 5)))
+
+            ' Once the office is chosen, the main window raises the low-stock window.
+            AlAbrir = Sub(f) If TypeOf f Is frmSelOficina Then f.Close()
+            bMuestraVentanaOficinas = True
+            Llama(mdi, "tmrVentanaOficinas_Tick", Nothing, EventArgs.Empty)
+            Dim aviso As frmAlertaBoletos = mdi.MdiChildren.OfType(Of frmAlertaBoletos)().Single()
+            Assert.Equal("TKTT - RESTANTES: 5", CType(M(aviso, "tvAts"), TreeView).Nodes(0).Text)
+            Assert.Empty(Errores)
+        Finally
+            bMuestraVentanaOficinas = False
+            Ejecuta("DELETE FROM tsr_reporte_boleto WHERE iata = '9999901'")
+            Ejecuta("DELETE FROM tsr_dotacion_boleto WHERE iata = '9999901'")
+            Ejecuta("DELETE FROM tsr_iata WHERE iata = '9999901'")
+            Ejecuta("UPDATE tsr_tipo_boleto SET tipbol_alerta = 0, tipbol_alerta_boletos = 0 WHERE tipbol_tipo = 'TKTT'")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CodigoDeAerolineaGuardadoYListado()
+        Sesion()
+        Try
+            Dim mdi As mdiTalviVo = Principal()
+            Dim codigos As frmCodigosBSP = Abre(Of frmCodigosBSP)(mdi, "tsmiDirectorioCodigoIATA_Click")
+            AlAbrirUna(Of frmCodigosBSPMod)(
+                Sub(f)
+                    CType(M(f, "txtCodigo"), TextBox).Text = "Z99"
+                    CType(M(f, "txtClaveLA"), TextBox).Text = "ZZ"
+                    CType(M(f, "txtDescripcion"), TextBox).Text = "AEROLINEA DE PRUEBA"
+                    Respuesta = DialogResult.Yes
+                    Clic(f, "tsbGuardarCerrar")
+                End Sub)
+            Clic(codigos, "tsbNew")
+            Dim fila As Integer = Columna(M(codigos, "fgCat"), 0).IndexOf("Z99") + 1
+            Assert.True(fila > 0, String.Join(" | ", Mensajes))
+            Assert.Equal("AEROLINEA DE PRUEBA", CStr(M(codigos, "fgCat").GetData(fila, 2)))
+            Assert.Empty(Errores)
+        Finally
+            Ejecuta("DELETE FROM tsr_codigo_bsp WHERE codbsp_codigo = 'Z99'")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CodigoDeAerolineaSinDescripcionSeRechaza()
+        Sesion()
+        Try
+            Dim mdi As mdiTalviVo = Principal()
+            Dim codigos As frmCodigosBSP = Abre(Of frmCodigosBSP)(mdi, "tsmiDirectorioCodigoIATA_Click")
+            Dim abierta As Boolean
+            AlAbrirUna(Of frmCodigosBSPMod)(
+                Sub(f)
+                    CType(M(f, "txtCodigo"), TextBox).Text = "Z98"
+                    CType(M(f, "txtClaveLA"), TextBox).Text = "ZZ"
+                    Respuesta = DialogResult.Yes
+                    Clic(f, "tsbGuardarCerrar")
+                    abierta = f.Visible
+                    f.Close()
+                End Sub)
+            Clic(codigos, "tsbNew")
+            Assert.True(abierta)
+            Assert.Contains("Falta especificar la descripción.", Mensajes)
+            Assert.Equal(0, Consulta("SELECT codbsp_codigo FROM tsr_codigo_bsp WHERE codbsp_codigo = 'Z98'").Rows.Count)
+        Finally
+            Ejecuta("DELETE FROM tsr_codigo_bsp WHERE codbsp_codigo = 'Z98'")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub IataGuardadaYListada()
+        Sesion()
+        Try
+            ' As frmIatas adds a licensed IATA: number and country only.
+            Ejecuta("INSERT INTO tsr_iata (iata, iata_pais) VALUES ('9999902', 'MEXICO')")
+            Dim mdi As mdiTalviVo = Principal()
+            Dim iatas As frmDirIatas = Abre(Of frmDirIatas)(mdi, "tsmiDirectorioIATAS_Click")
+            Clic(iatas, "tsbFiltrar")
+            Dim fila As Integer = Columna(M(iatas, "fgCat"), 0).IndexOf("9999902") + 1
+            Assert.True(fila > 0)
+            Dim leida As String = Nothing
+            AlAbrirUna(Of frmDirIatasMod)(
+                Sub(f)
+                    leida = CType(M(f, "txtIata"), TextBox).Text
+                    CType(M(f, "txtIataRS"), TextBox).Text = "AGENCIA IATA DE PRUEBA"
+                    CType(M(f, "txtIataCC"), TextBox).Text = "CC-01"
+                    Respuesta = DialogResult.Yes
+                    Clic(f, "tsbGuardarCerrar")
+                End Sub)
+            M(iatas, "fgCat").Row = fila
+            Clic(iatas, "tsbEdit")
+            Assert.Equal("9999902", leida)
+            Assert.Equal("AGENCIA IATA DE PRUEBA", CStr(M(iatas, "fgCat").GetData(fila, 1)))
+            Assert.Equal("CC-01", CStr(M(iatas, "fgCat").GetData(fila, 2)))
+            Assert.Empty(Errores)
+            Assert.DoesNotContain(Mensajes, Function(x) x.StartsWith("Ocurrió"))
+        Finally
+            Ejecuta("DELETE FROM tsr_iata WHERE iata = '9999902'")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OficinaGuardadaConPaisEstadoYCiudad()
+        Sesion()
+        Try
+            Dim mdi As mdiTalviVo = Principal()
+            ' The entry itself, as Seguridad › Oficinas now joins it.
+            CType(M(mdi, "tsmiOficinas"), ToolStripItem).PerformClick()
+            Espera(100)
+            Dim oficinas As frmOficinas = mdi.MdiChildren.OfType(Of frmOficinas)().Single()
+            AlAbrirUna(Of frmOficinasMod)(
+                Sub(f)
+                    CType(M(f, "txtNomComer"), TextBox).Text = "OFICINA DE PRUEBA"
+                    CType(M(f, "cmbPais"), ComboBox).SelectedValue = "MX"
+                    CType(M(f, "cmbEdo"), ComboBox).SelectedValue = "CMX"
+                    CType(M(f, "cmbCd"), ComboBox).SelectedValue = "1"
+                    Respuesta = DialogResult.Yes
+                    Clic(f, "tsbGuardarCerrar")
+                End Sub)
+            Clic(oficinas, "tsbNew")
+            Assert.Contains("OFICINA DE PRUEBA", Columna(M(oficinas, "fgCat"), 1))
+            Dim suc = Consulta("SELECT pais_id, edo_id, cd_id FROM sucursal WHERE suc_nombre_comercial = 'OFICINA DE PRUEBA'")
+            Assert.Equal({"MX", "CMX", "1"}, {CStr(suc.Rows(0)(0)), CStr(suc.Rows(0)(1)), CStr(suc.Rows(0)(2))})
+            Assert.Empty(Errores)
+        Finally
+            Ejecuta("DELETE FROM sucursal WHERE suc_nombre_comercial = 'OFICINA DE PRUEBA'")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CambioDeIdiomaGuardado()
+        Sesion()
+        Try
+            Dim mdi As mdiTalviVo = Principal()
+            Dim idioma As frmIdioma = Abre(Of frmIdioma)(mdi, "tsmiCambiarIdioma_Click")
+            CType(M(idioma, "rbIng"), RadioButton).Checked = True
+            Clic(idioma, "tsbCambiar")
+            Assert.Equal(2, intIdioma)
+            Assert.Equal("2", GetSetting("ANT", strLlave, "IDIOMA", ""))
+        Finally
+            intIdioma = 1
+            DeleteSetting("ANT", strLlave)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ConfiguracionRechazaLaClaveEquivocada()
+        Sesion()
+        Dim mdi As mdiTalviVo = Principal()
+        Dim seguia As Boolean
+        AlAbrirUna(Of frmConfiguracionAcceso)(
+            Sub(f)
+                CType(M(f, "txtConfiguracion"), TextBox).Text = "equivocada"
+                CType(M(f, "btnEntrar"), Button).PerformClick()
+                seguia = f.Visible AndAlso f.DialogResult = DialogResult.None
+                f.Close()
+            End Sub)
+        Llama(mdi, "tsmiConfiguracion_Click", Nothing, EventArgs.Empty)
+        Assert.True(seguia)
+        Assert.Empty(mdi.MdiChildren.OfType(Of frmConfiguracion)())
+    End Sub
+
+    <Fact>
+    Public Sub SinServidorDelFabricanteAcercaDeNoticiasYActualizacionTerminan()
+        Sesion()
+        Dim mdi As mdiTalviVo = Principal()
+        Llama(mdi, "miAcerca_Click", Nothing, EventArgs.Empty)
+        Espera(100)
+        Dim acerca As frmAcercaDe = Application.OpenForms.OfType(Of frmAcercaDe)().Single()
+        Dim info As String = CType(M(acerca, "txtInfo"), TextBox).Text
+        Assert.Contains("Licenciado a: AGENCIA DE VIAJES", info)
+        Assert.Contains("Código del producto: XXXXXX XXXXXX XXXXXX", info)
+        acerca.Close()
+
+        Dim noticias As New frmzalrovo With {.MdiParent = mdi}
+        noticias.Show()
+        Assert.False(CType(M(noticias, "wbInicio"), Control).Visible)
+
+        ' The update run: no rows to apply, and the splash lets the options open again.
+        bActualizando = True
+        Dim aviso As New frmActualizando()
+        aviso.Show()
+        CType(M(mdi, "bgwUpdate"), ComponentModel.BackgroundWorker).RunWorkerAsync()
+        Dim fin As Date = Now.AddSeconds(60)
+        Do While (bActualizando OrElse Not aviso.IsDisposed) AndAlso Now < fin
+            Espera(200)
+        Loop
+        Assert.False(bActualizando)
+        Assert.True(aviso.IsDisposed)
+        Assert.True(bPermiteAccesoOpciones)
+        Assert.Empty(Errores)
+        Assert.Empty(Mensajes)
+    End Sub
+End Class
