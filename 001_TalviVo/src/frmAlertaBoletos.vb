@@ -54,24 +54,23 @@ Public Class frmAlertaBoletos
             'Se crea el query que obtendrá las alertas necesarias para llenar el TreeView de Alerta de Boletos
             Dim myQuery As String = "SELECT "
             myQuery += "b.tipbol_tipo, "
-            ' Each matched report subtracts its range size from the allotment size; allotment
-            ' 1001-1100 with report 1001-1020 gives 100 - 20 = 80.
-            myQuery += "SUM(((b.dotbol_numero_termina - b.dotbol_numero_inicia) + 1) - ((a.repbol_numero_termina - a.repbol_numero_inicia) + 1)) AS restantes "
+            ' Each allotment's size less the reports of its IATA that start inside it, as frmDotBol counts them;
+            ' allotment 1001-1100 with reports 1001-1020 and 1021-1030 gives 100 - 30 = 70 (joining the
+            ' reports row by row counted the allotment once per report).
+            Dim strRestantes As String = "SUM(((b.dotbol_numero_termina - b.dotbol_numero_inicia) + 1) - ISNULL((SELECT SUM((a.repbol_numero_termina - a.repbol_numero_inicia) + 1) FROM tsr_reporte_boleto a WHERE a.iata = b.iata AND a.repbol_numero_inicia BETWEEN b.dotbol_numero_inicia AND b.dotbol_numero_termina), 0))"
+            myQuery += strRestantes & " AS restantes "
             myQuery += "FROM "
-            myQuery += "tsr_reporte_boleto a, "
             myQuery += "tsr_dotacion_boleto b, "
             myQuery += "tsr_tipo_boleto c "
             myQuery += "WHERE "
             myQuery += "b.tipbol_tipo = c.tipbol_tipo AND "
-            ' A report is matched to the allotment whose range contains its starting number.
-            myQuery += "a.repbol_numero_inicia BETWEEN b.dotbol_numero_inicia AND b.dotbol_numero_termina AND "
             myQuery += "c.tipbol_alerta = 1 "
             myQuery += "GROUP BY "
             myQuery += "b.tipbol_tipo, "
             ' Grouping on the alert level lets the HAVING clause compare the sum against it.
             myQuery += "c.tipbol_alerta_boletos "
             myQuery += "HAVING "
-            myQuery += "SUM(((b.dotbol_numero_termina - b.dotbol_numero_inicia) + 1) - ((a.repbol_numero_termina - a.repbol_numero_inicia) + 1)) <= c.tipbol_alerta_boletos "
+            myQuery += strRestantes & " <= c.tipbol_alerta_boletos "
 
             'Se anexa el query al command
             myCommand.CommandText = myQuery

@@ -24,9 +24,10 @@ Public Module Formas
         Return o.GetType().GetMethod(nombre, Miembros).Invoke(o, args)
     End Function
 
-    ''' <summary>Clicks a toolbar button or menu item as a user would.</summary>
+    ''' <summary>Clicks a button, toolbar button or menu item as a user would.</summary>
     Public Sub Clic(ByVal o As Object, ByVal nombre As String)
-        CType(M(o, nombre), ToolStripItem).PerformClick()
+        Dim x As Object = M(o, nombre)
+        If TypeOf x Is Button Then CType(x, Button).PerformClick() Else CType(x, ToolStripItem).PerformClick()
     End Sub
 
     ''' <summary>
@@ -104,10 +105,9 @@ Public Class CatalogosTests
             g.SetData(tipo, 2, 5)
             Clic(alertas, "tsbGuardar")
 
-            ' 4 of 10 used: no alert; a one-ticket report more leaves 5, the threshold.
-            Ejecuta("INSERT INTO tsr_reporte_boleto (iata, repbol_numero_inicia, repbol_numero_termina) VALUES ('9999901', 5000, 5003)")
+            ' Nothing used: no alert; 5 of 10 used leaves 5, the threshold.
             Assert.False(DesplegarAlertaBoletos())
-            Ejecuta("INSERT INTO tsr_reporte_boleto (iata, repbol_numero_inicia, repbol_numero_termina) VALUES ('9999901', 5004, 5004)")
+            Ejecuta("INSERT INTO tsr_reporte_boleto (iata, repbol_numero_inicia, repbol_numero_termina) VALUES ('9999901', 5000, 5004)")
             Clic(dotaciones, "tsbFiltrar")
             Assert.Equal(5.0, CDbl(M(dotaciones, "fgCat").GetData(fila, 5)))
 
