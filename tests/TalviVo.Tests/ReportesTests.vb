@@ -54,7 +54,7 @@ Public Class ReportesTests
 
     ''' <summary>Opens Reportes as the menu does, with only the seeded IATA checked, and returns the window it shows.</summary>
     Private Shared Function AbreReportes() As frmReportes
-        Dim mdi = VentanaPrincipal()
+        Dim mdi = Principal()
         Llama(mdi, "tsmiReportes_Click", mdi, EventArgs.Empty)
         Espera(300)
         Dim frm = mdi.MdiChildren.OfType(Of frmReportes)().Single()
@@ -67,22 +67,6 @@ Public Class ReportesTests
             End If
         Next
         Return frm
-    End Function
-
-    ''' <summary>
-    ''' The main window shown, as after the login. Its Load (the licence check and the company list) is what Sesion()
-    ''' stands for, so it is not run here; a child window only loads once its MDI parent is shown.
-    ''' </summary>
-    Private Shared Function VentanaPrincipal() As mdiTalviVo
-        Dim mdi As New mdiTalviVo()
-        Dim eventos = CType(GetType(System.ComponentModel.Component).GetProperty("Events", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(mdi), System.ComponentModel.EventHandlerList)
-        Dim clave = GetType(Form).GetField("LoadEvent", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
-        eventos.RemoveHandler(clave, eventos(clave))
-        ' Mono lays the MDI client of an AutoSize form out at 1x1 pixel, which leaves every child window (and the
-        ' chart drawn in it) without room; the designer's AutoSize is turned off here until mdiTalviVo is mended.
-        mdi.AutoSize = False
-        mdi.Show()
-        Return mdi
     End Function
 
     ''' <summary>Clicks the report's node in the tree and then Ver Reporte.</summary>
