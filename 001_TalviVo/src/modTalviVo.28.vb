@@ -124,21 +124,20 @@ Partial Module modTalviVo
             Dim strSql As String
             strSql = "SELECT COUNT(*) "
             strSql = strSql & "FROM "
-            strSql = strSql & "tsr_reporte_boleto a, "
             strSql = strSql & "tsr_dotacion_boleto b, "
             strSql = strSql & "tsr_tipo_boleto c "
             strSql = strSql & "WHERE "
             strSql = strSql & "b.tipbol_tipo = c.tipbol_tipo AND "
-            strSql = strSql & "a.repbol_numero_inicia BETWEEN b.dotbol_numero_inicia AND b.dotbol_numero_termina AND "
             strSql = strSql & "c.tipbol_alerta = 1 "
             strSql = strSql & "GROUP BY "
             strSql = strSql & "b.tipbol_tipo, "
             strSql = strSql & "c.tipbol_alerta_boletos "
             strSql = strSql & "HAVING "
-            ' Remaining stock is the allocation size minus the reported range size, with both ends
-            ' inclusive. An allocation of 1000–1999 (1000 tickets) with 1000–1099 reported (100)
-            ' leaves 900, and that alerts if tipbol_alerta_boletos is 900 or more.
-            strSql = strSql & "SUM(((b.dotbol_numero_termina - b.dotbol_numero_inicia) + 1) - ((a.repbol_numero_termina - a.repbol_numero_inicia) + 1)) <= c.tipbol_alerta_boletos "
+            ' Remaining stock is each allocation's size less the reports of its IATA that start inside it,
+            ' both ends inclusive, as frmAlertaBoletos counts it: an allocation of 1000–1999 (1000 tickets)
+            ' with 1000–1099 and 1100–1199 reported leaves 800 (joining the reports row by row counted the
+            ' allocation once per report).
+            strSql = strSql & "SUM(((b.dotbol_numero_termina - b.dotbol_numero_inicia) + 1) - ISNULL((SELECT SUM((a.repbol_numero_termina - a.repbol_numero_inicia) + 1) FROM tsr_reporte_boleto a WHERE a.iata = b.iata AND a.repbol_numero_inicia BETWEEN b.dotbol_numero_inicia AND b.dotbol_numero_termina), 0)) <= c.tipbol_alerta_boletos "
             CmdDB.CommandText = strSql
             Try
                 ' With GROUP BY, ExecuteScalar reads the count of the first qualifying group, not

@@ -105,9 +105,10 @@ Public Class CatalogosTests
             g.SetData(tipo, 2, 5)
             Clic(alertas, "tsbGuardar")
 
-            ' Nothing used: no alert; 5 of 10 used leaves 5, the threshold.
+            ' Nothing used: no alert; 5 of 10 used, in two reports, leaves 5, the threshold.
             Assert.False(DesplegarAlertaBoletos())
-            Ejecuta("INSERT INTO tsr_reporte_boleto (iata, repbol_numero_inicia, repbol_numero_termina) VALUES ('9999901', 5000, 5004)")
+            Ejecuta("INSERT INTO tsr_reporte_boleto (iata, repbol_numero_inicia, repbol_numero_termina) VALUES ('9999901', 5000, 5002)")
+            Ejecuta("INSERT INTO tsr_reporte_boleto (iata, repbol_numero_inicia, repbol_numero_termina) VALUES ('9999901', 5003, 5004)")
             Clic(dotaciones, "tsbFiltrar")
             Assert.Equal(5.0, CDbl(M(dotaciones, "fgCat").GetData(fila, 5)))
 
