@@ -17,4 +17,44 @@ Public Class MenuTests
         For Each f In mdi.MdiChildren : f.Close() : Next
         mdi.Dispose()
     End Sub
+
+    <Fact>
+    Public Sub CadaEntradaDelMenuAbreSuVentana()
+        Sesion()
+        Dim abiertas As New List(Of String)
+        AlAbrir = Sub(f)
+                      abiertas.Add(f.GetType().Name)
+                      f.Close()
+                  End Sub
+        Dim mdi As mdiTalviVo = Principal()
+        ' Entries that open no window of the program: leaving, the search strip, the installer's update service, and
+        ' the change of company (a new login over the open session).
+        Dim sinVentana = {"miSalir", "tsmiBuscar", "tsmiBuscarAct", "tsmiCambiarRazonSocial"}
+        Dim faltan As New List(Of String), probadas As Integer
+        For Each menu As MenuStrip In mdi.nbMenu.Panels.Cast(Of Control)().SelectMany(Function(p) p.Controls.OfType(Of MenuStrip)())
+            For Each item In Entradas(menu.Items).Where(Function(i) i.DropDownItems.Count = 0 AndAlso Not sinVentana.Contains(i.Name))
+                Dim antes = Application.OpenForms.Count + abiertas.Count
+                probadas += 1
+                item.PerformClick()
+                Espera(100)
+                If Application.OpenForms.Count + abiertas.Count = antes Then faltan.Add(item.Name)
+                For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x IsNot mdi AndAlso x.GetType().Name <> "frmzalrovo").ToList()
+                    f.Close()
+                Next
+            Next
+        Next
+        Assert.True(probadas >= 30, probadas & " entradas")
+        Assert.True(faltan.Count = 0, "sin ventana: " & String.Join(", ", faltan))
+        Assert.True(Errores.Count = 0, String.Join(vbLf, Errores))
+        mdi.Close()
+    End Sub
+
+    Private Shared Function Entradas(ByVal items As ToolStripItemCollection) As IEnumerable(Of ToolStripMenuItem)
+        Dim lista As New List(Of ToolStripMenuItem)
+        For Each i In items.OfType(Of ToolStripMenuItem)()
+            lista.Add(i)
+            lista.AddRange(Entradas(i.DropDownItems))
+        Next
+        Return lista
+    End Function
 End Class
