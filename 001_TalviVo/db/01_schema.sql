@@ -643,8 +643,12 @@ CREATE TABLE usuario (
     usr_telefono                     varchar(255)
 );
 
+-- A user's web sites with their login, as frmSitiosWeb keeps them (frmUsuarios deletes them with the user).
 CREATE TABLE usuario_sitio_web (
-    usr_id                           varchar(15)
+    usr_id                           varchar(15),
+    usw_url                          varchar(255),
+    usw_usuario                      varchar(100),
+    usw_password                     varchar(100)
 );
 
 -- Names the program uses next to the tsr_ tables (conciliacion in frmConciliacion.5, conciliacion_bsp in

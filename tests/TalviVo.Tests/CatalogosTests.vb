@@ -301,4 +301,24 @@ Public Class CatalogosTests
         Assert.Empty(Errores)
         Assert.Empty(Mensajes)
     End Sub
+
+    <Fact>
+    Public Sub SitioWebGuardadoSeListaAlVolverAAbrir()
+        Sesion()
+        Try
+            Dim mdi As mdiTalviVo = Principal()
+            Dim sitios As frmSitiosWeb = Abre(Of frmSitiosWeb)(mdi, "tsmiSitiosWeb_Click")
+            sitios.tsbNuevo.PerformClick()
+            sitios.cmbUrl.Text = "https://agencia.example/prueba"
+            sitios.txtUsuario.Text = "agente"
+            sitios.tsbGuardar.PerformClick()
+            sitios.Close()
+            sitios = Abre(Of frmSitiosWeb)(mdi, "tsmiSitiosWeb_Click")
+            Dim urls = sitios.lstSitios.Items.Cast(Of DataRowView)().Select(Function(r) CStr(r("usw_url"))).ToList()
+            Assert.True(urls.Contains("https://agencia.example/prueba"), String.Join(" | ", Mensajes))
+            mdi.Close()
+        Finally
+            Ejecuta("DELETE FROM usuario_sitio_web WHERE usr_id = 'ADMIN'")
+        End Try
+    End Sub
 End Class
