@@ -112,109 +112,6 @@ BEGIN
     RETURN 1;
 END $$;
 
--- InsertaBSPConsolid: the same for consolidator files, which also send the reservation record (conbsp_record).
-CREATE FUNCTION insertabspconsolid(
-    concil_id double precision DEFAULT NULL,
-    conbsp_boleto double precision DEFAULT 0,
-    conbsp_codigo varchar(255) DEFAULT '',
-    conbsp_comision double precision DEFAULT 0,
-    conbsp_concil_cant integer DEFAULT 0,
-    conbsp_concil_num integer DEFAULT 0,
-    conbsp_contado double precision DEFAULT 0,
-    conbsp_credito double precision DEFAULT 0,
-    conbsp_cupon varchar(255) DEFAULT '',
-    conbsp_digito integer DEFAULT 0,
-    conbsp_domint varchar(255) DEFAULT '',
-    conbsp_estatus varchar(255) DEFAULT '',
-    conbsp_fecha_emision timestamp DEFAULT NULL,
-    conbsp_gto_anulacion double precision DEFAULT 0,
-    conbsp_id integer DEFAULT 0,
-    conbsp_impuesto_credito integer DEFAULT 0,
-    conbsp_impuestos double precision DEFAULT 0,
-    conbsp_iva_comision double precision DEFAULT 0,
-    conbsp_marcar integer DEFAULT 0,
-    conbsp_neto double precision DEFAULT 0,
-    conbsp_numfac double precision DEFAULT 0,
-    conbsp_observaciones varchar(255) DEFAULT '',
-    conbsp_otro_dos double precision DEFAULT 0,
-    conbsp_otro_tres double precision DEFAULT 0,
-    conbsp_otro_uno double precision DEFAULT 0,
-    conbsp_pagina integer DEFAULT 0,
-    conbsp_pct_comision double precision DEFAULT 0,
-    conbsp_record varchar(255) DEFAULT '',
-    conbsp_seriefac varchar(255) DEFAULT '',
-    conbsp_tarjeta varchar(255) DEFAULT '',
-    conbsp_tipo_boleto varchar(255) DEFAULT ''
-) RETURNS integer LANGUAGE plpgsql AS $$
-BEGIN
-    INSERT INTO tsr_conciliacion_bsp (
-        concil_id,
-        conbsp_boleto,
-        conbsp_codigo,
-        conbsp_comision,
-        conbsp_concil_cant,
-        conbsp_concil_num,
-        conbsp_contado,
-        conbsp_credito,
-        conbsp_cupon,
-        conbsp_digito,
-        conbsp_domint,
-        conbsp_estatus,
-        conbsp_fecha_emision,
-        conbsp_gto_anulacion,
-        conbsp_id,
-        conbsp_impuesto_credito,
-        conbsp_impuestos,
-        conbsp_iva_comision,
-        conbsp_marcar,
-        conbsp_neto,
-        conbsp_numfac,
-        conbsp_observaciones,
-        conbsp_otro_dos,
-        conbsp_otro_tres,
-        conbsp_otro_uno,
-        conbsp_pagina,
-        conbsp_pct_comision,
-        conbsp_record,
-        conbsp_seriefac,
-        conbsp_tarjeta,
-        conbsp_tipo_boleto
-    ) VALUES (
-        insertabspconsolid.concil_id,
-        insertabspconsolid.conbsp_boleto,
-        insertabspconsolid.conbsp_codigo,
-        insertabspconsolid.conbsp_comision,
-        insertabspconsolid.conbsp_concil_cant,
-        insertabspconsolid.conbsp_concil_num,
-        insertabspconsolid.conbsp_contado,
-        insertabspconsolid.conbsp_credito,
-        insertabspconsolid.conbsp_cupon,
-        insertabspconsolid.conbsp_digito,
-        insertabspconsolid.conbsp_domint,
-        insertabspconsolid.conbsp_estatus,
-        insertabspconsolid.conbsp_fecha_emision,
-        insertabspconsolid.conbsp_gto_anulacion,
-        insertabspconsolid.conbsp_id,
-        insertabspconsolid.conbsp_impuesto_credito,
-        insertabspconsolid.conbsp_impuestos,
-        insertabspconsolid.conbsp_iva_comision,
-        insertabspconsolid.conbsp_marcar,
-        insertabspconsolid.conbsp_neto,
-        insertabspconsolid.conbsp_numfac,
-        insertabspconsolid.conbsp_observaciones,
-        insertabspconsolid.conbsp_otro_dos,
-        insertabspconsolid.conbsp_otro_tres,
-        insertabspconsolid.conbsp_otro_uno,
-        insertabspconsolid.conbsp_pagina,
-        insertabspconsolid.conbsp_pct_comision,
-        insertabspconsolid.conbsp_record,
-        insertabspconsolid.conbsp_seriefac,
-        insertabspconsolid.conbsp_tarjeta,
-        insertabspconsolid.conbsp_tipo_boleto
-    );
-    RETURN 1;
-END $$;
-
 -- InsertaBO: one back-office line of reconciliation concil_id.
 CREATE FUNCTION insertabo(
     concil_id double precision DEFAULT NULL,
@@ -306,95 +203,15 @@ BEGIN
     RETURN 1;
 END $$;
 
--- InsertaBOConsolid: the same for the consolidator load (frmCaptura.10).
-CREATE FUNCTION insertaboconsolid(
-    concil_id double precision DEFAULT NULL,
-    conbo_boleto double precision DEFAULT 0,
-    conbo_boleto_iwpro varchar(255) DEFAULT '',
-    conbo_codigo varchar(255) DEFAULT '',
-    conbo_comision double precision DEFAULT 0,
-    conbo_concil_cant double precision DEFAULT 0,
-    conbo_concil_num double precision DEFAULT 0,
-    conbo_contado double precision DEFAULT 0,
-    conbo_credito double precision DEFAULT 0,
-    conbo_domint varchar(255) DEFAULT '',
-    conbo_estatus varchar(255) DEFAULT '',
-    conbo_fecha_emision timestamp DEFAULT NULL,
-    conbo_id integer DEFAULT 0,
-    conbo_impuestos double precision DEFAULT 0,
-    conbo_iva_comision double precision DEFAULT 0,
-    conbo_marcar double precision DEFAULT 0,
-    conbo_neto double precision DEFAULT 0,
-    conbo_numfac double precision DEFAULT 0,
-    conbo_observaciones varchar(255) DEFAULT '',
-    conbo_otro_dos double precision DEFAULT 0,
-    conbo_otro_tres double precision DEFAULT 0,
-    conbo_otro_uno double precision DEFAULT 0,
-    conbo_pct_comision double precision DEFAULT 0,
-    conbo_record varchar(255) DEFAULT '',
-    conbo_ruta varchar(255) DEFAULT '',
-    conbo_seriefac varchar(255) DEFAULT '',
-    conbo_tarjeta varchar(255) DEFAULT ''
-) RETURNS integer LANGUAGE plpgsql AS $$
+-- InsertaBSPConsolid and InsertaBOConsolid (the consolidator loads, frmCaptura.8/.10) send the same parameters and
+-- write the same row: each is its twin above under the program's second name.
+DO $$
+DECLARE
+    par record;
 BEGIN
-    INSERT INTO tsr_conciliacion_backoffice (
-        concil_id,
-        conbo_boleto,
-        conbo_boleto_iwpro,
-        conbo_codigo,
-        conbo_comision,
-        conbo_concil_cant,
-        conbo_concil_num,
-        conbo_contado,
-        conbo_credito,
-        conbo_domint,
-        conbo_estatus,
-        conbo_fecha_emision,
-        conbo_id,
-        conbo_impuestos,
-        conbo_iva_comision,
-        conbo_marcar,
-        conbo_neto,
-        conbo_numfac,
-        conbo_observaciones,
-        conbo_otro_dos,
-        conbo_otro_tres,
-        conbo_otro_uno,
-        conbo_pct_comision,
-        conbo_record,
-        conbo_ruta,
-        conbo_seriefac,
-        conbo_tarjeta
-    ) VALUES (
-        insertaboconsolid.concil_id,
-        insertaboconsolid.conbo_boleto,
-        insertaboconsolid.conbo_boleto_iwpro,
-        insertaboconsolid.conbo_codigo,
-        insertaboconsolid.conbo_comision,
-        insertaboconsolid.conbo_concil_cant,
-        insertaboconsolid.conbo_concil_num,
-        insertaboconsolid.conbo_contado,
-        insertaboconsolid.conbo_credito,
-        insertaboconsolid.conbo_domint,
-        insertaboconsolid.conbo_estatus,
-        insertaboconsolid.conbo_fecha_emision,
-        insertaboconsolid.conbo_id,
-        insertaboconsolid.conbo_impuestos,
-        insertaboconsolid.conbo_iva_comision,
-        insertaboconsolid.conbo_marcar,
-        insertaboconsolid.conbo_neto,
-        insertaboconsolid.conbo_numfac,
-        insertaboconsolid.conbo_observaciones,
-        insertaboconsolid.conbo_otro_dos,
-        insertaboconsolid.conbo_otro_tres,
-        insertaboconsolid.conbo_otro_uno,
-        insertaboconsolid.conbo_pct_comision,
-        insertaboconsolid.conbo_record,
-        insertaboconsolid.conbo_ruta,
-        insertaboconsolid.conbo_seriefac,
-        insertaboconsolid.conbo_tarjeta
-    );
-    RETURN 1;
+    FOR par IN SELECT * FROM (VALUES ('insertabsp', 'insertabspconsolid'), ('insertabo', 'insertaboconsolid')) v (de, a) LOOP
+        EXECUTE replace(pg_get_functiondef(par.de::regproc), par.de, par.a);
+    END LOOP;
 END $$;
 
 -- GeneraFacturaComisionBSP: one back-office invoice (documento + documento_servicio) in office sucid,
@@ -445,208 +262,6 @@ END $$;
 --   ARG        only tickets recorded in Argentine pesos (ARS) in tsr_informacion_adicional_argentina_bsp/_bo;
 --              ARGDolares the same in dollars (USD);
 --   BSP / BO   tickets of one side not marked reconciled with no ticket of the same number on the other side.
-
-CREATE FUNCTION tsr_sconcil_todos(p_usrid varchar, p_fecini timestamp, p_fecfin timestamp,
-                                   p_cc boolean, p_moneda varchar)
-RETURNS TABLE (
-    concil_id integer,
-    conbsp_boleto numeric(18,0),
-    conbsp_codigo varchar(255),
-    conbsp_comision numeric(18,2),
-    conbsp_concil_cant integer,
-    conbsp_concil_num integer,
-    conbsp_contado numeric(18,2),
-    conbsp_credito numeric(18,2),
-    conbsp_cupon varchar(255),
-    conbsp_digito integer,
-    conbsp_domint varchar(255),
-    conbsp_estatus varchar(255),
-    conbsp_fecha_emision timestamp,
-    conbsp_gto_anulacion numeric(18,2),
-    conbsp_id integer,
-    conbsp_impuesto_credito integer,
-    conbsp_impuestos numeric(18,2),
-    conbsp_iva_comision numeric(18,2),
-    conbsp_marcar integer,
-    conbsp_neto numeric(18,2),
-    conbsp_numfac numeric(18,0),
-    conbsp_observaciones varchar(255),
-    conbsp_otro_cuatro numeric(18,2),
-    conbsp_otro_dos numeric(18,2),
-    conbsp_otro_tres numeric(18,2),
-    conbsp_otro_uno numeric(18,2),
-    conbsp_pagina integer,
-    conbsp_pct_comision numeric(18,4),
-    conbsp_record varchar(255),
-    conbsp_seriefac varchar(255),
-    conbsp_tarjeta varchar(255),
-    conbsp_tipo_boleto varchar(255),
-    conbo_boleto numeric(18,0),
-    conbo_boleto_iwpro varchar(255),
-    conbo_codigo varchar(255),
-    conbo_comision numeric(18,2),
-    conbo_concil_cant integer,
-    conbo_concil_num integer,
-    conbo_contado numeric(18,2),
-    conbo_credito numeric(18,2),
-    conbo_domint varchar(255),
-    conbo_estatus varchar(255),
-    conbo_fecha_emision timestamp,
-    conbo_id integer,
-    conbo_impuestos numeric(18,2),
-    conbo_iva_comision numeric(18,2),
-    conbo_marcar integer,
-    conbo_neto numeric(18,2),
-    conbo_numfac numeric(18,0),
-    conbo_observaciones varchar(255),
-    conbo_otro_cuatro numeric(18,2),
-    conbo_otro_dos numeric(18,2),
-    conbo_otro_tres numeric(18,2),
-    conbo_otro_uno numeric(18,2),
-    conbo_pct_comision numeric(18,4),
-    conbo_record varchar(255),
-    conbo_ruta varchar(255),
-    conbo_seriefac varchar(255),
-    conbo_tarjeta varchar(255),
-    iaic_agente varchar(255),
-    iaic_poliza varchar(255),
-    conciliado integer
-)
-LANGUAGE plpgsql STABLE AS $$
-#variable_conflict use_column
-BEGIN
-    RETURN QUERY
-    SELECT a.concil_id, a.conbsp_boleto, a.conbsp_codigo, a.conbsp_comision, a.conbsp_concil_cant, a.conbsp_concil_num, a.conbsp_contado, a.conbsp_credito, a.conbsp_cupon, a.conbsp_digito, a.conbsp_domint, a.conbsp_estatus, a.conbsp_fecha_emision, a.conbsp_gto_anulacion, a.conbsp_id, a.conbsp_impuesto_credito, a.conbsp_impuestos, a.conbsp_iva_comision, a.conbsp_marcar, a.conbsp_neto, a.conbsp_numfac, a.conbsp_observaciones, a.conbsp_otro_cuatro, a.conbsp_otro_dos, a.conbsp_otro_tres, a.conbsp_otro_uno, a.conbsp_pagina, a.conbsp_pct_comision, a.conbsp_record, a.conbsp_seriefac, a.conbsp_tarjeta, a.conbsp_tipo_boleto, b.conbo_boleto, b.conbo_boleto_iwpro, b.conbo_codigo, b.conbo_comision, b.conbo_concil_cant, b.conbo_concil_num, b.conbo_contado, b.conbo_credito, b.conbo_domint, b.conbo_estatus, b.conbo_fecha_emision, b.conbo_id, b.conbo_impuestos, b.conbo_iva_comision, b.conbo_marcar, b.conbo_neto, b.conbo_numfac, b.conbo_observaciones, b.conbo_otro_cuatro, b.conbo_otro_dos, b.conbo_otro_tres, b.conbo_otro_uno, b.conbo_pct_comision, b.conbo_record, b.conbo_ruta, b.conbo_seriefac, b.conbo_tarjeta, b.iaic_agente, b.iaic_poliza, x.conciliado
-    FROM tsr_conciliacion_bsp a
-    JOIN tsr_conciliacion_backoffice b ON b.conbo_boleto = a.conbsp_boleto
-    CROSS JOIN LATERAL (SELECT
-        CASE WHEN b.conbo_contado = a.conbsp_contado
-                  AND b.conbo_credito = a.conbsp_credito
-                  AND b.conbo_impuestos = a.conbsp_impuestos
-                  AND (NOT p_cc OR b.conbo_pct_comision = a.conbsp_pct_comision)
-                  AND (p_moneda IS NULL OR b.conbo_otro_uno = a.conbsp_gto_anulacion)
-             THEN 1 ELSE 2 END AS conciliado) x
-    WHERE a.concil_id IN (SELECT q.concil_id FROM tsr_conciliacion_consulta q WHERE q.usr_id = p_usrid)
-      AND b.concil_id IN (SELECT q.concil_id FROM tsr_conciliacion_consulta q WHERE q.usr_id = p_usrid)
-      AND (p_fecini IS NULL
-           OR a.conbsp_fecha_emision BETWEEN p_fecini AND p_fecfin
-           OR b.conbo_fecha_emision BETWEEN p_fecini AND p_fecfin)
-      AND (p_moneda IS NULL
-           OR (EXISTS (SELECT 1 FROM tsr_informacion_adicional_argentina_bsp c
-                        WHERE c.boleto_iata = a.conbsp_boleto AND c.moneda = p_moneda)
-               AND EXISTS (SELECT 1 FROM tsr_informacion_adicional_argentina_bo d
-                            WHERE d.boleto_iata = b.conbo_boleto AND d.moneda = p_moneda)))
-      AND x.conciliado = 2
-      AND NOT ((b.conbo_concil_num = 1 AND b.conbo_concil_cant = 1)
-               OR (a.conbsp_concil_num = 1 AND a.conbsp_concil_cant = 1))
-    ORDER BY a.conbsp_boleto ASC, b.conbo_concil_num DESC, b.conbo_numfac DESC;
-END $$;
-
-CREATE FUNCTION tsr_sconcil_bsp(p_usrid varchar, p_fecini timestamp, p_fecfin timestamp, p_moneda varchar)
-RETURNS TABLE (
-    concil_id integer,
-    conbsp_boleto numeric(18,0),
-    conbsp_codigo varchar(255),
-    conbsp_comision numeric(18,2),
-    conbsp_concil_cant integer,
-    conbsp_concil_num integer,
-    conbsp_contado numeric(18,2),
-    conbsp_credito numeric(18,2),
-    conbsp_cupon varchar(255),
-    conbsp_digito integer,
-    conbsp_domint varchar(255),
-    conbsp_estatus varchar(255),
-    conbsp_fecha_emision timestamp,
-    conbsp_gto_anulacion numeric(18,2),
-    conbsp_id integer,
-    conbsp_impuesto_credito integer,
-    conbsp_impuestos numeric(18,2),
-    conbsp_iva_comision numeric(18,2),
-    conbsp_marcar integer,
-    conbsp_neto numeric(18,2),
-    conbsp_numfac numeric(18,0),
-    conbsp_observaciones varchar(255),
-    conbsp_otro_cuatro numeric(18,2),
-    conbsp_otro_dos numeric(18,2),
-    conbsp_otro_tres numeric(18,2),
-    conbsp_otro_uno numeric(18,2),
-    conbsp_pagina integer,
-    conbsp_pct_comision numeric(18,4),
-    conbsp_record varchar(255),
-    conbsp_seriefac varchar(255),
-    conbsp_tarjeta varchar(255),
-    conbsp_tipo_boleto varchar(255)
-)
-LANGUAGE plpgsql STABLE AS $$
-#variable_conflict use_column
-BEGIN
-    RETURN QUERY
-    SELECT a.concil_id, a.conbsp_boleto, a.conbsp_codigo, a.conbsp_comision, a.conbsp_concil_cant, a.conbsp_concil_num, a.conbsp_contado, a.conbsp_credito, a.conbsp_cupon, a.conbsp_digito, a.conbsp_domint, a.conbsp_estatus, a.conbsp_fecha_emision, a.conbsp_gto_anulacion, a.conbsp_id, a.conbsp_impuesto_credito, a.conbsp_impuestos, a.conbsp_iva_comision, a.conbsp_marcar, a.conbsp_neto, a.conbsp_numfac, a.conbsp_observaciones, a.conbsp_otro_cuatro, a.conbsp_otro_dos, a.conbsp_otro_tres, a.conbsp_otro_uno, a.conbsp_pagina, a.conbsp_pct_comision, a.conbsp_record, a.conbsp_seriefac, a.conbsp_tarjeta, a.conbsp_tipo_boleto
-    FROM tsr_conciliacion_bsp a
-    WHERE a.concil_id IN (SELECT q.concil_id FROM tsr_conciliacion_consulta q WHERE q.usr_id = p_usrid)
-      AND NOT (a.conbsp_concil_num = 1 AND a.conbsp_concil_cant = 1)
-      AND (p_fecini IS NULL OR a.conbsp_fecha_emision BETWEEN p_fecini AND p_fecfin)
-      AND (p_moneda IS NULL
-           OR EXISTS (SELECT 1 FROM tsr_informacion_adicional_argentina_bsp c
-                       WHERE c.boleto_iata = a.conbsp_boleto AND c.moneda = p_moneda))
-      AND NOT EXISTS (SELECT 1 FROM tsr_conciliacion_backoffice b
-                       WHERE b.conbo_boleto = a.conbsp_boleto
-                         AND b.concil_id IN (SELECT q.concil_id FROM tsr_conciliacion_consulta q
-                                              WHERE q.usr_id = p_usrid))
-    ORDER BY a.conbsp_boleto ASC;
-END $$;
-
-CREATE FUNCTION tsr_sconcil_bo(p_usrid varchar, p_fecini timestamp, p_fecfin timestamp, p_moneda varchar)
-RETURNS TABLE (
-    concil_id integer,
-    conbo_boleto numeric(18,0),
-    conbo_boleto_iwpro varchar(255),
-    conbo_codigo varchar(255),
-    conbo_comision numeric(18,2),
-    conbo_concil_cant integer,
-    conbo_concil_num integer,
-    conbo_contado numeric(18,2),
-    conbo_credito numeric(18,2),
-    conbo_domint varchar(255),
-    conbo_estatus varchar(255),
-    conbo_fecha_emision timestamp,
-    conbo_id integer,
-    conbo_impuestos numeric(18,2),
-    conbo_iva_comision numeric(18,2),
-    conbo_marcar integer,
-    conbo_neto numeric(18,2),
-    conbo_numfac numeric(18,0),
-    conbo_observaciones varchar(255),
-    conbo_otro_cuatro numeric(18,2),
-    conbo_otro_dos numeric(18,2),
-    conbo_otro_tres numeric(18,2),
-    conbo_otro_uno numeric(18,2),
-    conbo_pct_comision numeric(18,4),
-    conbo_record varchar(255),
-    conbo_ruta varchar(255),
-    conbo_seriefac varchar(255),
-    conbo_tarjeta varchar(255),
-    iaic_agente varchar(255),
-    iaic_poliza varchar(255)
-)
-LANGUAGE plpgsql STABLE AS $$
-#variable_conflict use_column
-BEGIN
-    RETURN QUERY
-    SELECT b.concil_id, b.conbo_boleto, b.conbo_boleto_iwpro, b.conbo_codigo, b.conbo_comision, b.conbo_concil_cant, b.conbo_concil_num, b.conbo_contado, b.conbo_credito, b.conbo_domint, b.conbo_estatus, b.conbo_fecha_emision, b.conbo_id, b.conbo_impuestos, b.conbo_iva_comision, b.conbo_marcar, b.conbo_neto, b.conbo_numfac, b.conbo_observaciones, b.conbo_otro_cuatro, b.conbo_otro_dos, b.conbo_otro_tres, b.conbo_otro_uno, b.conbo_pct_comision, b.conbo_record, b.conbo_ruta, b.conbo_seriefac, b.conbo_tarjeta, b.iaic_agente, b.iaic_poliza
-    FROM tsr_conciliacion_backoffice b
-    WHERE b.concil_id IN (SELECT q.concil_id FROM tsr_conciliacion_consulta q WHERE q.usr_id = p_usrid)
-      AND NOT (b.conbo_concil_num = 1 AND b.conbo_concil_cant = 1)
-      AND (p_fecini IS NULL OR b.conbo_fecha_emision BETWEEN p_fecini AND p_fecfin)
-      AND (p_moneda IS NULL
-           OR EXISTS (SELECT 1 FROM tsr_informacion_adicional_argentina_bo d
-                       WHERE d.boleto_iata = b.conbo_boleto AND d.moneda = p_moneda))
-      AND NOT EXISTS (SELECT 1 FROM tsr_conciliacion_bsp a
-                       WHERE a.conbsp_boleto = b.conbo_boleto
-                         AND a.concil_id IN (SELECT q.concil_id FROM tsr_conciliacion_consulta q
-                                              WHERE q.usr_id = p_usrid))
-    ORDER BY b.conbo_boleto ASC, b.conbo_numfac DESC;
-END $$;
 
 -- The rows the SConcil* readers return.
 CREATE TYPE tsr_sconcil_todos_fila AS (
@@ -781,6 +396,75 @@ CREATE TYPE tsr_sconcil_bo_fila AS (
     iaic_agente varchar(255),
     iaic_poliza varchar(255)
 );
+
+CREATE FUNCTION tsr_sconcil_todos(p_usrid varchar, p_fecini timestamp, p_fecfin timestamp,
+                                   p_cc boolean, p_moneda varchar)
+RETURNS SETOF tsr_sconcil_todos_fila LANGUAGE plpgsql STABLE AS $$
+BEGIN
+    RETURN QUERY
+    SELECT a.concil_id, a.conbsp_boleto, a.conbsp_codigo, a.conbsp_comision, a.conbsp_concil_cant, a.conbsp_concil_num, a.conbsp_contado, a.conbsp_credito, a.conbsp_cupon, a.conbsp_digito, a.conbsp_domint, a.conbsp_estatus, a.conbsp_fecha_emision, a.conbsp_gto_anulacion, a.conbsp_id, a.conbsp_impuesto_credito, a.conbsp_impuestos, a.conbsp_iva_comision, a.conbsp_marcar, a.conbsp_neto, a.conbsp_numfac, a.conbsp_observaciones, a.conbsp_otro_cuatro, a.conbsp_otro_dos, a.conbsp_otro_tres, a.conbsp_otro_uno, a.conbsp_pagina, a.conbsp_pct_comision, a.conbsp_record, a.conbsp_seriefac, a.conbsp_tarjeta, a.conbsp_tipo_boleto, b.conbo_boleto, b.conbo_boleto_iwpro, b.conbo_codigo, b.conbo_comision, b.conbo_concil_cant, b.conbo_concil_num, b.conbo_contado, b.conbo_credito, b.conbo_domint, b.conbo_estatus, b.conbo_fecha_emision, b.conbo_id, b.conbo_impuestos, b.conbo_iva_comision, b.conbo_marcar, b.conbo_neto, b.conbo_numfac, b.conbo_observaciones, b.conbo_otro_cuatro, b.conbo_otro_dos, b.conbo_otro_tres, b.conbo_otro_uno, b.conbo_pct_comision, b.conbo_record, b.conbo_ruta, b.conbo_seriefac, b.conbo_tarjeta, b.iaic_agente, b.iaic_poliza, x.conciliado
+    FROM tsr_conciliacion_bsp a
+    JOIN tsr_conciliacion_backoffice b ON b.conbo_boleto = a.conbsp_boleto
+    CROSS JOIN LATERAL (SELECT
+        CASE WHEN b.conbo_contado = a.conbsp_contado
+                  AND b.conbo_credito = a.conbsp_credito
+                  AND b.conbo_impuestos = a.conbsp_impuestos
+                  AND (NOT p_cc OR b.conbo_pct_comision = a.conbsp_pct_comision)
+                  AND (p_moneda IS NULL OR b.conbo_otro_uno = a.conbsp_gto_anulacion)
+             THEN 1 ELSE 2 END AS conciliado) x
+    WHERE a.concil_id IN (SELECT q.concil_id FROM tsr_conciliacion_consulta q WHERE q.usr_id = p_usrid)
+      AND b.concil_id IN (SELECT q.concil_id FROM tsr_conciliacion_consulta q WHERE q.usr_id = p_usrid)
+      AND (p_fecini IS NULL
+           OR a.conbsp_fecha_emision BETWEEN p_fecini AND p_fecfin
+           OR b.conbo_fecha_emision BETWEEN p_fecini AND p_fecfin)
+      AND (p_moneda IS NULL
+           OR (EXISTS (SELECT 1 FROM tsr_informacion_adicional_argentina_bsp c
+                        WHERE c.boleto_iata = a.conbsp_boleto AND c.moneda = p_moneda)
+               AND EXISTS (SELECT 1 FROM tsr_informacion_adicional_argentina_bo d
+                            WHERE d.boleto_iata = b.conbo_boleto AND d.moneda = p_moneda)))
+      AND x.conciliado = 2
+      AND NOT ((b.conbo_concil_num = 1 AND b.conbo_concil_cant = 1)
+               OR (a.conbsp_concil_num = 1 AND a.conbsp_concil_cant = 1))
+    ORDER BY a.conbsp_boleto ASC, b.conbo_concil_num DESC, b.conbo_numfac DESC;
+END $$;
+
+CREATE FUNCTION tsr_sconcil_bsp(p_usrid varchar, p_fecini timestamp, p_fecfin timestamp, p_moneda varchar)
+RETURNS SETOF tsr_sconcil_bsp_fila LANGUAGE plpgsql STABLE AS $$
+BEGIN
+    RETURN QUERY
+    SELECT a.concil_id, a.conbsp_boleto, a.conbsp_codigo, a.conbsp_comision, a.conbsp_concil_cant, a.conbsp_concil_num, a.conbsp_contado, a.conbsp_credito, a.conbsp_cupon, a.conbsp_digito, a.conbsp_domint, a.conbsp_estatus, a.conbsp_fecha_emision, a.conbsp_gto_anulacion, a.conbsp_id, a.conbsp_impuesto_credito, a.conbsp_impuestos, a.conbsp_iva_comision, a.conbsp_marcar, a.conbsp_neto, a.conbsp_numfac, a.conbsp_observaciones, a.conbsp_otro_cuatro, a.conbsp_otro_dos, a.conbsp_otro_tres, a.conbsp_otro_uno, a.conbsp_pagina, a.conbsp_pct_comision, a.conbsp_record, a.conbsp_seriefac, a.conbsp_tarjeta, a.conbsp_tipo_boleto
+    FROM tsr_conciliacion_bsp a
+    WHERE a.concil_id IN (SELECT q.concil_id FROM tsr_conciliacion_consulta q WHERE q.usr_id = p_usrid)
+      AND NOT (a.conbsp_concil_num = 1 AND a.conbsp_concil_cant = 1)
+      AND (p_fecini IS NULL OR a.conbsp_fecha_emision BETWEEN p_fecini AND p_fecfin)
+      AND (p_moneda IS NULL
+           OR EXISTS (SELECT 1 FROM tsr_informacion_adicional_argentina_bsp c
+                       WHERE c.boleto_iata = a.conbsp_boleto AND c.moneda = p_moneda))
+      AND NOT EXISTS (SELECT 1 FROM tsr_conciliacion_backoffice b
+                       WHERE b.conbo_boleto = a.conbsp_boleto
+                         AND b.concil_id IN (SELECT q.concil_id FROM tsr_conciliacion_consulta q
+                                              WHERE q.usr_id = p_usrid))
+    ORDER BY a.conbsp_boleto ASC;
+END $$;
+
+CREATE FUNCTION tsr_sconcil_bo(p_usrid varchar, p_fecini timestamp, p_fecfin timestamp, p_moneda varchar)
+RETURNS SETOF tsr_sconcil_bo_fila LANGUAGE plpgsql STABLE AS $$
+BEGIN
+    RETURN QUERY
+    SELECT b.concil_id, b.conbo_boleto, b.conbo_boleto_iwpro, b.conbo_codigo, b.conbo_comision, b.conbo_concil_cant, b.conbo_concil_num, b.conbo_contado, b.conbo_credito, b.conbo_domint, b.conbo_estatus, b.conbo_fecha_emision, b.conbo_id, b.conbo_impuestos, b.conbo_iva_comision, b.conbo_marcar, b.conbo_neto, b.conbo_numfac, b.conbo_observaciones, b.conbo_otro_cuatro, b.conbo_otro_dos, b.conbo_otro_tres, b.conbo_otro_uno, b.conbo_pct_comision, b.conbo_record, b.conbo_ruta, b.conbo_seriefac, b.conbo_tarjeta, b.iaic_agente, b.iaic_poliza
+    FROM tsr_conciliacion_backoffice b
+    WHERE b.concil_id IN (SELECT q.concil_id FROM tsr_conciliacion_consulta q WHERE q.usr_id = p_usrid)
+      AND NOT (b.conbo_concil_num = 1 AND b.conbo_concil_cant = 1)
+      AND (p_fecini IS NULL OR b.conbo_fecha_emision BETWEEN p_fecini AND p_fecfin)
+      AND (p_moneda IS NULL
+           OR EXISTS (SELECT 1 FROM tsr_informacion_adicional_argentina_bo d
+                       WHERE d.boleto_iata = b.conbo_boleto AND d.moneda = p_moneda))
+      AND NOT EXISTS (SELECT 1 FROM tsr_conciliacion_bsp a
+                       WHERE a.conbsp_boleto = b.conbo_boleto
+                         AND a.concil_id IN (SELECT q.concil_id FROM tsr_conciliacion_consulta q
+                                              WHERE q.usr_id = p_usrid))
+    ORDER BY b.conbo_boleto ASC, b.conbo_numfac DESC;
+END $$;
 
 CREATE FUNCTION sconciltodossc(usrid varchar(15) DEFAULT NULL) RETURNS SETOF tsr_sconcil_todos_fila LANGUAGE sql STABLE AS $$
     SELECT * FROM tsr_sconcil_todos(usrid, NULL, NULL, false, NULL)
