@@ -1,12 +1,10 @@
 ' Conciliación (frmConciliacion) as the menu opens it, on a stored period seeded through the import's own writers.
 Imports System.Data.SqlClient
-Imports System.Reflection
 
 Public Class ConciliacionTests
     Private Const Iata As String = "7777771"
     Private Const IdConcil As Integer = 97001
     Private Const IdProveedor As Integer = 9701
-    Private Const Todo As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase
 
 #Region "Preparación"
 
@@ -95,18 +93,8 @@ Public Class ConciliacionTests
 
 #Region "Recorrido de la ventana"
 
-    Private Shared Function Llama(ByVal obj As Object, ByVal nombre As String, ByVal ParamArray args() As Object) As Object
-        Return obj.GetType().GetMethod(nombre, Todo).Invoke(obj, args)
-    End Function
-
-    Private Shared Function Control(Of T)(ByVal obj As Object, ByVal nombre As String) As T
-        Dim p = obj.GetType().GetProperty(nombre, Todo)
-        If p IsNot Nothing Then Return CType(p.GetValue(obj), T)
-        Return CType(obj.GetType().GetField(nombre, Todo).GetValue(obj), T)
-    End Function
-
     Private Shared Function Grid(ByVal frm As Form) As C1.Win.C1FlexGrid.C1FlexGrid
-        Return Control(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "fgCat")
+        Return M(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "fgCat")
     End Function
 
     ''' <summary>Opens Conciliación as the menu does (mdiTalviVo, Conciliación) and returns the window it shows.</summary>
@@ -117,20 +105,10 @@ Public Class ConciliacionTests
         Return mdi.MdiChildren.OfType(Of frmConciliacion)().Single()
     End Function
 
-    ''' <summary>Runs an action once on the first modal dialog of type T, after the watcher's tick that found it.</summary>
-    Private Shared Sub AlAbrirUnaVez(Of T As Form)(ByVal accion As Action(Of T))
-        Dim hecho As Boolean = False
-        AlAbrir = Sub(f)
-                      If hecho OrElse Not TypeOf f Is T Then Return
-                      hecho = True
-                      f.BeginInvoke(New MethodInvoker(Sub() accion(CType(f, T))))
-                  End Sub
-    End Sub
-
     ''' <summary>Seleccionar Info.: frmConsulta with the IATA ticked and the period double-clicked in the listing.</summary>
     Private Shared Sub EligePeriodo(ByVal frm As frmConciliacion)
-        AlAbrirUnaVez(Of frmConsulta)(Sub(f)
-                                         Control(Of TreeView)(f, "tvIata").Nodes.Cast(Of TreeNode)().Single(Function(n) CStr(n.Tag) = Iata).Checked = True
+        AlAbrirUna(Of frmConsulta)(Sub(f)
+                                         M(Of TreeView)(f, "tvIata").Nodes.Cast(Of TreeNode)().Single(Function(n) CStr(n.Tag) = Iata).Checked = True
                                          Dim fg = Grid(f)
                                          For r As Integer = 1 To fg.Rows.Count - 1
                                              If CInt(fg.GetData(r, 5)) = IdConcil Then fg.Row = r
@@ -160,7 +138,7 @@ Public Class ConciliacionTests
 
     ''' <summary>A click on the node of a tree whose Tag is the given value.</summary>
     Private Shared Sub Clic(ByVal frm As Form, ByVal arbol As String, ByVal tag As String)
-        Dim tv = Control(Of TreeView)(frm, arbol)
+        Dim tv = M(Of TreeView)(frm, arbol)
         Dim pila As New Stack(Of TreeNode)(tv.Nodes.Cast(Of TreeNode)())
         Dim nodo As TreeNode = Nothing
         Do While pila.Count > 0 AndAlso nodo Is Nothing
@@ -209,7 +187,7 @@ Public Class ConciliacionTests
     Public Sub ElegirUnPeriodoMuestraSusBoletosBSP()
         Dim frm = PeriodoElegido()
         Try
-            Assert.Equal("PERIODO DE PRUEBA", Control(Of ToolStripItem)(frm, "tslRepNom").Text)
+            Assert.Equal("PERIODO DE PRUEBA", M(Of ToolStripItem)(frm, "tslRepNom").Text)
             Assert.Equal(New Double() {1000000001, 1000000002, 1000000003}, Boletos(frm).ToArray())
             SinErrores()
         Finally
@@ -246,7 +224,7 @@ Public Class ConciliacionTests
             Dim r = Fila(frm, 1000000001)
             Grid(frm).SetData(r, 2, True)
             Grid(frm).SetData(r, 3, "REVISADO")
-            Control(Of ToolStripButton)(frm, "tsbGuardar").PerformClick()
+            M(Of ToolStripButton)(frm, "tsbGuardar").PerformClick()
             Espera(100)
             SinErrores()
             Assert.Equal(1, CInt(Valor("SELECT conbsp_marcar FROM tsr_conciliacion_bsp WHERE concil_id = @p0 AND conbsp_boleto = @p1", IdConcil, 1000000001)))
@@ -270,9 +248,9 @@ Public Class ConciliacionTests
             Ejecuta("INSERT INTO proveedor (prov_id, tiprov_id, prov_codigo_bsp, prov_razon_social) VALUES (@p0, @p0, '139', 'AEROLINEA DE PRUEBA')", IdProveedor)
             Dim filas As Integer = -1
             Respuesta = DialogResult.Yes
-            AlAbrirUnaVez(Of frmFacturasComision)(Sub(f)
-                                                     filas = Control(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgCom").Rows.Count - 1
-                                                     Control(Of ToolStripButton)(f, "tsbGenerarFacturas").PerformClick()
+            AlAbrirUna(Of frmFacturasComision)(Sub(f)
+                                                     filas = M(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgCom").Rows.Count - 1
+                                                     M(Of ToolStripButton)(f, "tsbGenerarFacturas").PerformClick()
                                                      f.Close()
                                                  End Sub)
             Clic(frm, "tvConcil", "15")
@@ -299,11 +277,11 @@ Public Class ConciliacionTests
             Assert.True(r > 0)
             Grid(frm).SetData(r, 7, True)
             Dim enBitacora As Integer = -1
-            AlAbrirUnaVez(Of frmBitacoraAjustes)(Sub(f)
+            AlAbrirUna(Of frmBitacoraAjustes)(Sub(f)
                                                     enBitacora = Grid(f).Rows.Count - 2
                                                     f.Close()
                                                 End Sub)
-            Control(Of ToolStripButton)(frm, "tsbAjustar").PerformClick()
+            M(Of ToolStripButton)(frm, "tsbAjustar").PerformClick()
             SinErrores()
             Assert.Equal(1, enBitacora)
             Dim aj = Consulta("SELECT ajbo_boleto, ajbo_pct_comision_anterior, ajbo_pct_comision_ajustado FROM tsr_ajuste_backoffice WHERE concil_id = @p0", IdConcil)
@@ -326,18 +304,18 @@ Public Class ConciliacionTests
             Ejecuta("UPDATE tsr_conciliacion_backoffice SET conbo_impuestos = 999 WHERE concil_id = @p0 AND conbo_boleto = @p1", IdConcil, 1000000001)
             Respuesta = DialogResult.Yes
             Dim bloqueado As Boolean = False
-            AlAbrirUnaVez(Of frmOtrosAjustes)(Sub(f)
-                                                 Control(Of CheckBox)(f, "chbImpuestos").Checked = True
-                                                 Control(Of CheckBox)(f, "chbComision").Checked = True
-                                                 Control(Of ToolStripButton)(f, "tsbAjustar").PerformClick()
-                                                 Dim bgw = Control(Of System.ComponentModel.BackgroundWorker)(f, "bgwAjustes")
+            AlAbrirUna(Of frmOtrosAjustes)(Sub(f)
+                                                 M(Of CheckBox)(f, "chbImpuestos").Checked = True
+                                                 M(Of CheckBox)(f, "chbComision").Checked = True
+                                                 M(Of ToolStripButton)(f, "tsbAjustar").PerformClick()
+                                                 Dim bgw = M(Of System.ComponentModel.BackgroundWorker)(f, "bgwAjustes")
                                                  Do While bgw.IsBusy
                                                      Espera(50)
                                                  Loop
                                                  Espera(300)
-                                                 Control(Of CheckBox)(f, "chbComision").Checked = False
-                                                 Control(Of CheckBox)(f, "chbComision").Checked = True
-                                                 bloqueado = Not Control(Of CheckBox)(f, "chbComision").Checked
+                                                 M(Of CheckBox)(f, "chbComision").Checked = False
+                                                 M(Of CheckBox)(f, "chbComision").Checked = True
+                                                 bloqueado = Not M(Of CheckBox)(f, "chbComision").Checked
                                                  f.Close()
                                              End Sub)
             Clic(frm, "tvConcil", "14")
@@ -380,10 +358,10 @@ Public Class ConciliacionTests
             Dim antes = fg.Cols.Count
             Dim titulo = CStr(fg.Cols(4).Caption)
             Ejecuta("INSERT INTO tsr_columnas_modulo (colmod_columna, colmod_modulo, colmod_nombre, pais) VALUES (4, 10, 'COLUMNA DE PRUEBA', 'MEXICO')")
-            AlAbrirUnaVez(Of frmVista)(Sub(f)
+            AlAbrirUna(Of frmVista)(Sub(f)
                                           Dim g = Grid(f)
                                           g.SetData(g.Rows.Count - 1, 1, False)
-                                          Control(Of ToolStripButton)(f, "tsbGuardar").PerformClick()
+                                          M(Of ToolStripButton)(f, "tsbGuardar").PerformClick()
                                       End Sub)
             Llama(frm, "tsmiPersonalizarVista_Click", frm, EventArgs.Empty)
             SinErrores()
@@ -403,15 +381,7 @@ Public Class ConciliacionTests
         If IO.File.Exists(ruta) Then IO.File.Delete(ruta)
         Try
             Clic(frm, "tvVis", "1")
-            Dim dlg = Control(Of SaveFileDialog)(frm, "sfdExcel")
-            Dim hecho As Boolean = False
-            AlAbrir = Sub(f)
-                          If hecho OrElse f.GetType().Assembly Is GetType(frmConciliacion).Assembly Then Return
-                          hecho = True
-                          ' The save dialog: the file name typed and Guardar pressed.
-                          CType(GetType(FileDialog).GetField("fileNameComboBox", Todo).GetValue(dlg), ComboBox).Text = ruta
-                          CType(GetType(FileDialog).GetField("openSaveButton", Todo).GetValue(dlg), Button).PerformClick()
-                      End Sub
+            GuardarComo(ruta)
             Llama(frm, "tsbExcel_Click", frm, EventArgs.Empty)
             SinErrores()
             Assert.Contains(Mensajes, Function(m) m.Contains("guardó correctamente"))
@@ -431,12 +401,12 @@ Public Class ConciliacionTests
         Sembrar()
         Dim frm = AbreConciliacion()
         Try
-            AlAbrirUnaVez(Of frmConsulta)(Sub(f)
-                                             Control(Of TreeView)(f, "tvIata").Nodes.Cast(Of TreeNode)().Single(Function(n) CStr(n.Tag) = Iata).Checked = True
-                                             Control(Of ToolStripButton)(f, "tsbRangoFechas").PerformClick()
-                                             Control(Of DateTimePicker)(f, "dtFecIni").Value = Inicio
-                                             Control(Of DateTimePicker)(f, "dtFecFin").Value = Inicio.AddDays(6)
-                                             Control(Of ToolStripButton)(f, "tsbConsultar").PerformClick()
+            AlAbrirUna(Of frmConsulta)(Sub(f)
+                                             M(Of TreeView)(f, "tvIata").Nodes.Cast(Of TreeNode)().Single(Function(n) CStr(n.Tag) = Iata).Checked = True
+                                             M(Of ToolStripButton)(f, "tsbRangoFechas").PerformClick()
+                                             M(Of DateTimePicker)(f, "dtFecIni").Value = Inicio
+                                             M(Of DateTimePicker)(f, "dtFecFin").Value = Inicio.AddDays(6)
+                                             M(Of ToolStripButton)(f, "tsbConsultar").PerformClick()
                                          End Sub)
             Clic(frm, "tvCap", "2")
             Assert.Equal(New Double() {1000000001, 1000000002, 1000000003}, Boletos(frm).ToArray())

@@ -470,6 +470,7 @@ Public Class ImportacionTests
             Espera()
             f.rbPrevio.Checked = True
             ' The user picks the preview file, then gives its IATA and period in Datos del previo.
+            Dim bElegido As Boolean = False
             AlAbrir = Sub(dlg)
                           Dim previo = TryCast(dlg, frmDatosPrevio)
                           If previo IsNot Nothing Then
@@ -479,17 +480,7 @@ Public Class ImportacionTests
                               previo.btnAceptar.PerformClick()
                               Exit Sub
                           End If
-                          Dim nombre As Control = Nothing, abrir As Button = Nothing
-                          Dim pendientes As New Stack(Of Control)(dlg.Controls.Cast(Of Control)())
-                          Do While pendientes.Count > 0
-                              Dim c As Control = pendientes.Pop()
-                              If TypeOf c Is ComboBox AndAlso nombre Is Nothing AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then nombre = c
-                              If TypeOf c Is Button AndAlso (c.Text.Replace("&", "") = "Open" OrElse c.Text.Replace("&", "") = "Abrir") Then abrir = CType(c, Button)
-                              For Each h As Control In c.Controls : pendientes.Push(h) : Next
-                          Loop
-                          If nombre Is Nothing OrElse abrir Is Nothing Then Exit Sub
-                          nombre.Text = strXls
-                          abrir.PerformClick()
+                          If Not bElegido Then bElegido = ContestaArchivo(dlg, strXls)
                       End Sub
             f.btnBSP.PerformClick()
             Espera()

@@ -10,17 +10,6 @@ Public Class ReportesTests
     Private Shared ReadOnly Inicio As New Date(2024, 3, 1)
     Private Shared ReadOnly Fin As New Date(2024, 3, 15)
 
-    Private Shared Function Llama(ByVal obj As Object, ByVal nombre As String, ByVal ParamArray args() As Object) As Object
-        Dim m = obj.GetType().GetMethod(nombre, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
-        Return m.Invoke(obj, args)
-    End Function
-
-    Private Shared Function Control(Of T)(ByVal obj As Object, ByVal nombre As String) As T
-        Dim p = obj.GetType().GetProperty(nombre, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase)
-        If p IsNot Nothing Then Return CType(p.GetValue(obj), T)
-        Return CType(obj.GetType().GetField(nombre, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase).GetValue(obj), T)
-    End Function
-
     ''' <summary>
     ''' One IATA of the session's country with one captured period: two domestic tickets and one international one.
     ''' </summary>
@@ -58,7 +47,7 @@ Public Class ReportesTests
         Llama(mdi, "tsmiReportes_Click", mdi, EventArgs.Empty)
         Espera(300)
         Dim frm = mdi.MdiChildren.OfType(Of frmReportes)().Single()
-        Dim tvIata = Control(Of TreeView)(frm, "tvIata")
+        Dim tvIata = M(Of TreeView)(frm, "tvIata")
         ' Only the seeded IATA stays checked, as the user's clicks leave it; each click reloads the periods.
         For Each n As TreeNode In tvIata.Nodes
             If n.Checked <> (CStr(n.Tag) = Iata) Then
@@ -71,10 +60,10 @@ Public Class ReportesTests
 
     ''' <summary>Clicks the report's node in the tree and then Ver Reporte.</summary>
     Private Shared Sub VerReporte(ByVal frm As frmReportes, ByVal strRepId As String)
-        Dim tvRep = Control(Of TreeView)(frm, "tvRep")
+        Dim tvRep = M(Of TreeView)(frm, "tvRep")
         Dim nodo = tvRep.Nodes.Find(strRepId, True).Single()
         Llama(frm, "tvRep_NodeMouseClick", tvRep, New TreeNodeMouseClickEventArgs(nodo, MouseButtons.Left, 1, 0, 0))
-        Control(Of ToolStripButton)(frm, "tsbVerReporte").PerformClick()
+        M(Of ToolStripButton)(frm, "tsbVerReporte").PerformClick()
         Espera(200)
     End Sub
 
@@ -92,10 +81,10 @@ Public Class ReportesTests
         Sembrar()
         Try
             Dim frm = AbreReportes()
-            Assert.Contains(Format(Inicio, "yyyy-MM"), Control(Of ComboBox)(frm, "cmbPeriodos").Text)
-            Control(Of ComboBox)(frm, "cmbDomInt").Text = "DOMESTICO"
+            Assert.Contains(Format(Inicio, "yyyy-MM"), M(Of ComboBox)(frm, "cmbPeriodos").Text)
+            M(Of ComboBox)(frm, "cmbDomInt").Text = "DOMESTICO"
             VerReporte(frm, "gridListado")
-            Dim fg = Control(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "fgRep")
+            Dim fg = M(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "fgRep")
             Assert.Equal(2, fg.Rows.Count - fg.Rows.Fixed)
             Assert.Equal(3000.0, Suma(fg, 17))
             Assert.Equal(300.0, Suma(fg, 19))
@@ -116,13 +105,13 @@ Public Class ReportesTests
             Dim frm = AbreReportes()
             VerReporte(frm, "gridListado")
             ' The dialog opens in a folder that exists (Mono's starts in the Desktop, which this machine lacks).
-            Control(Of SaveFileDialog)(frm, "sfdExcel").InitialDirectory = IO.Path.GetDirectoryName(archivo)
+            M(Of SaveFileDialog)(frm, "sfdExcel").InitialDirectory = IO.Path.GetDirectoryName(archivo)
             Dim bGuardado As Boolean = False
             AlAbrir = Sub(f)
                           ' A dialog still open after Save was pressed is cancelled, so a refusal fails the test instead of hanging it.
-                          If bGuardado Then f.DialogResult = DialogResult.Cancel Else bGuardado = GuardaComo(f, archivo)
+                          If bGuardado Then f.DialogResult = DialogResult.Cancel Else bGuardado = ContestaArchivo(f, archivo)
                       End Sub
-            Control(Of ToolStripButton)(frm, "tsbExcel").PerformClick()
+            M(Of ToolStripButton)(frm, "tsbExcel").PerformClick()
             AlAbrir = Nothing
             Assert.True(IO.File.Exists(archivo), String.Join(vbLf, Mensajes))
             Using fs As New IO.FileStream(archivo, IO.FileMode.Open, IO.FileAccess.Read)
@@ -143,23 +132,6 @@ Public Class ReportesTests
         Assert.Empty(Errores)
     End Sub
 
-    ''' <summary>Answers a save-file dialog with the given path, as a user typing it and pressing Save.</summary>
-    Private Shared Function GuardaComo(ByVal f As Form, ByVal archivo As String) As Boolean
-        Dim campoDueno As FieldInfo = Nothing
-        Dim t As Type = f.GetType()
-        Do While campoDueno Is Nothing AndAlso t IsNot Nothing
-            campoDueno = t.GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance)
-            t = t.BaseType
-        Loop
-        Dim dlg = TryCast(campoDueno?.GetValue(f), FileDialog)
-        If dlg Is Nothing Then Return False
-        Dim cmb = CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg), ComboBox)
-        cmb.Text = archivo
-        ' Pressed after the watcher's turn, so a message the dialog shows in turn is answered by the watcher.
-        f.BeginInvoke(Sub() GetType(FileDialog).GetMethod("OnClickOpenSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dlg, {dlg, EventArgs.Empty}))
-        Return True
-    End Function
-
     <Fact>
     Public Sub GraficaDeIngresosTieneUnPuntoPorMercado()
         Sesion()
@@ -167,7 +139,7 @@ Public Class ReportesTests
         Try
             Dim frm = AbreReportes()
             VerReporte(frm, "chartIngMercado")
-            Dim cht = Control(Of Dundas.Charting.WinControl.Chart)(frm, "chtRep")
+            Dim cht = M(Of Dundas.Charting.WinControl.Chart)(frm, "chtRep")
             Assert.Equal(1, cht.Series("Nacional").Points.Count)
             Assert.Equal(Iata, cht.Series("Nacional").Points(0).AxisLabel)
             Assert.Equal(300.0, cht.Series("Nacional").Points(0).YValue)
@@ -199,7 +171,7 @@ Public Class ReportesTests
         Try
             Dim frm = AbreReportes()
             VerReporte(frm, "chartIngMercado")
-            Dim cht = Control(Of Dundas.Charting.WinControl.Chart)(frm, "chtRep")
+            Dim cht = M(Of Dundas.Charting.WinControl.Chart)(frm, "chtRep")
             Dim pt = PuntoDe(cht, "Nacional")
             Llama(frm, "chtRep_MouseDown", cht, New MouseEventArgs(MouseButtons.Left, 1, pt.X, pt.Y, 0))
             Espera(300)
@@ -209,7 +181,7 @@ Public Class ReportesTests
 
             pt = PuntoDe(cht, "LA")
             Llama(frm, "chtRep_MouseDown", cht, New MouseEventArgs(MouseButtons.Left, 1, pt.X, pt.Y, 0))
-            Dim fg = Control(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "fgRep")
+            Dim fg = M(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "fgRep")
             Assert.Equal({"9610000001", "9610000002"}, Enumerable.Range(fg.Rows.Fixed, fg.Rows.Count - fg.Rows.Fixed).Select(Function(r) CStr(fg.GetDataDisplay(r, 1))).ToArray())
             Assert.Empty(Mensajes)
             frm.MdiParent.Close()
@@ -229,22 +201,22 @@ Public Class ReportesTests
             Dim frm = AbreReportes()
             AlAbrir = Sub(f)
                           If Not TypeOf f Is frmConsultaReporte Then Return
-                          Dim cmb = Control(Of ToolStripComboBox)(f, "tscmbIata")
+                          Dim cmb = M(Of ToolStripComboBox)(f, "tscmbIata")
                           If cmb.Text <> Iata Then
                               cmb.SelectedItem = Iata
                           Else
-                              Dim fgCat = Control(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgCat")
+                              Dim fgCat = M(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgCat")
                               fgCat.Row = 1
                               Llama(f, "fgCat_DoubleClick", fgCat, EventArgs.Empty)
                           End If
                       End Sub
-            Dim tvRep = Control(Of TreeView)(frm, "tvRep")
+            Dim tvRep = M(Of TreeView)(frm, "tvRep")
             Llama(frm, "tvRep_NodeMouseClick", tvRep, New TreeNodeMouseClickEventArgs(tvRep.Nodes.Find("consultaReporte", True).Single(), MouseButtons.Left, 1, 0, 0))
             AlAbrir = Nothing
-            Assert.Equal("GUARDADO DE PRUEBA (IATA " & Iata & ")", Control(Of ToolStripLabel)(frm, "tslRepNom").Text)
+            Assert.Equal("GUARDADO DE PRUEBA (IATA " & Iata & ")", M(Of ToolStripLabel)(frm, "tslRepNom").Text)
 
             VerReporte(frm, "gridListado")
-            Dim fg = Control(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "fgRep")
+            Dim fg = M(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "fgRep")
             Assert.Equal(3, fg.Rows.Count - fg.Rows.Fixed)
             Assert.Equal(8000.0, Suma(fg, 17))
             Assert.Empty(Mensajes)
@@ -262,24 +234,24 @@ Public Class ReportesTests
         Sembrar()
         Try
             Dim rep = AbreReportes()
-            Control(Of ToolStripTextBox)(rep, "tstxtBoleto").Text = "9610000001"
-            Control(Of ToolStripButton)(rep, "tsbBoleto").PerformClick()
+            M(Of ToolStripTextBox)(rep, "tstxtBoleto").Text = "9610000001"
+            M(Of ToolStripButton)(rep, "tsbBoleto").PerformClick()
             Espera(300)
             Dim frm = rep.MdiParent.MdiChildren.OfType(Of frmInfoBoletos)().Single()
-            Dim crv = Control(Of CrystalDecisions.Windows.Forms.CrystalReportViewer)(frm, "crvRep")
+            Dim crv = M(Of CrystalDecisions.Windows.Forms.CrystalReportViewer)(frm, "crvRep")
             Dim dgv = crv.Controls.OfType(Of DataGridView)().Single()
             Assert.Equal(1, dgv.Rows.Count)
 
             ' The filter field "Boleto" dragged into the conditions, "=" and the international ticket's number.
-            Dim tvFil = Control(Of TreeView)(frm, "tvFil")
+            Dim tvFil = M(Of TreeView)(frm, "tvFil")
             tvFil.SelectedNode = tvFil.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Boleto")
             frm.GetType().GetField("strFilDrag", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm, CStr(tvFil.SelectedNode.Tag))
-            Dim fgCon = Control(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "fgCon")
+            Dim fgCon = M(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "fgCon")
             Llama(frm, "fgCon_DragDrop", fgCon, New DragEventArgs(Nothing, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
             fgCon.SetData(1, 1, "=")
             fgCon.SetData(1, 2, 9610000003.0)
-            Control(Of ToolStripButton)(frm, "tsbBoletos").PerformClick()
-            Dim tvBol = Control(Of TreeView)(frm, "tvBol")
+            M(Of ToolStripButton)(frm, "tsbBoletos").PerformClick()
+            Dim tvBol = M(Of TreeView)(frm, "tvBol")
             Assert.Equal({"9610000003"}, tvBol.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray())
 
             Llama(frm, "tvBol_NodeMouseClick", tvBol, New TreeNodeMouseClickEventArgs(tvBol.Nodes(0), MouseButtons.Left, 1, 0, 0))
