@@ -42,6 +42,7 @@ INSERT INTO modulo_opcion (prod_id, mod_id, op_id, op_descripcion) VALUES
     (2, 21, 30, 'BSPLink'),
     (2, 21, 40, 'Disponibles en BSPLink'),
     (2, 21, 50, 'Por Periodos'),
+    (2, 21, 60, 'Conciliación Reembolsos'),
     (2, 22, 10, 'Listado'),
     (2, 22, 20, 'BSPLink'),
     (2, 22, 30, 'Disponibles en BSPLink'),

@@ -45,13 +45,18 @@ Partial Public Class frmConciliacion
 
     ''' <summary>
     ''' Capturar Info. opens the import and Seleccionar Info. the period chooser; both hand back the
-    ''' chosen period in the shared Consulta fields, and the BSP view is then loaded.
+    ''' chosen period in the shared Consulta fields, and the BSP view is then loaded. Cargar Info.
+    ''' Adicional loads extra ticket data and chooses no period.
     ''' </summary>
     Private Sub tvCap_NodeMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles tvCap.NodeMouseClick
         Dim frmDlg As Form
         Select Case CInt(e.Node.Tag)
             Case 1 : frmDlg = New frmCaptura
             Case 2 : frmDlg = New frmConsulta
+            Case 3
+                Dim frmInfo As New frmCargarInfoAdicional
+                frmInfo.ShowDialog()
+                Exit Sub
             Case Else : Exit Sub
         End Select
         strIdConcilConsulta = ""

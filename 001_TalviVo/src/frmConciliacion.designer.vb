@@ -36,6 +36,7 @@ Partial Class frmConciliacion
         Dim TreeNode26 As System.Windows.Forms.TreeNode = New System.Windows.Forms.TreeNode("Auditoría Boletos", 2, 2)
         Dim TreeNode27 As System.Windows.Forms.TreeNode = New System.Windows.Forms.TreeNode("Capturar Info.", 11, 11)
         Dim TreeNode28 As System.Windows.Forms.TreeNode = New System.Windows.Forms.TreeNode("Seleccionar Info.", 12, 12)
+        Dim TreeNode29 As System.Windows.Forms.TreeNode = New System.Windows.Forms.TreeNode("Cargar Info. Adicional", 11, 11)
         Me.SplitContainer1 = New System.Windows.Forms.SplitContainer()
         Me.pnlConciliacion = New System.Windows.Forms.Panel()
         Me.tvConcil = New System.Windows.Forms.TreeView()
@@ -444,7 +445,7 @@ Partial Class frmConciliacion
         Me.pnlCapCon.Dock = System.Windows.Forms.DockStyle.Top
         Me.pnlCapCon.Location = New System.Drawing.Point(0, 0)
         Me.pnlCapCon.Name = "pnlCapCon"
-        Me.pnlCapCon.Size = New System.Drawing.Size(343, 65)
+        Me.pnlCapCon.Size = New System.Drawing.Size(343, 85)
         Me.pnlCapCon.TabIndex = 0
         '
         'tvCap
@@ -467,9 +468,14 @@ Partial Class frmConciliacion
         TreeNode28.SelectedImageIndex = 12
         TreeNode28.Tag = "2"
         TreeNode28.Text = "Seleccionar Info."
-        Me.tvCap.Nodes.AddRange(New System.Windows.Forms.TreeNode() {TreeNode27, TreeNode28})
+        TreeNode29.ImageIndex = 11
+        TreeNode29.Name = "ndInfoAdicional"
+        TreeNode29.SelectedImageIndex = 11
+        TreeNode29.Tag = "3"
+        TreeNode29.Text = "Cargar Info. Adicional"
+        Me.tvCap.Nodes.AddRange(New System.Windows.Forms.TreeNode() {TreeNode27, TreeNode28, TreeNode29})
         Me.tvCap.SelectedImageIndex = 0
-        Me.tvCap.Size = New System.Drawing.Size(343, 40)
+        Me.tvCap.Size = New System.Drawing.Size(343, 60)
         Me.tvCap.TabIndex = 114
         '
         'tsCapCon

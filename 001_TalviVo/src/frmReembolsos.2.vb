@@ -567,6 +567,7 @@ Partial Public Class frmReembolsos
             cmbLaRep.ValueMember = "codbsp_codigo"
             cmbLaRep.DisplayMember = "descripcion"
             cmbLaRep.DataSource = CType(cmbLA.DataSource, DataTable).Copy()
+            cmbLaRep.SelectedValue = If(intIdioma = 2, "ALL", "TODAS")
         End If
     End Sub
 

@@ -86,6 +86,7 @@ Partial Class mdiTalviVo
         Me.tsmReembBSPLink = New System.Windows.Forms.ToolStripMenuItem
         Me.tsmReembDispBSPLink = New System.Windows.Forms.ToolStripMenuItem
         Me.tsmReembPeriodos = New System.Windows.Forms.ToolStripMenuItem
+        Me.tsmReembConciliacion = New System.Windows.Forms.ToolStripMenuItem
         Me.C1NavBarHorizontalRule4 = New C1.Win.C1Command.C1NavBarHorizontalRule
         Me.C1NavBarHorizontalRule3 = New C1.Win.C1Command.C1NavBarHorizontalRule
         Me.nbpDebitos = New C1.Win.C1Command.C1NavBarPanel
@@ -672,7 +673,7 @@ Partial Class mdiTalviVo
         Me.msOp21.BackgroundImage = CType(resources.GetObject("msOp21.BackgroundImage"), System.Drawing.Image)
         Me.msOp21.Dock = System.Windows.Forms.DockStyle.Left
         Me.msOp21.Font = New System.Drawing.Font("Verdana", 8.0!)
-        Me.msOp21.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmReembListado, Me.tsmCapturaManual, Me.tsmReembBSPLink, Me.tsmReembDispBSPLink, Me.tsmReembPeriodos})
+        Me.msOp21.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmReembListado, Me.tsmCapturaManual, Me.tsmReembBSPLink, Me.tsmReembDispBSPLink, Me.tsmReembPeriodos, Me.tsmReembConciliacion})
         Me.msOp21.LayoutStyle = System.Windows.Forms.ToolStripLayoutStyle.VerticalStackWithOverflow
         Me.msOp21.Location = New System.Drawing.Point(0, 4)
         Me.msOp21.Name = "msOp21"
@@ -735,6 +736,15 @@ Partial Class mdiTalviVo
         Me.tsmReembPeriodos.Tag = "50"
         Me.tsmReembPeriodos.Text = "Por Periodos"
         Me.tsmReembPeriodos.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'tsmReembConciliacion
+        '
+        Me.tsmReembConciliacion.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.tsmReembConciliacion.Name = "tsmReembConciliacion"
+        Me.tsmReembConciliacion.Size = New System.Drawing.Size(192, 21)
+        Me.tsmReembConciliacion.Tag = "60"
+        Me.tsmReembConciliacion.Text = "Conciliación Reembolsos"
+        Me.tsmReembConciliacion.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'C1NavBarHorizontalRule4
         '
@@ -1054,4 +1064,5 @@ Partial Class mdiTalviVo
     Friend WithEvents tsmCredDispBSPLink As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents tsmCredPeriodos As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents tsmReembPeriodos As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmReembConciliacion As System.Windows.Forms.ToolStripMenuItem
 End Class

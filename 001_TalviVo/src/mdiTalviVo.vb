@@ -986,6 +986,13 @@ Public Class mdiTalviVo
             frmBSPLink.Show()
         End If
     End Sub
+    Private Sub tsmReembConciliacion_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmReembConciliacion.Click
+        If bPermiteAccesoOpciones Then
+            Dim frmReembolsos As New frmReembolsos
+            frmReembolsos.MdiParent = Me
+            frmReembolsos.Show()
+        End If
+    End Sub
     Private Sub tsmDebListado_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmDebListado.Click
         If bPermiteAccesoOpciones Then
             Dim frmListado As New frmListado

@@ -518,4 +518,36 @@ Public Class ImportacionTests
             Limpia(strNombre)
         End Try
     End Sub
+    ' Conciliación › Captura/Consulta › Cargar Info. Adicional: each row of the sheet [BO$] (client A, ticket B)
+    ' is stored beside the BSP ticket of the same number.
+    <Fact>
+    Public Sub CargarInfoAdicionalDesdeElArbolDeCaptura()
+        Const strNombre As String = "PRUEBA INFO ADICIONAL"
+        Sesion()
+        IO.Directory.CreateDirectory(strDir)
+        Try
+            Ejecuta("INSERT INTO tsr_conciliacion (concil_id, concil_nombre, iata, concil_fecha_inicia, concil_fecha_termina) VALUES (980300, @p0, @p1, @p2, @p3)", strNombre, IATA, dtIni, dtFin)
+            Ejecuta("INSERT INTO tsr_conciliacion_bsp (concil_id, conbsp_id, conbsp_boleto) VALUES (980300, 1, 9612000001), (980300, 2, 9612000002)")
+            Dim strXls = EscribeXls("info.xls", "BO", {"A", "B"}, {New Object() {"CTE01", 9612000001.0}, New Object() {"CTE02", 9612000002.0}})
+            Dim frm As frmConciliacion = Abre(Of frmConciliacion)(Principal(), "nbpConciliacion_Click")
+            AlAbrirUna(Of frmCargarInfoAdicional)(
+                Sub(d)
+                    d.txtBO.Text = strXls
+                    d.btnCargar.PerformClick()
+                    Dim fin = Now.AddSeconds(20)
+                    Do While Not Mensajes.Contains("Proceso terminado!") AndAlso Now < fin
+                        Espera(100)
+                    Loop
+                    d.Close()
+                End Sub)
+            Dim tvCap = M(Of TreeView)(frm, "tvCap")
+            Llama(frm, "tvCap_NodeMouseClick", tvCap, New TreeNodeMouseClickEventArgs(tvCap.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Cargar Info. Adicional"), MouseButtons.Left, 1, 0, 0))
+            Dim dt = Consulta("SELECT ia_cteid FROM tsr_informacion_adicional WHERE concil_id = 980300 ORDER BY conbsp_id")
+            Assert.Equal({"CTE01", "CTE02"}, dt.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))).ToArray())
+            Assert.Empty(Errores)
+            frm.MdiParent.Close()
+        Finally
+            Limpia(strNombre)
+        End Try
+    End Sub
 End Class

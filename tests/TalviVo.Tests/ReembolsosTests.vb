@@ -5,9 +5,9 @@ Public Class ReembolsosTests
     Private ReadOnly Fecha As New Date(2031, 3, 10)
 
     ''' <summary>A refund of the test IATA with one ticket, as the captures write them.</summary>
-    Private Sub Reembolso(ByVal id As Integer, ByVal fecha As Date, ByVal pasajero As String, ByVal boleto As Double, ByVal contado As Double, ByVal comision As Double)
+    Private Sub Reembolso(ByVal id As Integer, ByVal fecha As Date, ByVal pasajero As String, ByVal boleto As Double, ByVal contado As Double, ByVal comision As Double, Optional ByVal codigo As String = "AM")
         Ejecuta("INSERT INTO tsr_reembolso (reemb_id, iata, reemb_fecha_emision, reemb_folio_bsplink, reemb_domint, reemb_codigo, reemb_pasajero, reemb_periodo, reemb_monto_cash, reemb_comision, reemb_estatus) " &
-                "VALUES (@p0, @p1, @p2, 0, 'DOM', 'AM', @p3, '', @p4, @p5, 1)", id, IATA, fecha, pasajero, contado, comision)
+                "VALUES (@p0, @p1, @p2, 0, 'DOM', @p6, @p3, '', @p4, @p5, 1)", id, IATA, fecha, pasajero, contado, comision, codigo)
         Ejecuta("INSERT INTO tsr_reembolso_boleto (reemb_id, iata, reembol_boleto, reembol_fecha_emision) VALUES (@p0, @p1, @p2, @p3)", id, IATA, boleto, fecha)
     End Sub
 
@@ -17,7 +17,16 @@ Public Class ReembolsosTests
         Ejecuta("DELETE FROM tsr_conciliacion_bsp WHERE concil_id IN (SELECT concil_id FROM tsr_conciliacion WHERE iata = @p0)", IATA)
         Ejecuta("DELETE FROM tsr_conciliacion WHERE iata = @p0", IATA)
         Ejecuta("DELETE FROM tsr_iata WHERE iata = @p0", IATA)
+        Ejecuta("DELETE FROM tsr_codigo_bsp WHERE codbsp_descripcion LIKE '% PRUEBA REEMB'")
     End Sub
+
+    ''' <summary>Reembolsos › Conciliación Reembolsos of the main window: the refunds module, as its child.</summary>
+    Private Function Modulo() As frmReembolsos
+        Dim mdi As mdiTalviVo = Principal()
+        Dim f As frmReembolsos = Abre(Of frmReembolsos)(mdi, "tsmReembConciliacion_Click")
+        Assert.Same(mdi, f.MdiParent)
+        Return f
+    End Function
 
     ''' <summary>The refunds listing as the menu opens it, listed for the test date.</summary>
     Private Function Listado() As frmListado
@@ -160,8 +169,7 @@ Public Class ReembolsosTests
                     "VALUES (980100, 1, 'BOLETO', 1234567007, @p0, 1200, 100, 1100)", Fecha.AddDays(-20))
             Reembolso(980007, Fecha, "PASAJERO CONCILIADO", 1234567007, 1000, 90)
             Reembolso(980008, Fecha, "PASAJERO SIN BOLETO", 1234567008, 500, 0)
-            Dim f As New frmReembolsos()
-            f.Show()
+            Dim f = Modulo()
             f.tsmiConciliacionReembolsos.PerformClick()
             f.dtFecIni.Value = Fecha
             f.dtFecFin.Value = Fecha
@@ -187,7 +195,41 @@ Public Class ReembolsosTests
             Dim det = Application.OpenForms.OfType(Of frmManual)().Last()
             Assert.Equal("PASAJERO CONCILIADO", det.txtPax.Text)
             det.Close()
-            f.Dispose()
+            f.MdiParent.Close()
+        Finally
+            Limpia()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ListadoCartaYReporteGeneralDeTodasLasAerolineas()
+        Sesion()
+        Limpia()
+        Try
+            ' Two airlines: the report's airline list sorts one of them before TODAS.
+            Ejecuta("INSERT INTO tsr_codigo_bsp (codbsp_codigo, codbsp_clave_la, codbsp_descripcion, codbsp_predeterminado) VALUES ('139', 'AM', 'AEROMEXICO PRUEBA REEMB', 0), ('057', 'AF', 'AIR FRANCE PRUEBA REEMB', 0)")
+            Ejecuta("INSERT INTO tsr_iata (iata, iata_pais) VALUES (@p0, 'MEXICO')", IATA)
+            Reembolso(980009, Fecha, "PASAJERO AM", 1234567009, 100, 0, "139")
+            Reembolso(980010, Fecha, "PASAJERO AF", 1234567010, 200, 0, "057")
+            Dim f = Modulo()
+            f.tsmiListado.PerformClick()
+            f.dtLisFecIni.Value = Fecha
+            f.dtLisFecFin.Value = Fecha
+            f.tsbLisFiltrar.PerformClick()
+            f.tsbLisSelTodos.PerformClick()
+            f.tsbLisGenerarCarta.PerformClick()
+            Dim carta = f.MdiParent.MdiChildren.OfType(Of frmCartaReembolso)().Single()
+            Dim pasajeros = Function(v As Object) CType(v, Control).Controls.OfType(Of DataGridView)().Single().Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("Pasajero").Value)).ToList()
+            Assert.Equal({"PASAJERO AM", "PASAJERO AF"}, pasajeros(M(carta, "crvRep")))
+
+            f.tsbReportes.PerformClick()
+            f.tvRep.SelectedNode = f.tvRep.Nodes.Cast(Of TreeNode)().SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).First(Function(n) CStr(n.Tag) = "10")
+            f.dtRepFecIni.Value = Fecha
+            f.dtRepFecFin.Value = Fecha
+            f.tsbVerReporte.PerformClick()
+            Assert.Equal({"PASAJERO AM", "PASAJERO AF"}, pasajeros(f.crvRep))
+            Assert.Empty(Errores)
+            f.MdiParent.Close()
         Finally
             Limpia()
         End Try
