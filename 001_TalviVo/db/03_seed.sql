@@ -156,3 +156,37 @@ INSERT INTO tsr_campo_filtro (cf_modulo, cf_idioma, cf_nombre_campo, cf_campo_sq
     (6, 3, 'Conciliação', 'a.concil_id', 'INT'),
     (6, 3, 'Série do documento', 'b.conbo_seriefac', 'STR'),
     (6, 3, 'Número do documento', 'b.conbo_numfac', 'DBL');
+
+-- Columns that Personalizar vista (frmVista) offers to hide, for the seeded office's country: colmod_modulo is
+-- the view (frmConciliacion's intModulo) whose grid reads the choice back, colmod_columna the grid column and
+-- colmod_nombre its caption as the Configura* routines set it. Sólo BSP and the lists built like it (1, 3-7, 14,
+-- 15) share ConfiguraBSP, the BSP y BackOffice views (2, 13) ConfiguraConcil; 10 is Sin Conciliar Todos.
+INSERT INTO tsr_columnas_modulo (colmod_modulo, colmod_columna, colmod_nombre, pais)
+SELECT m.modulo, c.columna, c.nombre, 'MEXICO' FROM (VALUES (1), (3), (4), (5), (6), (7), (14), (15)) AS m (modulo), (VALUES
+    (0, 'Boleto BSP'), (1, 'Dígito'), (2, 'Cupón'), (3, 'L.A.'), (4, 'Fecha Emisión'), (5, 'Origen-Clave'),
+    (6, 'Contado'), (7, 'Crédito'), (8, 'Impuestos'), (9, 'Total'), (10, '% Comisión'), (11, 'Comisión'),
+    (12, 'I.V.A. Comisión'), (13, 'Otro 1'), (14, 'Neto'), (15, 'Tarjeta'), (16, 'Estatus'), (17, 'DomInt')) AS c (columna, nombre);
+INSERT INTO tsr_columnas_modulo (colmod_modulo, colmod_columna, colmod_nombre, pais)
+SELECT m.modulo, c.columna, c.nombre, 'MEXICO' FROM (VALUES (2), (13)) AS m (modulo), (VALUES
+    (0, 'Boleto BSP'), (1, 'Boleto BO'), (2, 'Marcar'), (3, 'Observaciones'), (4, 'L.A. BSP'), (5, 'L.A. BO'),
+    (6, 'Fecha Emision BSP'), (7, 'Fecha Emision BO'), (8, 'Tipo Boleto'), (9, 'Contado BSP'),
+    (10, 'Contado BO'), (11, 'Dif. Contado'), (12, 'Credito BSP'), (13, 'Credito BO'), (14, 'Dif. Credito'),
+    (15, 'Impuestos BSP'), (16, 'Impuestos BO'), (17, 'Dif. Impuestos'), (21, '% Comision BSP'),
+    (22, '% Comision BO'), (23, 'Comision BSP'), (24, 'Comision BO'), (25, 'Dif. Comision'),
+    (26, 'I.V.A. Comision BSP'), (27, 'I.V.A. Comision BO'), (28, 'Dif. I.V.A. Com.'),
+    (29, 'Gastos Anul. BSP'), (30, 'Gastos Anul. BO'), (31, 'Dif. Gastos Anul.'), (32, 'Neto BSP'),
+    (33, 'Neto BO'), (34, 'Dif. Neto'), (35, 'Tarjeta BSP'), (36, 'Tarjeta BO'), (37, 'Estatus BSP'),
+    (38, 'Estatus BO'), (39, 'DomInt BSP'), (40, 'DomInt BO'), (44, 'Serie Docto.'), (45, 'Documento'),
+    (47, 'Ruta'), (48, 'Moneda')) AS c (columna, nombre);
+INSERT INTO tsr_columnas_modulo (colmod_modulo, colmod_columna, colmod_nombre, pais)
+SELECT 10, c.columna, c.nombre, 'MEXICO' FROM (VALUES
+    (0, 'Boleto BSP'), (1, 'Conciliado BSP'), (2, 'Boleto BO'), (3, 'Conciliado BO'), (4, 'L.A. BSP'),
+    (5, 'L.A. BO'), (6, 'Fecha Emision BSP'), (7, 'Fecha Emision BO'), (8, 'Tipo Boleto'), (9, 'Contado BSP'),
+    (10, 'Contado BO'), (11, 'Dif. Contado'), (12, 'Credito BSP'), (13, 'Credito BO'), (14, 'Dif. Credito'),
+    (15, 'Impuestos BSP'), (16, 'Impuestos BO'), (17, 'Dif. Impuestos'), (21, '% Comision BSP'),
+    (22, '% Comision BO'), (23, 'Comision BSP'), (24, 'Comision BO'), (25, 'Dif. Comision'),
+    (26, 'I.V.A. Comision BSP'), (27, 'I.V.A. Comision BO'), (28, 'Dif. I.V.A. Com.'),
+    (29, 'Gastos Anul. BSP'), (30, 'Gastos Anul. BO'), (31, 'Dif. Gastos Anul.'), (32, 'Neto BSP'),
+    (33, 'Neto BO'), (34, 'Dif. Neto'), (35, 'Tarjeta BSP'), (36, 'Tarjeta BO'), (37, 'Estatus BSP'),
+    (38, 'Estatus BO'), (39, 'DomInt BSP'), (40, 'DomInt BO'), (44, 'Serie Docto.'), (45, 'Documento'),
+    (47, 'Observaciones')) AS c (columna, nombre);

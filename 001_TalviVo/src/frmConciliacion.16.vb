@@ -60,6 +60,7 @@ Partial Public Class frmConciliacion
             Case Else : Exit Sub
         End Select
         strIdConcilConsulta = ""
+        dblIdConcilConsulta = 0
         If frmDlg.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
         ' frmConsulta gives a quoted list ('1234567','7654321'), frmCaptura the bare code.
         strIata = If(InStr(strIataConsulta, "'") > 0, strIataConsulta, "'" & strIataConsulta & "'")

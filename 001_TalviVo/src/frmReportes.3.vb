@@ -573,9 +573,9 @@ Partial Public Class frmReportes
                 fgRep.SetData(i, 12, dr("tipo_boleto"))
                 fgRep.SetData(i, 13, dblContado)
                 fgRep.SetData(i, 14, dblCredito)
-                fgRep.SetData(i, 15, dblContado + dblCredito - dblImpuestos)
+                fgRep.SetData(i, 15, dblContado + dblCredito)
                 fgRep.SetData(i, 16, dblImpuestos)
-                fgRep.SetData(i, 17, dblContado + dblCredito)
+                fgRep.SetData(i, 17, dblContado + dblCredito + dblImpuestos)
                 ' The column is formatted "p", which expects a fraction.
                 fgRep.SetData(i, 18, CDbl(If(IsDBNull(dr("pct_comision")), 0, dr("pct_comision"))) / 100)
                 fgRep.SetData(i, 19, dr("comision"))

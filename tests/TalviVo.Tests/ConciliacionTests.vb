@@ -81,7 +81,6 @@ Public Class ConciliacionTests
         Ejecuta("DELETE FROM documento WHERE tipdoc_id = 'FCB' AND doc_folio NOT IN (SELECT doc_folio FROM documento_servicio WHERE tipdoc_id = 'FCB')")
         Ejecuta("DELETE FROM proveedor WHERE prov_id = @p0", IdProveedor)
         Ejecuta("DELETE FROM tipo_proveedor WHERE tiprov_id = @p0", IdProveedor)
-        Ejecuta("DELETE FROM tsr_columnas_modulo WHERE colmod_nombre = @p0", "COLUMNA DE PRUEBA")
         Ejecuta("DELETE FROM tsr_conciliacion_vista WHERE usr_id = @p0", "ADMIN")
         For Each t In {"tsr_conciliacion_bsp", "tsr_conciliacion_backoffice", "tsr_ajuste_backoffice", "tsr_contabilizacion", "tsr_conciliacion_consulta", "tsr_conciliacion"}
             Ejecuta("DELETE FROM " & t & " WHERE concil_id = @p0", IdConcil)
@@ -348,7 +347,38 @@ Public Class ConciliacionTests
         End Try
     End Sub
 
-    ' Personalizar vista: a column left out in frmVista is no longer shown in that view.
+    ' BSP y BackOffice after a Números Boleto view: the BO ticket column holds the ticket numbers, not check boxes.
+    <Fact>
+    Public Sub TrasNumerosBoletoLaVistaBSPyBOMuestraElBoletoBO()
+        Dim frm = PeriodoElegido()
+        Try
+            Clic(frm, "tvConcil", "1")
+            Clic(frm, "tvVis", "2")
+            SinErrores()
+            Assert.Contains(1000000001.0, Boletos(frm, 1))
+            Assert.Contains(1000000002.0, Boletos(frm, 1))
+        Finally
+            Cierra(frm)
+        End Try
+    End Sub
+
+    ' Seleccionar Info. closed with the window's X chooses nothing: the view shown stays as it was.
+    <Fact>
+    Public Sub CerrarSeleccionarInfoSinElegirDejaLaVista()
+        Dim frm = PeriodoElegido()
+        Try
+            Clic(frm, "tvConcil", "8")
+            Dim titulo = M(Of ToolStripItem)(frm, "tslConsulta").Text
+            AlAbrirUna(Of frmConsulta)(Sub(f) f.Close())
+            Clic(frm, "tvCap", "2")
+            Assert.Equal(titulo, M(Of ToolStripItem)(frm, "tslConsulta").Text)
+            Assert.Equal(New Double() {1000000002, 1000000003}, Boletos(frm).ToArray())
+        Finally
+            Cierra(frm)
+        End Try
+    End Sub
+
+    ' Personalizar vista: a column of the seeded catalog left out in frmVista is no longer shown in that view.
     <Fact>
     Public Sub PersonalizarVistaOcultaLaColumna()
         Dim frm = PeriodoElegido()
@@ -356,18 +386,16 @@ Public Class ConciliacionTests
             Clic(frm, "tvConcil", "8")
             Dim fg = Grid(frm)
             Dim antes = fg.Cols.Count
-            Dim titulo = CStr(fg.Cols(4).Caption)
-            Ejecuta("INSERT INTO tsr_columnas_modulo (colmod_columna, colmod_modulo, colmod_nombre, pais) VALUES (4, 10, 'COLUMNA DE PRUEBA', 'MEXICO')")
             AlAbrirUna(Of frmVista)(Sub(f)
                                           Dim g = Grid(f)
-                                          g.SetData(g.Rows.Count - 1, 1, False)
+                                          g.SetData(Columna(g, 0).IndexOf("Dif. Contado") + 1, 1, False)
                                           M(Of ToolStripButton)(f, "tsbGuardar").PerformClick()
                                       End Sub)
             Llama(frm, "tsmiPersonalizarVista_Click", frm, EventArgs.Empty)
             SinErrores()
-            Assert.Equal(4, CInt(Valor("SELECT convis_columna FROM tsr_conciliacion_vista WHERE usr_id = 'ADMIN' AND convis_modulo = 10")))
+            Assert.Equal(11, CInt(Valor("SELECT convis_columna FROM tsr_conciliacion_vista WHERE usr_id = 'ADMIN' AND convis_modulo = 10")))
             Assert.Equal(antes - 1, fg.Cols.Count)
-            Assert.DoesNotContain(titulo, Enumerable.Range(0, fg.Cols.Count).Select(Function(c) CStr(fg.Cols(c).Caption)))
+            Assert.DoesNotContain("Dif. Contado", Enumerable.Range(0, fg.Cols.Count).Select(Function(c) CStr(fg.Cols(c).Caption)))
         Finally
             Cierra(frm)
         End Try

@@ -86,7 +86,9 @@ Public Class ReportesTests
             VerReporte(frm, "gridListado")
             Dim fg = M(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "fgRep")
             Assert.Equal(2, fg.Rows.Count - fg.Rows.Fixed)
-            Assert.Equal(3000.0, Suma(fg, 17))
+            ' Sales before taxes are the fares (cash + credit); the ticket amount adds the taxes (160 + 320).
+            Assert.Equal(3000.0, Suma(fg, 15))
+            Assert.Equal(3480.0, Suma(fg, 17))
             Assert.Equal(300.0, Suma(fg, 19))
             Assert.Empty(Mensajes)
             frm.MdiParent.Close()
@@ -119,7 +121,7 @@ Public Class ReportesTests
                 Assert.Equal("Boleto", hoja.GetRow(0).GetCell(1).StringCellValue)
                 Dim total As Double = 0
                 For r As Integer = 2 To hoja.LastRowNum
-                    total += hoja.GetRow(r).GetCell(17).NumericCellValue
+                    total += hoja.GetRow(r).GetCell(15).NumericCellValue
                 Next
                 Assert.Equal(3, hoja.LastRowNum - 1)
                 Assert.Equal(8000.0, total)
@@ -218,7 +220,7 @@ Public Class ReportesTests
             VerReporte(frm, "gridListado")
             Dim fg = M(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "fgRep")
             Assert.Equal(3, fg.Rows.Count - fg.Rows.Fixed)
-            Assert.Equal(8000.0, Suma(fg, 17))
+            Assert.Equal(8000.0, Suma(fg, 15))
             Assert.Empty(Mensajes)
             frm.MdiParent.Close()
         Finally

@@ -425,7 +425,13 @@ Namespace C1.Win.C1FlexGrid
             Clear(ClearFlags.All)
         End Sub
 
+        ''' <summary>With the Style flag the columns' styles go too: their DataType is reset.</summary>
         Public Sub Clear(ByVal flags As ClearFlags)
+            If (flags And ClearFlags.Style) <> 0 Then
+                For c As Integer = 0 To m_cols.Count - 1
+                    m_cols(c).DataType = Nothing
+                Next
+            End If
             If m_rows.Count = 0 OrElse m_cols.Count = 0 Then Exit Sub
             ClearRange(New CellRange(Me, 0, 0, m_rows.Count - 1, m_cols.Count - 1), flags)
             ViewChanged(True)
