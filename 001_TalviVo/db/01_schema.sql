@@ -484,7 +484,7 @@ CREATE TABLE tsr_contabilizacion (
 );
 
 CREATE TABLE tsr_dotacion_boleto (
-    dotbol_cantidad                  integer DEFAULT 0,
+    dotbol_cantidad                  integer GENERATED ALWAYS AS (dotbol_numero_termina - dotbol_numero_inicia + 1) STORED,
     dotbol_fecha_entrega             timestamp,
     dotbol_numero_inicia             numeric(18,0),
     dotbol_numero_termina            numeric(18,0),
@@ -635,7 +635,7 @@ CREATE TABLE usuario (
     usr_acceso_oficinas              integer DEFAULT 0,
     usr_activo                       integer DEFAULT 0,
     usr_email                        varchar(255),
-    usr_id                           varchar(15),
+    usr_id                           varchar(15) PRIMARY KEY,
     usr_materno                      varchar(255),
     usr_nombre                       varchar(255),
     usr_password                     varchar(255),

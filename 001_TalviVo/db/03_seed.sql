@@ -4,7 +4,8 @@
 --   * the menu tree of product 2 (intProducto = 2 in mdiTalviVo): modulo = a panel of nbMenu (its Tag),
 --     modulo_opcion = an item of the panel's menu msOp<Tag> (its Tag), _nivel_uno = an item of that
 --     item's drop-down, _nivel_dos = the buttons that frmAlertas, frmPerfiles, frmDotBol, frmCodigosBSP
---     and frmDirIatas show or hide (mond_id 10 New/Save, 20 Edit, 30 Delete); frmPerfilesMod lists the
+--     and frmDirIatas show or hide (mond_id 10 New/Save, 20 Edit, 30 Delete; frmPerfiles reads 20 as
+--     Delete and 30 as Edit); frmPerfilesMod lists the
 --     same tree to edit a role's permissions, which go to rol_modulo* with *_mostrar = 1;
 --   * one office, the agency's name (personalizacion), the countries of the office form, the ticket type
 --     of its country (tsr_tipo_boleto), the filter
@@ -66,8 +67,8 @@ INSERT INTO modulo_opcion_nivel_uno (prod_id, mod_id, op_id, monu_id, monu_descr
 INSERT INTO modulo_opcion_nivel_dos (prod_id, mod_id, op_id, monu_id, mond_id, mond_descripcion) VALUES
     (2, 1, 10, 30, 10, 'Guardar'),
     (2, 1, 20, 10, 10, 'Nuevo'),
-    (2, 1, 20, 10, 20, 'Modificar'),
-    (2, 1, 20, 10, 30, 'Eliminar'),
+    (2, 1, 20, 10, 20, 'Eliminar'),
+    (2, 1, 20, 10, 30, 'Modificar'),
     (2, 1, 30, 10, 10, 'Nuevo'),
     (2, 1, 30, 10, 20, 'Modificar'),
     (2, 1, 30, 10, 30, 'Eliminar'),
@@ -100,19 +101,19 @@ INSERT INTO pais (pais_id, pais_nombre) VALUES
     ('SV', 'EL SALVADOR'),
     ('HN', 'HONDURAS'),
     ('JM', 'JAMAICA'),
-    ('MX', 'MEXICO'),
+    ('MEX', 'MEXICO'),
     ('PA', 'PANAMA'),
     ('PE', 'PERU'),
     ('UY', 'URUGUAY'),
     ('VE', 'VENEZUELA');
 
-INSERT INTO pais_estado (pais_id, edo_id, edo_nombre) VALUES ('MX', 'CMX', 'CIUDAD DE MEXICO');
-INSERT INTO estado_ciudad (pais_id, edo_id, cd_id, cd_nombre) VALUES ('MX', 'CMX', '1', 'CIUDAD DE MEXICO');
+INSERT INTO pais_estado (pais_id, edo_id, edo_nombre) VALUES ('MEX', 'DF', 'CIUDAD DE MEXICO');
+INSERT INTO estado_ciudad (pais_id, edo_id, cd_id, cd_nombre) VALUES ('MEX', 'DF', '1', 'CIUDAD DE MEXICO');
 
 INSERT INTO sucursal (suc_id, rs_id, suc_nombre_comercial, suc_callenum, suc_colonia, suc_cp, suc_delegacion,
                       pais_id, edo_id, cd_id, suc_tel_uno, suc_tel_dos, suc_tel_tres, suc_email,
                       suc_fecha_captura, usr_id, suc_estatus, suc_fecha_actualizacion, suc_usr_id_actualizacion)
-VALUES ('1', 1, 'MATRIZ', '', '', '', '', 'MX', 'CMX', '1', '', '', '', '',
+VALUES ('1', 1, 'MATRIZ', '', '', '', '', 'MEX', 'DF', '1', '', '', '', '',
         now(), 'ADMIN', 1, now(), 'ADMIN');
 
 INSERT INTO usuario (usr_id, suc_id, usr_password, usr_acceso_oficinas, usr_nombre, usr_paterno, usr_materno,

@@ -55,13 +55,10 @@ Public Class frmAlertaBoletos
             Dim myQuery As String = "SELECT "
             myQuery += "b.tipbol_tipo, "
             ' Each allotment's size less the reports of its IATA that start inside it, as frmDotBol counts them;
-            ' allotment 1001-1100 with reports 1001-1020 and 1021-1030 gives 100 - 30 = 70 (joining the
-            ' reports row by row counted the allotment once per report).
-            Dim strRestantes As String = "SUM(((b.dotbol_numero_termina - b.dotbol_numero_inicia) + 1) - ISNULL((SELECT SUM((a.repbol_numero_termina - a.repbol_numero_inicia) + 1) FROM tsr_reporte_boleto a WHERE a.iata = b.iata AND a.repbol_numero_inicia BETWEEN b.dotbol_numero_inicia AND b.dotbol_numero_termina), 0))"
-            myQuery += strRestantes & " AS restantes "
+            ' allotment 1001-1100 with reports 1001-1020 and 1021-1030 gives 100 - 30 = 70.
+            myQuery += strBoletosRestantes & " AS restantes "
             myQuery += "FROM "
-            myQuery += "tsr_dotacion_boleto b, "
-            myQuery += "tsr_tipo_boleto c "
+            myQuery += strDotacionReportada
             myQuery += "WHERE "
             myQuery += "b.tipbol_tipo = c.tipbol_tipo AND "
             myQuery += "c.tipbol_alerta = 1 "
@@ -70,7 +67,7 @@ Public Class frmAlertaBoletos
             ' Grouping on the alert level lets the HAVING clause compare the sum against it.
             myQuery += "c.tipbol_alerta_boletos "
             myQuery += "HAVING "
-            myQuery += strRestantes & " <= c.tipbol_alerta_boletos "
+            myQuery += strBoletosRestantes & " <= c.tipbol_alerta_boletos "
 
             'Se anexa el query al command
             myCommand.CommandText = myQuery

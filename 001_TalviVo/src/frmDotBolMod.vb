@@ -446,7 +446,7 @@ Public Class frmDotBolMod
     End Sub
 
     Private Sub tsbGuardarNuevo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbGuardarNuevo.Click
-        If Guardar() Then Call NuevaCaptura()
+        If Guardar() Then tsbNuevo_Click(sender, e)
     End Sub
 
     ''' <summary>

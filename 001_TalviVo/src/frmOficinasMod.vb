@@ -394,7 +394,7 @@ Public Class frmOficinasMod
 
     Private Sub tmiQuitarImg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmiQuitarImg.Click
         btnLogo.Image = Nothing
-        ' With an empty Tag, the next save of an existing office sets suc_logo to NULL.
+        ' With no image and an empty Tag, the next save of an existing office sets suc_logo to NULL.
         btnLogo.Tag = ""
     End Sub
 
@@ -693,11 +693,10 @@ Public Class frmOficinasMod
                                 Exit Function
                             End Try
 
-                        Else
+                        ElseIf btnLogo.Image Is Nothing Then
 
-                            ' Runs whenever Tag is empty. The stored logo becomes NULL unless a
-                            ' file was chosen in this session, including a logo that ObtenerInfo
-                            ' displayed.
+                            ' Quitar imagen left the button empty: the stored logo becomes NULL. A
+                            ' logo that ObtenerInfo displayed is kept.
                             cmd.CommandText = "UPDATE sucursal SET suc_logo = NULL WHERE suc_id = @suc_id"
 
                             Try

@@ -109,6 +109,20 @@ Partial Module modTalviVo
     End Sub
 
     ''' <summary>
+    ''' FROM part of the low-stock queries: each allotment (b) with the tickets of the reports of its IATA that
+    ''' start inside it (r.reportados, summed per allotment in a derived table, so each allotment is counted
+    ''' once), then the ticket types (c).
+    ''' </summary>
+    Friend Const strDotacionReportada As String = "tsr_dotacion_boleto b LEFT JOIN (SELECT d.iata, d.dotbol_numero_inicia, d.dotbol_numero_termina, " & _
+        "SUM((a.repbol_numero_termina - a.repbol_numero_inicia) + 1) AS reportados FROM tsr_dotacion_boleto d, tsr_reporte_boleto a " & _
+        "WHERE a.iata = d.iata AND a.repbol_numero_inicia BETWEEN d.dotbol_numero_inicia AND d.dotbol_numero_termina " & _
+        "GROUP BY d.iata, d.dotbol_numero_inicia, d.dotbol_numero_termina) r ON r.iata = b.iata AND r.dotbol_numero_inicia = b.dotbol_numero_inicia " & _
+        "AND r.dotbol_numero_termina = b.dotbol_numero_termina, tsr_tipo_boleto c "
+
+    ''' <summary>Remaining stock of the grouped allotments, both ends inclusive: their size less the tickets reported in them.</summary>
+    Friend Const strBoletosRestantes As String = "SUM(((b.dotbol_numero_termina - b.dotbol_numero_inicia) + 1) - ISNULL(r.reportados, 0))"
+
+    ''' <summary>
     ''' Returns True when at least one alert-enabled ticket type has a remaining stock at or below
     ''' its alert threshold.
     ''' </summary>
@@ -124,8 +138,7 @@ Partial Module modTalviVo
             Dim strSql As String
             strSql = "SELECT COUNT(*) "
             strSql = strSql & "FROM "
-            strSql = strSql & "tsr_dotacion_boleto b, "
-            strSql = strSql & "tsr_tipo_boleto c "
+            strSql = strSql & strDotacionReportada
             strSql = strSql & "WHERE "
             strSql = strSql & "b.tipbol_tipo = c.tipbol_tipo AND "
             strSql = strSql & "c.tipbol_alerta = 1 "
@@ -133,11 +146,9 @@ Partial Module modTalviVo
             strSql = strSql & "b.tipbol_tipo, "
             strSql = strSql & "c.tipbol_alerta_boletos "
             strSql = strSql & "HAVING "
-            ' Remaining stock is each allocation's size less the reports of its IATA that start inside it,
-            ' both ends inclusive, as frmAlertaBoletos counts it: an allocation of 1000–1999 (1000 tickets)
-            ' with 1000–1099 and 1100–1199 reported leaves 800 (joining the reports row by row counted the
-            ' allocation once per report).
-            strSql = strSql & "SUM(((b.dotbol_numero_termina - b.dotbol_numero_inicia) + 1) - ISNULL((SELECT SUM((a.repbol_numero_termina - a.repbol_numero_inicia) + 1) FROM tsr_reporte_boleto a WHERE a.iata = b.iata AND a.repbol_numero_inicia BETWEEN b.dotbol_numero_inicia AND b.dotbol_numero_termina), 0)) <= c.tipbol_alerta_boletos "
+            ' Remaining stock as frmAlertaBoletos counts it: an allocation of 1000–1999 (1000 tickets)
+            ' with 1000–1099 and 1100–1199 reported leaves 800.
+            strSql = strSql & strBoletosRestantes & " <= c.tipbol_alerta_boletos "
             CmdDB.CommandText = strSql
             Try
                 ' With GROUP BY, ExecuteScalar reads the count of the first qualifying group, not

@@ -1,6 +1,6 @@
--- Stand-in for SQL Server for local runs and tests (stubs/SqlServer): the T-SQL functions and the text +
--- operator that the program's SQL uses, as PostgreSQL functions. Load it into each database before the
--- schema (psql -f compat.sql); the stand-in also runs it once per database when it first logs in there.
+-- Stand-in for SQL Server for local runs and tests (stubs/SqlServer): the T-SQL functions and the text + and
+-- integer LIKE operators that the program's SQL uses, as PostgreSQL functions. Load it into each database before
+-- the schema (psql -f compat.sql); the stand-in also runs it once per database when it first logs in there.
 -- Every statement can run again (CREATE OR REPLACE / checks).
 
 -- ISNULL(a, b): the stand-in rewrites it to COALESCE; this serves SQL written for PostgreSQL (procedures).
@@ -34,5 +34,16 @@ BEGIN
     IF NOT EXISTS (SELECT 1 FROM pg_operator
                    WHERE oprname = '+' AND oprleft = 'text'::regtype AND oprright = 'text'::regtype) THEN
         CREATE OPERATOR + (LEFTARG = text, RIGHTARG = text, FUNCTION = textcat);
+    END IF;
+END $$;
+
+-- n LIKE s with a number on the left: T-SQL compares the number's text.
+CREATE OR REPLACE FUNCTION integer_like_text(integer, text) RETURNS boolean
+    LANGUAGE sql IMMUTABLE AS 'SELECT $1::text LIKE $2';
+DO $$
+BEGIN
+    IF NOT EXISTS (SELECT 1 FROM pg_operator
+                   WHERE oprname = '~~' AND oprleft = 'integer'::regtype AND oprright = 'text'::regtype) THEN
+        CREATE OPERATOR ~~ (LEFTARG = integer, RIGHTARG = text, FUNCTION = integer_like_text);
     END IF;
 END $$;

@@ -9,42 +9,47 @@ Public Class CatalogosTests
             Ejecuta("INSERT INTO tsr_iata (iata, iata_pais) VALUES ('9999901', 'MEXICO')")
             Dim mdi As mdiTalviVo = Principal()
             Dim dotaciones As frmDotBol = Abre(Of frmDotBol)(mdi, "tsmiDotacionDeBoletos_Click")
+            ' Two ranges, the first saved with Guardar y nueva.
             AlAbrirUna(Of frmDotBolMod)(
                 Sub(f)
-                    CType(M(f, "cmbIata"), ComboBox).SelectedValue = "9999901"
-                    CType(M(f, "cmbTipBol"), ComboBox).SelectedValue = "TKTT"
-                    CType(M(f, "txtNumInicia"), TextBox).Text = "5000"
-                    CType(M(f, "txtNumTermina"), TextBox).Text = "5009"
-                    CType(M(f, "txtCantidad"), TextBox).Text = "10"
                     Respuesta = DialogResult.Yes
-                    Clic(f, "tsbGuardarCerrar")
+                    For Each rango In {({"5000", "5009", "tsbGuardarNuevo"}), ({"5010", "5019", "tsbGuardarCerrar"})}
+                        CType(M(f, "cmbIata"), ComboBox).SelectedValue = "9999901"
+                        CType(M(f, "cmbTipBol"), ComboBox).SelectedValue = "TKTT"
+                        CType(M(f, "txtNumInicia"), TextBox).Text = rango(0)
+                        CType(M(f, "txtNumTermina"), TextBox).Text = rango(1)
+                        Clic(f, rango(2))
+                    Next
                 End Sub)
             Clic(dotaciones, "tsbNew")
-            Dim fila As Integer = Columna(M(dotaciones, "fgCat"), 0).IndexOf("9999901") + 1
+            Dim fg As Object = M(dotaciones, "fgCat")
+            Dim fila As Integer = Columna(fg, 2).IndexOf("5000") + 1
             Assert.True(fila > 0, String.Join(" | ", Mensajes))
-            Assert.Equal(10.0, CDbl(M(dotaciones, "fgCat").GetData(fila, 5)))
+            Assert.Equal(10.0, CDbl(fg.GetData(fila, 5)))
+            ' The quantity is the server's: end - start + 1.
+            Assert.Equal({"10", "10"}, {CStr(fg.GetData(fila, 4)), CStr(fg.GetData(Columna(fg, 2).IndexOf("5010") + 1, 4))})
 
-            ' Sistema › Alertas: alert on TKTT when 5 tickets or fewer remain.
+            ' Sistema › Alertas: alert on TKTT when 15 tickets or fewer remain.
             Dim alertas As frmAlertas = Abre(Of frmAlertas)(mdi, "tsmiAlertas_Click")
             Dim g As Object = M(alertas, "fgCat")
             Dim tipo As Integer = Columna(g, 0).IndexOf("TKTT") + 1
             g.SetData(tipo, 1, True)
-            g.SetData(tipo, 2, 5)
+            g.SetData(tipo, 2, 15)
             Clic(alertas, "tsbGuardar")
 
-            ' Nothing used: no alert; 5 of 10 used, in two reports, leaves 5, the threshold.
+            ' Nothing used: no alert; 5 of 20 used, in two reports of the first range, leaves 15, the threshold.
             Assert.False(DesplegarAlertaBoletos())
             Ejecuta("INSERT INTO tsr_reporte_boleto (iata, repbol_numero_inicia, repbol_numero_termina) VALUES ('9999901', 5000, 5002)")
             Ejecuta("INSERT INTO tsr_reporte_boleto (iata, repbol_numero_inicia, repbol_numero_termina) VALUES ('9999901', 5003, 5004)")
             Clic(dotaciones, "tsbFiltrar")
-            Assert.Equal(5.0, CDbl(M(dotaciones, "fgCat").GetData(fila, 5)))
+            Assert.Equal(5.0, CDbl(fg.GetData(fila, 5)))
 
             ' Once the office is chosen, the main window raises the low-stock window.
             AlAbrir = Sub(f) If TypeOf f Is frmSelOficina Then f.Close()
             bMuestraVentanaOficinas = True
             Llama(mdi, "tmrVentanaOficinas_Tick", Nothing, EventArgs.Empty)
             Dim aviso As frmAlertaBoletos = mdi.MdiChildren.OfType(Of frmAlertaBoletos)().Single()
-            Assert.Equal("TKTT - RESTANTES: 5", CType(M(aviso, "tvAts"), TreeView).Nodes(0).Text)
+            Assert.Equal("TKTT - RESTANTES: 15", CType(M(aviso, "tvAts"), TreeView).Nodes(0).Text)
             Assert.Empty(Errores)
         Finally
             bMuestraVentanaOficinas = False
@@ -137,7 +142,7 @@ Public Class CatalogosTests
     End Sub
 
     <Fact>
-    Public Sub OficinaGuardadaConPaisEstadoYCiudad()
+    Public Sub OficinaNuevaEnElPaisDeOmisionYSuLogoSeConservaAlEditarla()
         Sesion()
         Try
             Dim mdi As mdiTalviVo = Principal()
@@ -145,22 +150,35 @@ Public Class CatalogosTests
             CType(M(mdi, "tsmiOficinas"), ToolStripItem).PerformClick()
             Espera(100)
             Dim oficinas As frmOficinas = mdi.MdiChildren.OfType(Of frmOficinas)().Single()
+            ' Only the name is given: country, state and city are the form's defaults.
             AlAbrirUna(Of frmOficinasMod)(
                 Sub(f)
                     CType(M(f, "txtNomComer"), TextBox).Text = "OFICINA DE PRUEBA"
-                    CType(M(f, "cmbPais"), ComboBox).SelectedValue = "MX"
-                    CType(M(f, "cmbEdo"), ComboBox).SelectedValue = "CMX"
-                    CType(M(f, "cmbCd"), ComboBox).SelectedValue = "1"
                     Respuesta = DialogResult.Yes
                     Clic(f, "tsbGuardarCerrar")
                 End Sub)
             Clic(oficinas, "tsbNew")
-            Assert.Contains("OFICINA DE PRUEBA", Columna(M(oficinas, "fgCat"), 1))
+            Dim fila As Integer = Columna(M(oficinas, "fgCat"), 1).IndexOf("OFICINA DE PRUEBA") + 1
+            Assert.True(fila > 0, String.Join(" | ", Mensajes))
             Dim suc = Consulta("SELECT pais_id, edo_id, cd_id FROM sucursal WHERE suc_nombre_comercial = 'OFICINA DE PRUEBA'")
-            Assert.Equal({"MX", "CMX", "1"}, {CStr(suc.Rows(0)(0)), CStr(suc.Rows(0)(1)), CStr(suc.Rows(0)(2))})
+            Assert.Equal({"MEX", "DF", "1"}, {CStr(suc.Rows(0)(0)), CStr(suc.Rows(0)(1)), CStr(suc.Rows(0)(2))})
+
+            ' Renamed with its stored logo on the button: the logo stays.
+            Using png As New IO.MemoryStream()
+                Call New Drawing.Bitmap(4, 4).Save(png, Drawing.Imaging.ImageFormat.Png)
+                Ejecuta("UPDATE sucursal SET suc_logo = @p0 WHERE suc_nombre_comercial = 'OFICINA DE PRUEBA'", png.ToArray())
+            End Using
+            AlAbrirUna(Of frmOficinasMod)(
+                Sub(f)
+                    CType(M(f, "txtNomComer"), TextBox).Text = "OFICINA DE PRUEBA 2"
+                    Clic(f, "tsbGuardarCerrar")
+                End Sub)
+            M(oficinas, "fgCat").Row = fila
+            Clic(oficinas, "tsbEdit")
+            Assert.False(IsDBNull(Consulta("SELECT suc_logo FROM sucursal WHERE suc_nombre_comercial = 'OFICINA DE PRUEBA 2'").Rows(0)(0)))
             Assert.Empty(Errores)
         Finally
-            Ejecuta("DELETE FROM sucursal WHERE suc_nombre_comercial = 'OFICINA DE PRUEBA'")
+            Ejecuta("DELETE FROM sucursal WHERE suc_nombre_comercial LIKE 'OFICINA DE PRUEBA%'")
         End Try
     End Sub
 

@@ -8,14 +8,15 @@ Public Class SeguridadTests
         Try
             Dim mdi As mdiTalviVo = Principal()
             Dim lista As frmPerfiles = Abre(Of frmPerfiles)(mdi, "tsmiPerfiles_Click")
-            ' Only Configuración › Seguridad › Perfiles is ticked; the tree ticks its ancestors.
+            ' Only Configuración › Seguridad › Perfiles › Modificar is ticked; the tree ticks its ancestors.
             AlAbrirUna(Of frmPerfilesMod)(
                 Sub(f)
                     CType(M(f, "txtNombre"), TextBox).Text = nombre
                     Dim arbol As TreeView = CType(M(f, "tvPrm"), TreeView)
                     Dim config As TreeNode = arbol.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) CStr(n.Tag) = "1")
                     Dim seguridad As TreeNode = config.Nodes.Cast(Of TreeNode)().First(Function(n) CStr(n.Tag) = "20")
-                    seguridad.Nodes.Cast(Of TreeNode)().First(Function(n) CStr(n.Tag) = "10").Checked = True
+                    Dim perfiles As TreeNode = seguridad.Nodes.Cast(Of TreeNode)().First(Function(n) CStr(n.Tag) = "10")
+                    perfiles.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Modificar").Checked = True
                     Respuesta = DialogResult.Yes
                     Clic(f, "tsbGuardarCerrar")
                 End Sub)
@@ -24,6 +25,12 @@ Public Class SeguridadTests
             Assert.Contains(nombre, Columna(M(lista, "fgCat"), 1))
 
             Dim rol As Integer = CInt(Consulta("SELECT rol_id FROM rol WHERE rol_descripcion = @p0", nombre).Rows(0)(0))
+            ' Filtered by its key (an integer column matched with LIKE).
+            CType(M(lista, "tscmbFiltro"), Control).Text = "Clave"
+            CType(M(lista, "tstxtFiltro"), Control).Text = CStr(rol)
+            Clic(lista, "tsbFiltrar")
+            Assert.Contains(nombre, Columna(M(lista, "fgCat"), 1))
+            Assert.DoesNotContain(Mensajes, Function(x) x.StartsWith("Ocurrió"))
             Ejecuta("INSERT INTO usuario (usr_id, suc_id, usr_password, usr_acceso_oficinas, usr_nombre, usr_paterno, usr_materno, " &
                     "usr_telefono, usr_email, rol_id, usr_activo) VALUES ('PRUPERFIL', '1', 'X', 1, 'PRUEBA', '', '', '', '', @p0, 1)", rol)
             strUsrId = "PRUPERFIL"
@@ -37,6 +44,11 @@ Public Class SeguridadTests
             Assert.True(CType(M(mdi, "tsmiPerfiles"), ToolStripItem).Available)
             Assert.False(CType(M(mdi, "tsmiUsuarios"), ToolStripItem).Available)
             Assert.False(CType(M(mdi, "tsmCatalogos"), ToolStripItem).Available)
+            lista.Close()
+            ' The profile's own list shows Edit (Modificar) and no Delete.
+            lista = Abre(Of frmPerfiles)(mdi, "tsmiPerfiles_Click")
+            Assert.True(CType(M(lista, "tsbEdit"), ToolStripItem).Available)
+            Assert.False(CType(M(lista, "tsbDel"), ToolStripItem).Available)
             lista.Close()
         Finally
             Ejecuta("DELETE FROM usuario WHERE usr_id = 'PRUPERFIL'")
