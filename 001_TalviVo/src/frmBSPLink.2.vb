@@ -211,9 +211,9 @@ Partial Public Class frmBSPLink
                 Else
                     strFecha = Mid(strTexto, InStr(1, strTexto, "Date of Application: ") + 21, 6)
                 End If
-                ' Reorders the six characters as positions 5-6, 3-4, 1-2 with slashes, so "240315"
-                ' becomes "15/03/24". CDate then reads it under the current culture.
-                dFechaEmision = CDate(Mid(strFecha, 5, 2) & "/" & Mid(strFecha, 3, 2) & "/" & Mid(strFecha, 1, 2))
+                ' Reads the six characters as year, month and day (positions 1-2, 3-4, 5-6), so
+                ' "240315" is 15 March 2024, whatever the current culture.
+                dFechaEmision = Date.ParseExact(strFecha, "yyMMdd", Globalization.CultureInfo.InvariantCulture)
 
                 ' Only a status code of "D" is domestic. Any other value, including a blank one,
                 ' is treated as international.
@@ -253,7 +253,7 @@ Partial Public Class frmBSPLink
                     strFecha = Mid(strTemp, InStr(1, strTemp, "<NOBR>") + 6)
                     strFecha = Mid(strFecha, InStr(1, strFecha, "middle>") + 7)
                     strFecha = Trim(Mid(strFecha, 1, InStr(1, strFecha, "<") - 1))
-                    dFechaBol = CDate(Mid(strFecha, 5, 2) & "/" & Mid(strFecha, 3, 2) & "/" & Mid(strFecha, 1, 2))
+                    dFechaBol = Date.ParseExact(strFecha, "yyMMdd", Globalization.CultureInfo.InvariantCulture)
 
                 End If
 
