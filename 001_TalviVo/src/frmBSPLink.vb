@@ -145,7 +145,7 @@ Partial Public Class frmBSPLink
                                         If h.Name = "status" AndAlso disp.type = "checkbox" Then
                                             disp.checked = True
                                         End If
-                                        If disp.type = "button" And (disp.value = "Query" Or disp.value = "Consulta") Then
+                                        If disp.type = "button" And (disp.value = "Query" Or disp.value = "Consulta" Or disp.value = "Consultar") Then
                                             ' bQueryButtonClicked is True only while the click
                                             ' event is being raised. If this handler is re-entered
                                             ' during that time, it does not click a second time.
@@ -244,9 +244,8 @@ Partial Public Class frmBSPLink
                                 ' the "adm" option, then the list option, then clicks the first
                                 ' "Submit" or "Aceptar" input and stops. Inputs after that button
                                 ' are never visited, so every control set here has to come before
-                                ' it in the page. An error anywhere in the fill is swallowed, so
-                                ' the form is not submitted and nothing further is triggered from
-                                ' this load.
+                                ' it in the page. An error anywhere in the fill ends the run with
+                                ' a message, and the form is not submitted.
                                 Try
                                     Dim x As HtmlElementCollection = Me.wbBSPLink.Document.Window.Frames("principal").Document.GetElementsByTagName("input")
                                     For Each h In x
@@ -333,6 +332,12 @@ Partial Public Class frmBSPLink
                                         End If
                                     Next
                                 Catch ex As Exception
+                                    Me.tsbDetener.Visible = False
+                                    modTalviVo.bNavegando = False
+                                    modTalviVo.bMensaje = True
+                                    modTalviVo.bActMsg = False
+                                    modTalviVo.strMsgAct = ""
+                                    MessageBox.Show("Ocurrió el siguiente error al llenar la consulta de ADM's: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                 End Try
                             Case 3
                                 Try
@@ -567,7 +572,7 @@ Partial Public Class frmBSPLink
                                                         ' reloads of the list and is emptied only when the
                                                         ' run finishes. intReembProc counts each newly
                                                         ' opened folio for the progress text.
-                                                        If InStr(1, strFoliosConsultados, strFolioSel) = 0 Then
+                                                        If InStr(1, " " & strFoliosConsultados & " ", " " & strFolioSel & " ") = 0 Then
                                                             intReembProc += 1
                                                             If Len(strFoliosConsultados) > 0 Then
                                                                 strFoliosConsultados = strFoliosConsultados & " " & strFolioSel
@@ -1713,9 +1718,8 @@ Partial Public Class frmBSPLink
                                                     ' Only documents with doc_estatus = 1 count. With
                                                     ' DISTINCT and ExecuteScalar, the first row's value
                                                     ' is kept when several match. & "" turns Nothing (no
-                                                    ' row) into an empty string. A DBNull value makes
-                                                    ' CStr throw, and since this query has no Try, the
-                                                    ' error reaches the outer Catch.
+                                                    ' row) into an empty string. A DBNull client key also
+                                                    ' becomes an empty string through Convert.ToString.
                                                     strQryDBE = "SELECT DISTINCT "
                                                     strQryDBE += "a.cte_clave_reservacion "
                                                     strQryDBE += "FROM "
@@ -1729,7 +1733,7 @@ Partial Public Class frmBSPLink
                                                     strQryDBE += "b.fv_numero = @numero"
                                                     cmBBuscador.Parameters.AddWithValue("@numero", dblFReemb)
                                                     cmBBuscador.CommandText = strQryDBE
-                                                    strIdCte = CStr(cmBBuscador.ExecuteScalar) & ""
+                                                    strIdCte = Convert.ToString(cmBBuscador.ExecuteScalar) & ""
 
                                                     ' The requester is the name of the document's holder
                                                     ' contact, joined through con_id_titular.
@@ -1786,6 +1790,7 @@ Partial Public Class frmBSPLink
                                                         Dim strVendedor As String
 
                                                         cmBIowa.Connection = cnBIowa
+                                                        Try
 
                                                         strQryDBE = "SELECT DISTINCT "
                                                         strQryDBE += "a.id_cliente "
@@ -1842,7 +1847,9 @@ Partial Public Class frmBSPLink
                                                         End Try
                                                         strSolicita = ""
                                                         dblIdCte = 0
+                                                        Finally
                                                         cnBIowa.Close()
+                                                        End Try
                                                     End If
                                                 Catch ex As Exception
                                                 End Try
