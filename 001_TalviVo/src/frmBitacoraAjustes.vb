@@ -137,9 +137,11 @@ Public Class frmBitacoraAjustes
                 ' stays empty.
                 MessageBox.Show("Ocurrio el siguiente error: '" & ex.Message & "'", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 cnConexion.Close()
+                If Not cnBitacora Is Nothing Then cnBitacora.Close()
                 Exit Sub
             End Try
             cnConexion.Close()
+            If Not cnBitacora Is Nothing Then cnBitacora.Close()
         End If
     End Sub
 
@@ -148,9 +150,7 @@ Public Class frmBitacoraAjustes
         sfdExcel.FilterIndex = 1
         sfdExcel.Filter = "Archivos de excel (*.xls)|*.xls|Todos los archivos (*.*)|*.*"
         sfdExcel.AddExtension = True
-        sfdExcel.ShowDialog()
-
-        If Len(sfdExcel.FileName) > 0 Then
+        If sfdExcel.ShowDialog() = DialogResult.OK AndAlso Len(sfdExcel.FileName) > 0 Then
             ' IncludeFixedCells writes the caption row and the totals row along with the data.
             fgCat.SaveExcel(sfdExcel.FileName, "BITACORA", C1.Win.C1FlexGrid.FileFlags.IncludeFixedCells)
             MessageBox.Show("El archivo se guardó correctamente!", "ARCHIVO GUARDADO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
