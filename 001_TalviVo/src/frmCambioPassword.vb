@@ -22,7 +22,7 @@ Public Class frmCambioPassword
             Exit Sub
         End If
 
-        If Me.txtPassword.Text = "ADMIN" Or Me.txtPassword.Text = "admin" Then
+        If String.Equals(Me.txtPassword.Text, "admin", StringComparison.OrdinalIgnoreCase) Then
             MessageBox.Show("El password no puede ser admin", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.txtConfirma.Focus()
             Exit Sub

@@ -29,6 +29,9 @@ Public Class InicioTests
             cambio.txtPassword.Text = "admin" : cambio.txtConfirma.Text = "admin"
             cambio.btnAceptar.PerformClick()
             Assert.Contains("El password no puede ser admin", Mensajes)
+            cambio.txtPassword.Text = "Admin" : cambio.txtConfirma.Text = "Admin"
+            cambio.btnAceptar.PerformClick()
+            Assert.Equal(2, Mensajes.Where(Function(m) m = "El password no puede ser admin").Count())
             cambio.txtPassword.Text = "Nueva1" : cambio.txtConfirma.Text = "Nueva1"
             cambio.btnAceptar.PerformClick()
             Assert.Equal(DialogResult.OK, cambio.DialogResult)
