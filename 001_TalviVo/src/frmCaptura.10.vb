@@ -771,6 +771,7 @@ Partial Public Class frmCaptura
                                 ' language follows intIdioma (1, 2 or 3). Any other value shows no
                                 ' message, but the function still returns False.
                                 cnAux.Close()
+                                cnAux1.Close()
                                 Select Case intIdioma
                                     Case 1
                                         MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -922,6 +923,7 @@ Partial Public Class frmCaptura
             ' Blank booking references are excluded, so documents without a reference are not all
             ' matched at once. A NULL conbsp_record fails the comparison and is excluded too.
             strSelect &= "a.doc_record IN (SELECT j.conbsp_record FROM tsr_conciliacion_bsp j WHERE j.concil_id = " & dblIdConcil & " AND j.conbsp_record <> '' AND LEN(j.conbsp_record) > 0 ) AND "
+            strSelect &= "b.fv_numero NOT IN (SELECT conbsp_boleto FROM tsr_conciliacion_bsp WHERE concil_id = " & dblIdConcil & ") AND "
             ' The first branch keeps only documents whose folio matches no document in the period
             ' under the same filters. The exclusion compares folio alone, not branch (suc_id) or
             ' document type. A folio used in the period by any matching document removes every
@@ -1471,6 +1473,7 @@ Partial Public Class frmCaptura
 
                         Catch ex As Exception
                             cnAux.Close()
+                            cnAux1.Close()
                             Select Case intIdioma
                                 Case 1
                                     MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -1490,8 +1493,8 @@ Partial Public Class frmCaptura
                 End Try
             End While
 
-            ' The connections are closed only on the path without errors. An insert failure closes
-            ' only cnAux before returning.
+            ' The connections are closed here on the path without errors. An insert failure or any
+            ' other error closes both before returning.
             drReaderAux.Close()
 
             cnAux.Close()
@@ -1503,6 +1506,8 @@ Partial Public Class frmCaptura
                 ' returns False.
                 MessageBox.Show("Ocurrio el siguiente error: " & ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 InfoBO_CONSOLID = False
+                cnAux.Close()
+                If Not cnAux1 Is Nothing Then cnAux1.Close()
             End Try
 
         End If
