@@ -184,6 +184,7 @@ Partial Public Class frmCaptura
         cnnTiposProv = DbAntBOF()
 
         If Not cnnTiposProv Is Nothing Then
+            Try
             Dim cmdTiposProv As New SqlCommand
             With cmdTiposProv
                 .Connection = cnnTiposProv
@@ -220,7 +221,9 @@ Partial Public Class frmCaptura
                 cmbTipProv.DataSource = dsTiposProv.Tables("TiposProveedor")
 
             End With
-            cnnTiposProv.Close()
+            Finally
+                cnnTiposProv.Close()
+            End Try
         End If
 
     End Sub
