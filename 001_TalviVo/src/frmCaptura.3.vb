@@ -409,6 +409,7 @@ Partial Public Class frmCaptura
                         If rbSemanal.Checked Then
                             ' A file that cannot be loaded or read throws into the outer handler.
                             objPDF = org.pdfbox.pdmodel.PDDocument.load(txtBSP.Text)
+                            Try
                             stripper = New org.pdfbox.util.PDFTextStripper
                             ' blnEncontro only keeps the loop running; every exit is an Exit Do.
                             blnEncontro = True
@@ -452,6 +453,9 @@ Partial Public Class frmCaptura
                                     txtNombre.Enabled = True
                                 End If
                             End If
+                            Finally
+                                objPDF.close()
+                            End Try
                         End If
 
                 End Select
