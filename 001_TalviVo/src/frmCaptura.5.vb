@@ -18,6 +18,7 @@ Partial Public Class frmCaptura
 
         Dim strPerBSP As String = PeriodoBSP(dtFecIni.Value, dtFecFin.Value)
         Dim cnSQL As SqlConnection
+        Dim cnSQL2 As SqlConnection
         Dim cmdSQL As SqlCommand
         Dim strSQL As String
         Dim dblIdConcil As Double
@@ -231,24 +232,41 @@ Partial Public Class frmCaptura
                 Case Else
                     If bAnt = True And bIATAFree <> True Then
                         dblIdConcil = CargarInfoNetMEX(dblIdConcil, txtBSP.Text, txtBO.Text, dtFecIni.Value, dtFecFin.Value, txtNombre.Text, dtFecIniVal, dtFecFinVal, txtIata.Text, intSist, rbPrevio.Checked, strUsrId, bIATAFree, "", False)
-                        ' On this path a 0 from the loader ends the work here, so the error block
-                        ' below and its message are skipped.
+                        ' On this path a 0 from the loader ends the work here, so the cleanup in
+                        ' the error block below is skipped.
                         If dblIdConcil = 0 Then
+                            Select Case intIdioma
+                                Case 1
+                                    MessageBox.Show("Error al cargar la informacion!", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                Case 2
+                                    MessageBox.Show("An error has occurred while trying to upload the data!", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                Case 3
+                                    MessageBox.Show("Erro ocurriu!", "ERRO", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            End Select
+                            Me.Cursor = Cursors.Default
                             Exit Sub
                         End If
                     ElseIf strPais = "COLOMBIA" Then
-                        ' For Colombia only code 9 loads data. With any other code, dblIdConcil
-                        ' keeps the value found by the name lookup, and the steps below run on
-                        ' that id.
+                        ' For Colombia only code 9 loads data. With any other code, nothing is
+                        ' loaded and dblIdConcil is set to 0, so the error block below runs.
                         Select Case intSist
                             Case 9
                                 dblIdConcil = CargarInfoNetMEX(dblIdConcil, txtBSP.Text, txtBO.Text, dtFecIni.Value, dtFecFin.Value, txtNombre.Text, dtFecIniVal, dtFecFinVal, txtIata.Text, intSist, rbPrevio.Checked, strUsrId, bIATAFree, "", False)
                             Case Else
-
+                                dblIdConcil = 0
                         End Select
                     Else
                         dblIdConcil = CargarInfoNetMEX(dblIdConcil, txtBSP.Text, txtBO.Text, dtFecIni.Value, dtFecFin.Value, txtNombre.Text, dtFecIniVal, dtFecFinVal, txtIata.Text, intSist, rbPrevio.Checked, strUsrId, bIATAFree, "", False)
                         If dblIdConcil = 0 Then
+                            Select Case intIdioma
+                                Case 1
+                                    MessageBox.Show("Error al cargar la informacion!", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                Case 2
+                                    MessageBox.Show("An error has occurred while trying to upload the data!", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                Case 3
+                                    MessageBox.Show("Erro ocurriu!", "ERRO", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            End Select
+                            Me.Cursor = Cursors.Default
                             Exit Sub
                         End If
                     End If
@@ -332,6 +350,8 @@ Partial Public Class frmCaptura
                     End Select
                     Exit Sub
                 End Try
+                trnConcil.Commit()
+                cnSQL.Close()
                 Select Case intIdioma
                     Case 1
                         MessageBox.Show("Error al cargar la informacion!", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -356,10 +376,10 @@ Partial Public Class frmCaptura
                     ' while each loop runs its updates. A SqlConnection without MARS allows only
                     ' one open reader, so every update, count and insert goes through cmd2 on
                     ' cnSQL2.
-                    Dim cnSQL2 As SqlConnection = DbConn
+                    cnSQL2 = DbConn
                     Try
                         ' A failure opening the back-office connection is ignored. cnODBC then
-                        ' stays Nothing, and the Else branch below closes only cnSQL.
+                        ' stays Nothing, and the Else branch below closes cnSQL and cnSQL2.
                         cnODBC = DbIW()
                     Catch ex As Exception
                     End Try
@@ -482,6 +502,10 @@ Partial Public Class frmCaptura
                         Catch ex As Exception
                             MessageBox.Show(ex.Message)
                             cnODBC.Close()
+                            cnSQL.Close()
+                            cnSQL2.Close()
+                            Me.Cursor = Cursors.Default
+                            Exit Sub
                         End Try
 
                         ''CHECAR SI CONTIENE BOLETOS DUPLICADOS ---inicia
@@ -545,9 +569,12 @@ Partial Public Class frmCaptura
                             End While
                             dtrSQL.Close()
                         Catch ex As Exception
+                            MessageBox.Show(ex.Message)
                             cnODBC.Close()
                             cnSQL.Close()
                             cnSQL2.Close()
+                            Me.Cursor = Cursors.Default
+                            Exit Sub
                         End Try
                         ''CHECAR SI CONTIENE BOLETOS DUPLICADOS ---fin
 
@@ -763,6 +790,7 @@ Partial Public Class frmCaptura
                         cnSQL2.Close()
                     Else
                         cnSQL.Close()
+                        cnSQL2.Close()
                     End If
 
             End Select
@@ -809,7 +837,12 @@ Partial Public Class frmCaptura
             Me.Cursor = Cursors.Default
         Catch ex As Exception
 
-            ' Any exception not handled above ends the work, showing only its message.
+            ' Any exception not handled above ends the work: the connections are closed, the
+            ' cursor is restored and its message is shown.
+            If Not cnODBC Is Nothing Then cnODBC.Close()
+            If Not cnSQL Is Nothing Then cnSQL.Close()
+            If Not cnSQL2 Is Nothing Then cnSQL2.Close()
+            Me.Cursor = Cursors.Default
             MessageBox.Show(ex.Message)
             Exit Sub
 
