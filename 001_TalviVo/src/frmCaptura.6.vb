@@ -312,13 +312,13 @@ Partial Public Class frmCaptura
                         ' loader. Both write through the same connection and transaction.
                         If Not chbConsolid.Checked Then
                             If Not InfoPDF2(strArchBSP, dtFecIni, dtFecFin, dblIdConcil, dtFecIniVal, dtFecFinVal, strServidor, strSepDecimales, bIATAFree, conInserta, tranInserta) Then
-                                tranInserta.Commit()
+                                tranInserta.Rollback()
                                 conInserta.Close()
                                 Return 0
                             End If
                         Else
                             If Not InfoPDF2_CONSOLID(strArchBSP, dtFecIni, dtFecFin, dblIdConcil, dtFecIniVal, dtFecFinVal, strServidor, strSepDecimales, bIATAFree, conInserta, tranInserta) Then
-                                tranInserta.Commit()
+                                tranInserta.Rollback()
                                 conInserta.Close()
                                 Return 0
                             End If
@@ -332,13 +332,13 @@ Partial Public Class frmCaptura
                         ' is checked.
                         If strTechUsuId = "169" And chbConsolid.Checked Then
                             If Not InfoBO_CONSOLID(strArchBO, strIata, dtFecIni, dtFecFin, dblIdConcil, conInserta, tranInserta, intBO) Then
-                                tranInserta.Commit()
+                                tranInserta.Rollback()
                                 conInserta.Close()
                                 Return 0
                             End If
                         Else
                             If Not InfoBO(strArchBO, strIata, dtFecIni, dtFecFin, dblIdConcil, conInserta, tranInserta, intBO) Then
-                                tranInserta.Commit()
+                                tranInserta.Rollback()
                                 conInserta.Close()
                                 Return 0
                             End If
@@ -351,6 +351,14 @@ Partial Public Class frmCaptura
 
             Return dblIdConcil
         Catch ex As Exception
+            Try
+                If tranInserta IsNot Nothing AndAlso tranInserta.Connection IsNot Nothing Then
+                    tranInserta.Rollback()
+                End If
+            Catch
+            End Try
+            If tranInserta IsNot Nothing Then tranInserta.Dispose()
+            If conInserta IsNot Nothing Then conInserta.Close()
             Return 0
         End Try
     End Function
