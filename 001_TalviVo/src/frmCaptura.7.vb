@@ -98,16 +98,20 @@ Partial Public Class frmCaptura
 
             strPdfText = New System.Text.StringBuilder
 
-            ' Pages are joined with nothing between them. A page whose text does not end in a line
-            ' feed runs into the first line of the next page.
-            For intCuentaPag = 1 To oPdfRead.NumberOfPages
-                ' A new strategy is created for each page because the strategy accumulates text.
-                ' Reusing one would repeat the text of earlier pages.
-                oStrategy = New iTextSharp.text.pdf.parser.SimpleTextExtractionStrategy()
-                strPdfPage = PdfTextExtractor.GetTextFromPage(oPdfRead, intCuentaPag, oStrategy)
-                strPDF = strPDF & strPdfPage
-            Next
-            oPdfRead.Close()
+            ' Pages are joined with a line feed when the text so far does not already end in one,
+            ' so the last line of a page does not run into the first line of the next page.
+            Try
+                For intCuentaPag = 1 To oPdfRead.NumberOfPages
+                    ' A new strategy is created for each page because the strategy accumulates text.
+                    ' Reusing one would repeat the text of earlier pages.
+                    oStrategy = New iTextSharp.text.pdf.parser.SimpleTextExtractionStrategy()
+                    strPdfPage = PdfTextExtractor.GetTextFromPage(oPdfRead, intCuentaPag, oStrategy)
+                    If Len(strPDF) > 0 AndAlso Not strPDF.EndsWith(vbLf, StringComparison.Ordinal) Then strPDF = strPDF & vbLf
+                    strPDF = strPDF & strPdfPage
+                Next
+            Finally
+                oPdfRead.Close()
+            End Try
 
             'Lee periodo del archivo BSPLINK
             strPagePDF = ""
@@ -185,6 +189,7 @@ Partial Public Class frmCaptura
             Catch exc As Exception
                 myTrans.Rollback()
                 cnObj.Close()
+                cn.Close()
                 Select Case intIdioma
                     Case 1
                         MessageBox.Show("Ocurrió el siguiente error: '" & exc.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -197,8 +202,9 @@ Partial Public Class frmCaptura
                 Exit Function
             End Try
 
-            ' Each pass handles the text up to the next LF and then drops it from strPDF. The loop
-            ' ends when no LF is left, so text after the last LF is not read.
+            ' Each pass handles the text up to the next LF and then drops it from strPDF. When no LF
+            ' is left, a pending document gets one closing pass and the loop ends, so text after
+            ' the last LF is not read.
             Do While blnLeeRegPDF
                 strRegPDF = strPDF
 
@@ -947,6 +953,10 @@ Partial Public Class frmCaptura
                     ' Drops the line just handled, including its LF.
                     strPDF = Mid(strPDF, InStr(1, strPDF, vbLf, vbBinaryCompare) + 1)
 
+                ElseIf blnInsertar = True And Len(strNumBoleto) > 0 And IsNumeric(strNumBoleto) = True Then
+                    ' A closing coupon-set line makes one more pass so the pending document is
+                    ' written.
+                    strPDF = "CNJ" & vbLf
                 Else
                     blnLeeRegPDF = False
                 End If
