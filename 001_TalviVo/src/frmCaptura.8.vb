@@ -121,17 +121,18 @@ Partial Public Class frmCaptura
             bEliminaCarReturn = False
             PDFFile = New PdfReader(strArchBSP)
             sbTexto = New StringBuilder()
-            ' Page texts are joined with no separator, so line splitting depends only on the
-            ' line feeds the extractor emits.
+            ' A line feed is added after each page's text, so the last line of a page never
+            ' runs into the first line of the next page.
             For intContPaginas = 1 To PDFFile.NumberOfPages
                 ' A new strategy is created for each page because SimpleTextExtractionStrategy
                 ' accumulates text across calls. Reusing one strategy would append earlier
                 ' pages again.
                 objEstrategia = New SimpleTextExtractionStrategy()
                 sTextoTmp = PdfTextExtractor.GetTextFromPage(PDFFile, intContPaginas, objEstrategia)
-                sTextoPDF &= sTextoTmp
+                sTextoPDF &= sTextoTmp & vbLf
             Next
             PDFFile.Close()
+            PDFFile = Nothing
 
             strPeriodoBSP = ""
             ' The label is 23 characters long, so +24 skips the label and the character after
@@ -201,6 +202,7 @@ Partial Public Class frmCaptura
                 ' only this method's work.
                 myTrans.Rollback()
                 cnObj.Close()
+                cnObj2.Close()
                 ' Language 1 is Spanish, 2 is English and 3 is Portuguese. Any other value
                 ' shows no message, but the function still returns False.
                 Select Case modTalviVo.intIdioma
@@ -753,6 +755,8 @@ Partial Public Class frmCaptura
         Catch ex As Exception
             ' Catches failures in opening or reading the PDF, opening the second connection,
             ' and the two lookups, which are not covered by the inner handlers.
+            If PDFFile IsNot Nothing Then PDFFile.Close()
+            If cnObj2 IsNot Nothing Then cnObj2.Close()
             myTrans.Rollback()
             cnObj.Close()
             Select Case modTalviVo.intIdioma
