@@ -29,13 +29,17 @@ Public Class frmCargarInfoAdicional
 
     Private Sub btnCargar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCargar.Click
 
+        If bgwCarga.IsBusy Then Exit Sub
         bgwCarga.RunWorkerAsync()
 
     End Sub
 
     Private Sub bgwCarga_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bgwCarga.DoWork
         Dim conn As New System.Data.OleDb.OleDbConnection
+        Dim connA As SqlConnection = Nothing
+        Dim dr As System.Data.OleDb.OleDbDataReader = Nothing
         conn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & txtBO.Text & ";Extended Properties=""Excel 8.0;HDR=YES;IMEX=1"""
+        Try
         conn.Open()
 
         If Not conn Is Nothing Then
@@ -43,12 +47,11 @@ Public Class frmCargarInfoAdicional
             Dim comm As New System.Data.OleDb.OleDbCommand
             comm.Connection = conn
 
-            Dim connA As SqlConnection = DbConn()
+            connA = DbConn()
             Dim commA As New SqlCommand
             commA.Connection = connA
 
             Dim sql As String
-            Dim dr As System.Data.OleDb.OleDbDataReader
 
             sql = "SELECT * "
             sql = sql & "FROM [BO$] "
@@ -63,7 +66,7 @@ Public Class frmCargarInfoAdicional
 
                 i = i + 1
 
-                lblBoletos.Text = "Boletos leidos: " & Format(i, "n")
+                Me.Invoke(New Action(Of String)(AddressOf MostrarBoletos), "Boletos leidos: " & Format(i, "n"))
 
                 'buscar el id de la conciliacion
                 sql = "SELECT TOP 1 concil_id FROM tsr_conciliacion_bsp WHERE conbsp_boleto = @boleto"
@@ -112,8 +115,17 @@ Public Class frmCargarInfoAdicional
 
             MessageBox.Show("Proceso terminado!")
         End If
+        Finally
+            If dr IsNot Nothing Then dr.Close()
+            conn.Close()
+            If connA IsNot Nothing Then connA.Close()
+        End Try
 
 
+    End Sub
+
+    Private Sub MostrarBoletos(ByVal texto As String)
+        lblBoletos.Text = texto
     End Sub
 
     Private Sub frmCargarInfoAdicional_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
