@@ -9,6 +9,7 @@ Public Class frmCartaReembolso
 
     'variables del formulario
     Private strQuery As String
+    Private rptCarta As ReportDocument
 
     '***************************************************************************************************************
     'Nombre: Query
@@ -48,6 +49,7 @@ Public Class frmCartaReembolso
         Dim myParameterCname As ParameterFieldDefinition
         'se crea una instancia de reportdocument
         Dim myReportDocument As ReportDocument = New ReportDocument
+        rptCarta = myReportDocument
         'se declara la direccion del reporte para cargarlo
         Dim filepath As String = ""
         filepath = Application.StartupPath + "\Reportes\" + "rptCartaReemb.rpt"
@@ -116,6 +118,16 @@ Public Class frmCartaReembolso
 
         End If
 
+    End Sub
+
+    Private Sub frmCartaReembolso_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        'libera el reporte al cerrar la forma
+        crvRep.ReportSource = Nothing
+        If Not rptCarta Is Nothing Then
+            rptCarta.Close()
+            rptCarta.Dispose()
+            rptCarta = Nothing
+        End If
     End Sub
 
 
