@@ -38,7 +38,7 @@ Public Class frmCodigosBSP
                 result = command.ExecuteReader()
 
                 ' The buttons start visible from the designer. Only rows that are returned can
-                ' hide them, so with no rows, or a swallowed error, all three stay as designed.
+                ' hide them, so with no rows all three stay as designed. An error hides all three.
                 ' mond_id 10, 20 and 30 drive New, Edit and Delete respectively.
                 While result.Read
                     Select Case CInt(result("mond_id"))
@@ -65,6 +65,9 @@ Public Class frmCodigosBSP
                 result.Close()
 
             Catch ex As Exception
+                tsbNew.Visible = False
+                tsbEdit.Visible = False
+                tsbDel.Visible = False
             End Try
             DbConn.Close()
         End If
@@ -137,7 +140,7 @@ Public Class frmCodigosBSP
                 tscmbFiltro.Items.Add("Código IATA")
                 tscmbFiltro.Items.Add("LA")
                 tscmbFiltro.Items.Add("Descrição")
-                tscmbFiltro.Text = "Todas"
+                tscmbFiltro.Text = "Todos"
         End Select
 
     End Sub
@@ -396,6 +399,8 @@ Public Class frmCodigosBSP
 
                         st.Commit()
                         DbConn.Close()
+                    Else
+                        Exit Sub
                     End If
                 Else
                     Select Case intIdioma
