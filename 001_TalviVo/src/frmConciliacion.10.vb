@@ -86,7 +86,7 @@ Partial Public Class frmConciliacion
                         strSQL = strSQL & "b.conbo_fecha_emision BETWEEN '" & Format(dtPerFecIni, "yyyyMMdd") & "' AND '" & Format(dtPerFecFin, "yyyyMMdd") & "') "
                     End If
                     strSQL = strSQL & "UNION ALL "
-                    strSQL = strSQL & "SELECT *, 1 AS conciliado "
+                    strSQL = strSQL & "SELECT *, 2 AS conciliado "
                     strSQL = strSQL & "FROM "
                     strSQL = strSQL & "tsr_conciliacion_bsp a, "
                     strSQL = strSQL & "tsr_conciliacion_backoffice b, "
@@ -168,7 +168,7 @@ Partial Public Class frmConciliacion
                         strSQL = strSQL & "b.conbo_fecha_emision BETWEEN '" & Format(dtPerFecIni, "yyyyMMdd") & "' AND '" & Format(dtPerFecFin, "yyyyMMdd") & "') "
                     End If
                     strSQL = strSQL & "UNION ALL "
-                    strSQL = strSQL & "SELECT *, 1 AS conciliado "
+                    strSQL = strSQL & "SELECT *, 2 AS conciliado "
                     strSQL = strSQL & "FROM "
                     strSQL = strSQL & "tsr_conciliacion_bsp a, "
                     strSQL = strSQL & "tsr_conciliacion_backoffice b, "
@@ -245,7 +245,7 @@ Partial Public Class frmConciliacion
                     strSQL = strSQL & "b.conbo_fecha_emision BETWEEN '" & Format(dtPerFecIni, "yyyyMMdd") & "' AND '" & Format(dtPerFecFin, "yyyyMMdd") & "') "
                 End If
                 strSQL = strSQL & "UNION ALL "
-                strSQL = strSQL & "SELECT *, 1 AS conciliado "
+                strSQL = strSQL & "SELECT *, 2 AS conciliado "
                 strSQL = strSQL & "FROM "
                 strSQL = strSQL & "tsr_conciliacion_bsp a, "
                 strSQL = strSQL & "tsr_conciliacion_backoffice b "
@@ -1307,7 +1307,7 @@ Partial Public Class frmConciliacion
                                     fgCat.SetData(fgCat.Rows.Count - 1, 43, rsConciliado.Item("conbo_id"))
                                     fgCat.SetData(fgCat.Rows.Count - 1, 44, rsConciliado.Item("conbo_seriefac"))
                                     fgCat.SetData(fgCat.Rows.Count - 1, 45, rsConciliado.Item("conbo_numfac"))
-                                    fgCat.SetData(fgCat.Rows.Count - 1, 47, rsConciliado.Item("conbo_ruta"))
+                                    fgCat.SetData(fgCat.Rows.Count - 1, 46, rsConciliado.Item("conbo_ruta"))
                                     If strProductKey = "QAWPYCBHMKSFEUGVYA" Then
                                         fgCat.SetData(fgCat.Rows.Count - 1, 48, rsConciliado.Item("iaic_agente"))
                                         fgCat.SetData(fgCat.Rows.Count - 1, 49, rsConciliado.Item("iaic_poliza"))
@@ -1409,9 +1409,11 @@ Partial Public Class frmConciliacion
                         MessageBox.Show("O siguinte erro ocurriu: '" & ex.Message & "'", "ERRO", _
                                  MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Select
+                If Not cnTemp Is Nothing Then cnTemp.Close()
                 cn.Close()
                 Exit Sub
             End Try
+            If Not cnTemp Is Nothing Then cnTemp.Close()
             cn.Close()
         End If
 

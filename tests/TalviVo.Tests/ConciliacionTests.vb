@@ -342,6 +342,11 @@ Public Class ConciliacionTests
             Assert.Equal(New Double() {1000000002, 1000000003}, Boletos(frm).ToArray())
             Assert.Contains(1000000004, Boletos(frm, 2))
             Assert.DoesNotContain(1000000001, Boletos(frm, 2))
+            ' Marked as reconciled by hand, it shows in Conciliados Todos with the differences' highlight.
+            Ejecuta("UPDATE tsr_conciliacion_backoffice SET conbo_concil_num = 1, conbo_concil_cant = 1 WHERE conbo_boleto = 1000000002")
+            Clic(frm, "tvConcil", "7")
+            Assert.Same(Grid(frm).Styles("CustomStyle2"), Grid(frm).GetCellRange(Fila(frm, 1000000002), 0).Style)
+            Assert.NotSame(Grid(frm).Styles("CustomStyle2"), Grid(frm).GetCellRange(Fila(frm, 1000000001), 0).Style)
         Finally
             Cierra(frm)
         End Try
