@@ -22,9 +22,9 @@ Partial Public Class frmConciliacion
         ' Columns are addressed only by position, so the count must cover the highest index
         ' any branch below writes. The Spanish Colombia layout writes up to index 57 and needs
         ' 58. The Spanish layout for this product key writes up to 49 and needs 50. Every
-        ' other layout stops at 47 and needs 48. The product key test runs first, so it sets
-        ' the count even when strPais is COLOMBIA.
-        If strProductKey = "QAWPYCBHMKSFEUGVYA" Then
+        ' other layout stops at 47 and needs 48. The product key test skips COLOMBIA, so that
+        ' layout always gets 58.
+        If strProductKey = "QAWPYCBHMKSFEUGVYA" AndAlso strPais <> "COLOMBIA" Then
             fgCat.Cols.Count = 50
         Else
             If strPais = "COLOMBIA" Then
@@ -622,8 +622,7 @@ Partial Public Class frmConciliacion
                         fgCat.Cols(31).DataType = GetType(System.Double)
                         fgCat.Cols(31).Format = "n"
                     Case "SALVADOR", "COSTA RICA"
-                        fgCat.Cols(31).DataType = GetType(System.Double)
-                        fgCat.Cols(31).Format = "n"
+                        fgCat.Cols(31).Visible = False
                     Case "JAMAICA"
                         fgCat.Cols(31).Caption = "DIff. Canc. Fee"
                         fgCat.Cols(31).DataType = GetType(System.Double)
