@@ -24,6 +24,7 @@ Partial Public Class frmConciliacion
             Dim selCmd As SqlCommand
             Dim selRd As SqlDataReader
             Dim selConn1 As SqlConnection = DbConn()
+            If Not selConn1 Is Nothing Then selConn1.Close()
 
             Dim strSel As String = ""
             Dim arrIdConcil() As String = New String() {}
@@ -43,7 +44,7 @@ Partial Public Class frmConciliacion
 
             ' Each UNION ALL block picks one kind of mismatch: cash, then credit, then taxes. A
             ' ticket that differs in several amounts comes back once per block, and the read loop
-            ' keeps only one row per ticket.
+            ' keeps only one row per BSP/BO pair.
             strSel = "SELECT *, 1 AS conciliado "
             strSel &= "FROM "
             strSel &= "tsr_conciliacion_bsp a, "
@@ -177,8 +178,8 @@ Partial Public Class frmConciliacion
 
                 End If
 
-                ' Leaves out BSP tickets already paired by ticket number within reconciliation
-                ' IdConcil, so this block only adds pairs found through the record.
+                ' Leaves out BSP tickets already paired by ticket number within the same
+                ' reconciliation scope, so this block only adds pairs found through the record.
                 strSel &= "AND a.conbsp_boleto NOT IN ( "
                 strSel &= "SELECT a.conbsp_boleto "
                 strSel &= "FROM "
@@ -188,7 +189,13 @@ Partial Public Class frmConciliacion
                 strSel &= "WHERE "
                 strSel &= "b.conbo_boleto = a.conbsp_boleto "
                 strSel &= "AND b.concil_id = a.concil_id "
-                strSel &= "AND a.concil_id = " & IdConcil & " "
+                If IdConcil <> 0 Then
+                    strSel &= "AND a.concil_id = " & IdConcil & " "
+                ElseIf Len(strIdConcil) > 0 Then
+                    strSel &= "AND a.concil_id IN (" & strIdConcilParams & ") "
+                Else
+                    strSel &= "AND a.concil_id IN (SELECT concil_id FROM tsr_conciliacion WHERE iata = @iata) "
+                End If
                 strSel &= ")"
             End If
 
@@ -227,6 +234,7 @@ Partial Public Class frmConciliacion
             Dim dblVentaOtr As Double = 0
 
             Dim validaBol As Boolean
+            Dim strParesBol As String = ""
 
 
 
@@ -303,10 +311,11 @@ Partial Public Class frmConciliacion
                             If dblBoleto <> CDbl(selRd("conbsp_boleto")) Then
                                 dblBoleto = selRd("conbsp_boleto")
                                 validaBol = True
+                                strParesBol = ""
                             Else
                                 ' Later rows for the same ticket are shown unless they carry
-                                ' conciliado = 2.
-                                If CInt(selRd("conciliado")) = 2 Then
+                                ' conciliado = 2 or repeat a pair already shown from another block.
+                                If CInt(selRd("conciliado")) = 2 OrElse strParesBol.Contains("|" & selRd("conbsp_id") & "-" & selRd("conbo_id") & "|") Then
                                     validaBol = False
                                 Else
                                     validaBol = True
@@ -315,6 +324,7 @@ Partial Public Class frmConciliacion
 
                             If validaBol = True Then
                                 fgCat.AddItem("")
+                                strParesBol &= "|" & selRd("conbsp_id") & "-" & selRd("conbo_id") & "|"
                                 ' Columns 27 and 28 are filled only in the record-matching branch
                                 ' above.
                                 fgCat.SetData(fgCat.Rows.Count - 1, 0, selRd("conbsp_boleto"))
