@@ -91,12 +91,10 @@ Partial Public Class frmConciliacion
                         dblDTRECR += CDbl(fgCat.GetData(int, 27))
                         dblDTRESDO += CDbl(fgCat.GetData(int, 26)) - CDbl(fgCat.GetData(int, 27))
                         dblDREDB += CDbl(fgCat.GetData(int, 29))
-                        ' The column 30 total adds each row's column 23 as well as its column 30,
-                        ' e.g. 30=50 and 23=200 adds 250.
-                        dblDTREDB = dblDTREDB + CDbl(fgCat.GetData(int, 30)) + CDbl(fgCat.GetData(int, 23))
+                        ' The column 30 total sums only column 30, e.g. 30=50 adds 50.
+                        dblDTREDB += CDbl(fgCat.GetData(int, 30))
                         dblDTREDBP += CDbl(fgCat.GetData(int, 31))
-                        ' The column 32 total is built from each row's own columns 30 and 31, not
-                        ' from the column 30 total above, so column 23 never enters it.
+                        ' The column 32 total is built from each row's own columns 30 and 31.
                         dblDREDBP += CDbl(fgCat.GetData(int, 30)) - CDbl(fgCat.GetData(int, 31))
 
                     End If
