@@ -45,8 +45,7 @@ Partial Public Class frmConciliacion
         End Select
         
         sfdExcel.AddExtension = True
-        sfdExcel.ShowDialog()
-        If Len(sfdExcel.FileName) > 0 Then
+        If sfdExcel.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso Len(sfdExcel.FileName) > 0 Then
             ' IncludeFixedCells writes the fixed header row along with the data.
             fgCat.SaveExcel(sfdExcel.FileName, "ANT TSR", FileFlags.IncludeFixedCells)
             Select Case intIdioma
@@ -163,13 +162,12 @@ Partial Public Class frmConciliacion
 
     ''' <summary>
     ''' Returns True when the ticket is not yet in strBoletos, then always appends it. While the
-    ''' list holds no comma, every ticket counts as new. For example, 123 on an empty list gives
-    ''' True and leaves "123". A second 123 also gives True and leaves "123,123". A third 123 gives
-    ''' False.
+    ''' list is empty, every ticket counts as new. For example, 123 on an empty list gives
+    ''' True and leaves "123". A second 123 gives False and leaves "123,123".
     ''' </summary>
     Private Function ValidaBoletoBo(ByVal bol As Double) As Boolean
         Dim fExiste As Boolean = False
-        If InStr(strBoletos, ",") = 0 Then
+        If Len(strBoletos) = 0 Then
             fExiste = True
         Else
             ' This is a plain text search, so a number found inside a longer listed number counts
