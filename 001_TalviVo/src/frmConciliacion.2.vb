@@ -58,11 +58,12 @@ Partial Public Class frmConciliacion
 
                         If IdConcil > 0 Then
                             strSQL = strSQL & "a.concil_id = " & IdConcil
-                            ' The currency join applies only when a single reconciliation id is
-                            ' given. The list and period paths do not filter by currency.
+                            ' The same join and currency filter apply to the single id, list and
+                            ' period paths.
                             strSQL &= " AND a.conbsp_id = b.conbsp_id AND a.conbsp_boleto = b.boleto_iata AND b.moneda = 'ARS'"
                         ElseIf Len(strIdConcil) > 0 Then
                             strSQL = strSQL & "a.concil_id IN (" & ParametrosLista(dbComm, "concil", strIdConcil) & ")"
+                            strSQL &= " AND a.conbsp_id = b.conbsp_id AND a.conbsp_boleto = b.boleto_iata AND b.moneda = 'ARS'"
                         Else
                             ' With no IATA chosen, the list becomes "0", so the IN clause still
                             ' gets one parameter.
@@ -75,6 +76,7 @@ Partial Public Class frmConciliacion
                             strSQL &= "a.concil_id IN ("
                             strSQL = strSQL & "SELECT concil_id FROM tsr_conciliacion WHERE iata IN(" & ParametrosLista(dbComm, "iata", strIata) & ")) AND "
                             strSQL = strSQL & "conbsp_fecha_emision BETWEEN '" & Format(dtPerFecIni, "yyyyMMdd") & "' AND '" & Format(dtPerFecFin, "yyyyMMdd") & "'"
+                            strSQL &= " AND a.conbsp_id = b.conbsp_id AND a.conbsp_boleto = b.boleto_iata AND b.moneda = 'ARS'"
                         End If
 
                     Case "DOLARES"
@@ -88,6 +90,7 @@ Partial Public Class frmConciliacion
                             strSQL &= " AND a.conbsp_id = b.conbsp_id AND a.conbsp_boleto = b.boleto_iata AND b.moneda = 'USD' "
                         ElseIf Len(strIdConcil) > 0 Then
                             strSQL = strSQL & "a.concil_id IN (" & ParametrosLista(dbComm, "concil", strIdConcil) & ")"
+                            strSQL &= " AND a.conbsp_id = b.conbsp_id AND a.conbsp_boleto = b.boleto_iata AND b.moneda = 'USD' "
                         Else
                             If strIata = "" Then strIata = 0
                             If dtPerFecIni = "#12:00:00 AM#" Then dtPerFecIni = "01/01/2008"
@@ -96,6 +99,7 @@ Partial Public Class frmConciliacion
                             strSQL &= "a.concil_id IN ("
                             strSQL = strSQL & "SELECT concil_id FROM tsr_conciliacion WHERE iata IN(" & ParametrosLista(dbComm, "iata", strIata) & ")) AND "
                             strSQL = strSQL & "conbsp_fecha_emision BETWEEN '" & Format(dtPerFecIni, "yyyyMMdd") & "' AND '" & Format(dtPerFecFin, "yyyyMMdd") & "'"
+                            strSQL &= " AND a.conbsp_id = b.conbsp_id AND a.conbsp_boleto = b.boleto_iata AND b.moneda = 'USD' "
                         End If
                 End Select
             Else
@@ -264,7 +268,8 @@ Partial Public Class frmConciliacion
 
                         dblGtoAnulacion += CDbl(sdrConciliacion("conbsp_gto_anulacion"))
                         ' dblTotal and dblTotalUruguay both sum otro_uno. dblTotal feeds
-                        ' Colombia's column 14, and dblTotalUruguay feeds Uruguay's column 13.
+                        ' Colombia's column 14, and dblTotalUruguay feeds column 13 outside
+                        ' Jamaica and Colombia.
                         dblTotal += CDbl(sdrConciliacion("conbsp_otro_uno"))
                         dblOtroDos += CDbl(sdrConciliacion("conbsp_otro_dos"))
                         dblOtroTres += CDbl(sdrConciliacion("conbsp_otro_tres"))
@@ -283,13 +288,12 @@ Partial Public Class frmConciliacion
                 fgCat.SetData(1, 9, dblMontoTotal)
                 fgCat.SetData(1, 11, dblComision)
                 fgCat.SetData(1, 12, dblOtroUno)
-                ' Only Uruguay totals column 13 as otro_uno. Every other country totals it as
-                ' gto_anulacion, although only Jamaica and Colombia rows show gto_anulacion in
-                ' that column.
-                If strPais = "URUGUAY" Then
-                    fgCat.SetData(1, 13, dblTotalUruguay)
-                Else
+                ' Jamaica and Colombia total column 13 as gto_anulacion. Every other country
+                ' totals it as otro_uno, matching the row cells in that column.
+                If strPais = "JAMAICA" Or strPais = "COLOMBIA" Then
                     fgCat.SetData(1, 13, dblGtoAnulacion)
+                Else
+                    fgCat.SetData(1, 13, dblTotalUruguay)
                 End If
 
                 ' Colombia has three extra "otro" columns, so its net amount is in column 17
@@ -304,10 +308,9 @@ Partial Public Class frmConciliacion
                     If cmbLA.Text = "TODAS" Then
                         fgCat.SetData(1, 17, dblNeto + dblMontoAdicional)
                     Else
-                        ' With a single airline selected, the net total adds the three "otro" sums
-                        ' and leaves out dblMontoAdicional. With "TODAS" it adds
-                        ' dblMontoAdicional.
-                        fgCat.SetData(1, 17, dblNeto + dblTotal + dblOtroDos + dblOtroTres - dblDescuento)
+                        ' With a single airline selected, the net total is computed the same way
+                        ' as with "TODAS".
+                        fgCat.SetData(1, 17, dblNeto + dblMontoAdicional)
                     End If
 
                 Else
