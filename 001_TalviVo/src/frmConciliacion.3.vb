@@ -23,11 +23,12 @@ Partial Public Class frmConciliacion
         ' The column count must be at least the highest index written below plus one, or assigning
         ' that column fails. 49 columns cover indices 0 to 48. 50 adds column 49 for Agente/Póliza
         ' or PNR BO. 57 covers the Spanish Colombia layout, which runs to index 56. The product
-        ' key is tested before country and user, so when it matches it decides the count on its
-        ' own.
+        ' key is tested before the user, so when it matches the user does not change the count;
+        ' Colombia still gets 57.
         Select Case strProductKey
             Case "QAWPYCBHMKSFEUGVYA"
                 Dim columnCount = 50
+                If strPais = "COLOMBIA" Then columnCount = 57
                 fgCat.Cols.Count = columnCount
             Case Else
                 Select Case strPais
@@ -765,7 +766,7 @@ Partial Public Class frmConciliacion
                         fgCat.Cols(31).Caption = "Dif. Retención en Fuente"
                         fgCat.Cols(31).DataType = GetType(System.Double)
                         fgCat.Cols(31).Format = "n"
-                    Case "ARGENTINA", "PERU"
+                    Case "ARGENTINA", "PERU", "BRASIL"
                         fgCat.Cols(31).Caption = "Dif. Incentivos"
                         fgCat.Cols(31).DataType = GetType(System.Double)
                         fgCat.Cols(31).Format = "n"
