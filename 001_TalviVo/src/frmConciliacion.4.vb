@@ -14,11 +14,11 @@ Partial Public Class frmConciliacion
         ' Cols.Count must be set before any Cols(i) is touched. It must also be greater than the
         ' highest index the chosen branch writes. Colombia writes up to Cols(57), so it needs 58.
         ' The default layout ends at Cols(47), so it needs 48. The product key tested here adds
-        ' Cols(48) and Cols(49), so it needs 50. This key is checked first, so it decides the
-        ' count whatever strPais holds.
+        ' Cols(48) and Cols(49), so it needs 50. This key is checked first, but with Colombia it
+        ' still needs 58.
         Select Case strProductKey
             Case "QAWPYCBHMKSFEUGVYA"
-                fgCat.Cols.Count = 50
+                fgCat.Cols.Count = If(strPais = "COLOMBIA", 58, 50)
             Case Else
                 Select Case strPais
                     Case "COLOMBIA"
@@ -443,7 +443,10 @@ Partial Public Class frmConciliacion
                         fgCat.Cols(30).Format = "n"
                     Case "COLOMBIA"
                         fgCat.Cols(30).Caption = "Retención en Fuente BO"
+                        fgCat.Cols(30).DataType = Type.GetType("System.Double")
+                        fgCat.Cols(30).Format = "n"
                     Case "ARGENTINA", "PERU"
+                        fgCat.Cols(30).Caption = "Over BO"
                         fgCat.Cols(30).DataType = Type.GetType("System.Double")
                         fgCat.Cols(30).Format = "n"
                     Case "URUGUAY"
@@ -640,6 +643,10 @@ Partial Public Class frmConciliacion
                         fgCat.Cols(30).Format = "n"
                     Case "SALVADOR", "COSTA RICA"
                         fgCat.Cols(30).Visible = False
+                    Case "JAMAICA"
+                        fgCat.Cols(30).Caption = "Canc. Fee BO"
+                        fgCat.Cols(30).DataType = Type.GetType("System.Double")
+                        fgCat.Cols(30).Format = "n"
                     Case Else
                         fgCat.Cols(30).DataType = Type.GetType("System.Double")
                         fgCat.Cols(30).Format = "n"
