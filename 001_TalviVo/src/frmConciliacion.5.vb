@@ -1314,12 +1314,14 @@ Partial Public Class frmConciliacion
                 End Select
 
                 selDbConn.Close()
+                If Not updDbConn Is Nothing Then updDbConn.Close()
 
                 Exit Sub
 
             End Try
 
             selDbConn.Close()
+            If Not updDbConn Is Nothing Then updDbConn.Close()
 
         End If
 
