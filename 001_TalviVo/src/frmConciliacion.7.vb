@@ -14,10 +14,15 @@ Partial Public Class frmConciliacion
         ' under the count chosen here.
         Select Case modTalviVo.strProductKey
             Case "QAWPYCBHMKSFEUGVYA"
-                ' This key is checked before the country, so it gives 50 columns in every country.
+                ' This key is checked before the country, so it gives 50 columns in every country
+                ' except Colombia, which keeps its 58-column count.
                 ' The two columns beyond the general 48 are 48 and 49, which the Spanish layout
                 ' captions Agente and Póliza.
-                Me.fgCat.Cols.Count = 50
+                If modTalviVo.strPais = "COLOMBIA" Then
+                    Me.fgCat.Cols.Count = 58
+                Else
+                    Me.fgCat.Cols.Count = 50
+                End If
             Case Else
                 Select Case modTalviVo.strPais
                     Case "COLOMBIA"
