@@ -1387,10 +1387,12 @@ Partial Public Class frmConciliacion
                 ' Rows already added before the error stay in the grid, and count updates already
                 ' sent stay in the database. The totals row is not written.
                 dbConexion.Close()
+                If Not dbConnAux Is Nothing Then dbConnAux.Close()
                 Exit Sub
             End Try
 
             dbConexion.Close()
+            If Not dbConnAux Is Nothing Then dbConnAux.Close()
 
         End If
 
