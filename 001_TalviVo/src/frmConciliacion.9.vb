@@ -12,13 +12,13 @@ Partial Public Class frmConciliacion
 
         fgCat.Clear()
 
-        ' The product key is tested before the country, so it decides the column count whatever
-        ' strPais holds. The count must exceed the highest index written below: 57 in the Spanish
+        ' The product key is tested before the country, but Colombia keeps its wider count under
+        ' the key as well. The count must exceed the highest index written below: 57 in the Spanish
         ' Colombia layout, 49 when the key adds Agente and Póliza, and 47 otherwise, ending at
         ' Observaciones or Remarks.
         Select Case strProductKey
             Case "QAWPYCBHMKSFEUGVYA"
-                fgCat.Cols.Count = 50
+                fgCat.Cols.Count = If(strPais = "COLOMBIA", 58, 50)
             Case Else
                 Select Case strPais
                     Case "COLOMBIA"
@@ -554,6 +554,7 @@ Partial Public Class frmConciliacion
                         fgCat.Cols(31).DataType = GetType(System.Double)
                         fgCat.Cols(31).Format = "n"
                     Case "SALVADOR", "COSTA RICA"
+                        fgCat.Cols(31).Visible = False
                         fgCat.Cols(31).DataType = GetType(System.Double)
                         fgCat.Cols(31).Format = "n"
                     Case "JAMAICA"
