@@ -16,6 +16,11 @@ Public Class frmConsulta
     ''' returns Cancel.
     ''' </summary>
     Private bCancelar As Boolean = False
+    ''' <summary>
+    ''' Set when the calendar menu items or the range button choose dates. Closing needs it to
+    ''' return OK in calendar and range modes.
+    ''' </summary>
+    Private bFechaSel As Boolean = False
 
     ''' <summary>
     ''' Order matters. Idioma runs first so later steps label the grids in the chosen language.
@@ -861,8 +866,10 @@ Public Class frmConsulta
 
             ' Column and row give a day-first string. For example, column 5 and row 3 give
             ' "5/3/yyyy", which CDate reads as 5 March in a day-first culture.
+            If Not IsDate(fgCal.Col & "/" & fgCal.Row & "/" & tscmbAnio.Text) Then Exit Sub
             dtPerFecIni = CDate(fgCal.Col & "/" & fgCal.Row & "/" & tscmbAnio.Text)
             dtPerFecFin = CDate(fgCal.Col & "/" & fgCal.Row & "/" & tscmbAnio.Text)
+            bFechaSel = True
 
             Me.Close()
         End If
@@ -889,8 +896,10 @@ Public Class frmConsulta
 
             ' In the cell text "dd/MM/yyyy-dd/MM/yyyy", characters 1 to 10 are the start, 11 is
             ' the dash, and 12 to 21 are the end.
+            If Not IsDate(Mid(CStr(fgCal.GetData(fgCal.Row, fgCal.Col)), 1, 10)) Then Exit Sub
             dtPerFecIni = CDate(Mid(CStr(fgCal.GetData(fgCal.Row, fgCal.Col)), 1, 10))
             dtPerFecFin = CDate(Mid(CStr(fgCal.GetData(fgCal.Row, fgCal.Col)), 12))
+            bFechaSel = True
 
             Me.Close()
         End If
@@ -994,6 +1003,7 @@ Public Class frmConsulta
                 ' The two picker values are taken as they are.
                 dtPerFecIni = dtFecIni.Value
                 dtPerFecFin = dtFecFin.Value
+                bFechaSel = True
 
                 Select Case intIdioma
                     Case 1
@@ -1040,7 +1050,7 @@ Public Class frmConsulta
                 Case 2, 3
                     ' In calendar and range modes the report name is rebuilt here. This is the
                     ' only place the calendar menu items get one.
-                    If IsDate(dtPerFecIni) And IsDate(dtPerFecFin) Then
+                    If bFechaSel And IsDate(dtPerFecIni) And IsDate(dtPerFecFin) Then
                         Me.DialogResult = Windows.Forms.DialogResult.OK
                         Select Case intIdioma
                             Case 1
