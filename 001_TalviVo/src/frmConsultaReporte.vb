@@ -41,8 +41,7 @@ Public Class frmConsultaReporte
             ' carries a string.
             cmd.Parameters.AddWithValue("@pais", strPais & "")
 
-            ' A failed query is ignored and leaves the list empty or partly filled, with no
-            ' message.
+            ' A failed query shows its error and may leave the list empty or partly filled.
             Try
                 drdIatas = cmd.ExecuteReader
                 Do While drdIatas.Read
@@ -50,7 +49,7 @@ Public Class frmConsultaReporte
                 Loop
                 drdIatas.Close()
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             cnn.Close()
@@ -97,9 +96,8 @@ Public Class frmConsultaReporte
             strSQL = strSQL & "tsr_poliza_cwt "
             strSQL = strSQL & "WHERE "
             strSQL = strSQL & "iata = @iata "
-            ' UNION ALL keeps duplicates across the two tables; DISTINCT applies only within each,
-            ' so a name saved in both appears twice.
-            strSQL = strSQL & "UNION ALL "
+            ' UNION removes duplicates across the two tables, so a name saved in both appears once.
+            strSQL = strSQL & "UNION "
             strSQL = strSQL & "SELECT DISTINCT "
             strSQL = strSQL & "indcwt_nombre AS Reporte "
             strSQL = strSQL & "FROM "
@@ -118,6 +116,7 @@ Public Class frmConsultaReporte
                 fgCat.DataSource = dtbReportes
 
             Catch ex As Exception
+                MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             cnn.Close()
