@@ -92,7 +92,7 @@ Public Class frmDirIatas
                 tsbSalir.ToolTipText = "Salir de directorio IATAS"
 
                 tmiEdit.Text = "Editar"
-                tmiEdit.ToolTipText = "Editar dotación"
+                tmiEdit.ToolTipText = "Editar IATA"
 
                 tscmbFiltro.Items.Clear()
                 tscmbFiltro.Items.Add("Todas")
@@ -138,7 +138,7 @@ Public Class frmDirIatas
                 tsbSalir.ToolTipText = "Fechar"
 
                 tmiEdit.Text = "Editar"
-                tmiEdit.ToolTipText = "Editar dotação"
+                tmiEdit.ToolTipText = "Editar IATAS"
 
                 tscmbFiltro.Items.Clear()
                 tscmbFiltro.Items.Add("Todas")
@@ -275,7 +275,7 @@ Public Class frmDirIatas
                     Case 2  'Inglés
                         MessageBox.Show("An error has occurred: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Case 3  'Portugués
-                        MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        MessageBox.Show("Ocorreu o seguinte erro: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Select
                 Exit Sub
             End Try
