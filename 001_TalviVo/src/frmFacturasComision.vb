@@ -83,6 +83,7 @@ Public Class frmFacturasComision
                 ' applied again.
                 ConfiguraComisiones(False)
             Catch ex As Exception
+                MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             cnAdo.Close()
