@@ -124,6 +124,15 @@ Public Class frmInfoBoletos
                 End While
                 Reader.Close()
             Catch ex As Exception
+                If Reader IsNot Nothing AndAlso Not Reader.IsClosed Then Reader.Close()
+                Select Case intIdioma
+                    Case Is = 1
+                        MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Case Is = 2
+                        MessageBox.Show("The following error has occurred: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Case Is = 3
+                        MessageBox.Show("O siguinte erro ocurriu: '" & ex.Message & "'.", "ERRO", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End Select
             End Try
             Cn.Close()
         End If
@@ -324,7 +333,7 @@ Public Class frmInfoBoletos
                 End If
                 If fgCon.GetData(i, 0) = "Número Documento" Then
                     strSQL += "AND " & fgCon.GetData(i, 3) & fgCon.GetData(i, 1) & "@j" & i & " "
-                    pars.Add(New SqlParameter("@j" & i, fgCon.GetData(i, 2)))
+                    pars.Add(New SqlParameter("@j" & i, If(fgCon.GetData(i, 2), DBNull.Value)))
                 End If
             Next
             'termina joins
@@ -340,7 +349,7 @@ Public Class frmInfoBoletos
                         ' Parameter names end in the row number, @w here and @j in the join, so
                         ' one row never produces a duplicate name.
                         strSQL += "AND " & fgCon.GetData(i, 3) & fgCon.GetData(i, 1) & "@w" & i & " "
-                        pars.Add(New SqlParameter("@w" & i, fgCon.GetData(i, 2)))
+                        pars.Add(New SqlParameter("@w" & i, If(fgCon.GetData(i, 2), DBNull.Value)))
                     Case Is = "STR"
                         strSQL += "AND " & fgCon.GetData(i, 3) & fgCon.GetData(i, 1) & "@w" & i & " "
                         ' Concatenating with "" turns an empty cell (Nothing) into an empty
@@ -417,6 +426,12 @@ Public Class frmInfoBoletos
         crConInfo.ServerName = strODBC
 
         'ruta del Reporte
+        Dim crRepAnt As ReportDocument = TryCast(crvRep.ReportSource, ReportDocument)
+        If crRepAnt IsNot Nothing Then
+            crvRep.ReportSource = Nothing
+            crRepAnt.Close()
+            crRepAnt.Dispose()
+        End If
         crRep = New ReportDocument()
         strERep = ""
         strERep = Application.StartupPath & "\Reportes\InfoBoleto.rpt"
@@ -448,10 +463,10 @@ Public Class frmInfoBoletos
                         MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Exit Sub
                     Case Is = 2
-                        MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        MessageBox.Show("The following error has occurred: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Exit Sub
                     Case Is = 3
-                        MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        MessageBox.Show("O siguinte erro ocurriu: '" & ex.Message & "'.", "ERRO", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Exit Sub
                 End Select
             End Try
@@ -488,9 +503,9 @@ Public Class frmInfoBoletos
                 Case Is = 1
                     MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Case Is = 2
-                    MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    MessageBox.Show("The following error has occurred: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Case Is = 3
-                    MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    MessageBox.Show("O siguinte erro ocurriu: '" & ex.Message & "'.", "ERRO", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Select
         End Try
     End Sub
