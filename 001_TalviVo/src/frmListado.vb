@@ -1725,7 +1725,7 @@ NoPaginasAcm:
                                                     strSQL &= "'T', "
                                                     strSQL &= dblTarifa & ", "
                                                     strSQL &= dblFavoritedByStar & ", "
-                                                    If dblCommission > 0 Then
+                                                    If dblCommission > 0 AndAlso (dblTarifa - dblFavoritedByStar) <> 0 Then
                                                         strSQL &= (dblCommission / (dblTarifa - dblFavoritedByStar)) * 100 & ", "
                                                     Else
                                                         strSQL &= "0, "
@@ -1753,6 +1753,7 @@ NoPaginasAcm:
                                                         cmdRef.ExecuteScalar()
                                                     Catch ex As Exception
                                                         cnnRef.Close()
+                                                        MessageBox.Show("Ocurrió el siguiente error al guardar el reembolso '" & dblFolioConsultado & "': '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                                         Exit Sub
                                                     End Try
 
@@ -1814,6 +1815,14 @@ NoPaginasAcm:
 
                                                         Exit Sub
                                                     End Try
+                                                End If
+
+                                                If dblId = 0 Then
+                                                    strSQL = "SELECT reemb_id FROM tsr_reembolso WHERE reemb_folio_bsplink = @folio"
+                                                    cmdRef.CommandText = strSQL
+                                                    cmdRef.Parameters.Clear()
+                                                    cmdRef.Parameters.AddWithValue("@folio", dblFolioConsultado)
+                                                    dblId = cmdRef.ExecuteScalar
                                                 End If
 
                                                 ' bAnt picks the back office: DbAntBOF over SQL
@@ -3015,6 +3024,13 @@ NoPaginasAcm:
                 bNavegando = False
             End If
             'fin 20090330
+            If e.Url.AbsoluteUri = "https://www.bsplink.iata.org/bsplink14/conexion_error.asp?" Or e.Url.AbsoluteUri = "https://www.bsplink.iata.org/bsplink14b/conexion_error.asp?" Then
+                intNumMsg = 1
+                bMensaje = True
+                bDentroBSPLink = False
+                bNavegando = False
+                MessageBox.Show("Error de conexión con la página de BSPLink.", "ERROR DE CONEXION", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End If
         Catch ex As Exception
             ' Any exception not handled further in is reported like the session limit, with
             ' message 1, and ends the run. Only on the connection-error pages is an extra dialog
