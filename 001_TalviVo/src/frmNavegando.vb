@@ -1,5 +1,6 @@
 Public Class frmNavegando
     Private strLeyenda As String = "", strNota As String = ""
+    Private bMostrandoMsg As Boolean = False
     Public Property Leyenda() As String
         Set(ByVal Value As String)
             strLeyenda = Value
@@ -35,6 +36,7 @@ Public Class frmNavegando
             ' Cleared before showing the box because the timer keeps ticking while MessageBox.Show
             ' waits. Clearing afterwards would reopen the same message every second.
             bMensaje = False
+            bMostrandoMsg = True
             Select Case intNumMsg
                 Case 1
                     MessageBox.Show("No se puede establecer la conexión con la página del BSPLink.", "PAGINA NO DISPONIBLE", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -47,11 +49,12 @@ Public Class frmNavegando
                 Case 5
                     MessageBox.Show("Los ACM's se descargaron correctamente!", "ACM's DESCARGADOS", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End Select
+            bMostrandoMsg = False
         End If
 
         ' Runs only after any message box is dismissed, so the form stays open until the user
         ' closes it.
-        If Not bNavegando Then
+        If Not bNavegando AndAlso Not bMostrandoMsg Then
             Me.Close()
         End If
 
