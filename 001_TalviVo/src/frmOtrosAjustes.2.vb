@@ -44,6 +44,7 @@ Partial Public Class frmOtrosAjustes
             Cm.Parameters.AddWithValue("@concil_id", IdConcil)
             ' ExecuteScalar returns the first column of the first row. With no matching row it
             ' gives Nothing, which CInt turns into 0, so the part counts as not posted.
+            Try
             intReturn = CInt(Cm.ExecuteScalar())
 
             ' Only 1 marks the part as posted.
@@ -53,8 +54,10 @@ Partial Public Class frmOtrosAjustes
                 PeriodoContabilizado = False
             End If
 
+            Finally
             'Cerrar la conexion
             Cn.Close()
+            End Try
         End If
     End Function
 
