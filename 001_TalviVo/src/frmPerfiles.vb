@@ -113,13 +113,13 @@ Public Class frmPerfiles
                 Me.fgCat.Cols(1).Caption = "Nombre"
                 Me.fgCat.Cols(2).Caption = "Activo"
             Case 2
-                Me.fgCat.Cols(0).Caption = "Clave"
-                Me.fgCat.Cols(1).Caption = "Nombre"
-                Me.fgCat.Cols(2).Caption = "Activo"
+                Me.fgCat.Cols(0).Caption = "ID"
+                Me.fgCat.Cols(1).Caption = "Name"
+                Me.fgCat.Cols(2).Caption = "Active"
             Case 3
-                Me.fgCat.Cols(0).Caption = "Clave"
-                Me.fgCat.Cols(1).Caption = "Nombre"
-                Me.fgCat.Cols(2).Caption = "Activo"
+                Me.fgCat.Cols(0).Caption = "Chave"
+                Me.fgCat.Cols(1).Caption = "Nome"
+                Me.fgCat.Cols(2).Caption = "Ativo"
         End Select
 
         ' Oculta la primer columna.
@@ -193,13 +193,16 @@ Public Class frmPerfiles
 
                 drResult.Close()
             Catch ex As Exception
-                ' Any failure while reading permissions leaves New, Delete and Edit hidden. Only
-                ' the toolbar buttons change in this method; tmiNew, tmiEdit and tmiDel are not
-                ' touched.
+                ' Any failure while reading permissions leaves New, Delete and Edit hidden. The
+                ' menu items tmiNew, tmiEdit and tmiDel follow the toolbar buttons after this
+                ' block.
                 Me.tsbNew.Visible = False
                 Me.tsbDel.Visible = False
                 Me.tsbEdit.Visible = False
             End Try
+            Me.tmiNew.Available = Me.tsbNew.Available
+            Me.tmiDel.Available = Me.tsbDel.Available
+            Me.tmiEdit.Available = Me.tsbEdit.Available
             cnConnection.Close()
         End If
 
@@ -247,11 +250,11 @@ Public Class frmPerfiles
 
             ' Verifica el filtro de búsqueda.
             Select Case Me.tscmbFiltro.Text
-                Case "Clave"
+                Case "Clave", "ID", "Chave"
                     ' An empty search text still matches every row with a non-null key, and any %
                     ' or _ typed by the user acts as a LIKE wildcard.
                     sSQL = sSQL & "WHERE rol_id LIKE '%' + @filtro + '%'"
-                Case "Nombre"
+                Case "Nombre", "Name", "Nome"
                     sSQL = sSQL & "WHERE rol_descripcion LIKE '%' + @filtro + '%'"
                 Case "Activos"
                     sSQL = sSQL & "WHERE rol_estatus = 1"
@@ -404,11 +407,11 @@ Public Class frmPerfiles
                     trTransaction.Commit()
                     ' Cierra el objeto Connection.
                     cnConnection.Close()
+                    ' The row is removed from the grid locally instead of reloading, so the current filter
+                    ' and order stay as they were.
+                    Me.fgCat.RemoveItem(Me.fgCat.Row)
                 End If
             End If
-            ' The row is removed from the grid locally instead of reloading, so the current filter
-            ' and order stay as they were.
-            Me.fgCat.RemoveItem(Me.fgCat.Row)
         End If
 
     End Sub
