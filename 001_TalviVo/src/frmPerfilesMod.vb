@@ -366,6 +366,8 @@ Public Class frmPerfilesMod
 
         'Limpia el TreeView
         tvPrm.Nodes.Clear()
+        tsbGuardarCerrar.Enabled = True
+        tsbGuardarNuevo.Enabled = True
 
         Conn = DbConn()
         If Not Conn Is Nothing Then
@@ -812,10 +814,21 @@ Public Class frmPerfilesMod
                 End While
                 Reader.Close()
             Catch ex As Exception
-
+                ' Saving replaces every stored row in scope, so an incomplete tree is not kept.
+                tvPrm.Nodes.Clear()
+                tsbGuardarCerrar.Enabled = False
+                tsbGuardarNuevo.Enabled = False
+                Select Case intIdioma
+                    Case 1
+                        MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Case 2
+                        MessageBox.Show("The following error has occured: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Case 3
+                        MessageBox.Show("O seguinte erro ocurriu: '" & ex.Message & "'.", "ERRO", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End Select
             End Try
-            ' Also reached after any failure in the loop. The error is swallowed and the tree
-            ' keeps whatever nodes were added before it.
+            ' Also reached after any failure in the loop. The error is shown, the tree is left
+            ' empty and saving stays disabled until the tree loads.
             Conn.Close()
         End If
         ' Runs even without a connection, on an empty tree.
@@ -991,10 +1004,11 @@ Public Class frmPerfilesMod
                             End Select
                             Me.txtNombre.Focus()
                             Guardar = False
+                            Conn.Close()
                             Exit Function
                         End If
+                        Conn.Close()
                     End If
-                    Conn.Close()
                 End If
 
                 'Guarda el perfil
@@ -1010,9 +1024,24 @@ Public Class frmPerfilesMod
                         ' rol_id is 7, the new role gets 8.
                         strSQL = "SELECT ISNULL(MAX(rol_id), 0) + 1 "
                         strSQL += "FROM "
-                        strSQL += "rol "
+                        strSQL += "rol WITH (UPDLOCK, HOLDLOCK) "
                         objCmd.CommandText = strSQL
-                        intClave = objCmd.ExecuteScalar
+                        Try
+                            intClave = objCmd.ExecuteScalar
+                        Catch ex As Exception
+                            objTrans.Rollback()
+                            Conn.Close()
+                            Guardar = False
+                            Select Case intIdioma
+                                Case 1
+                                    MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                Case 2
+                                    MessageBox.Show("The following error has occured: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                Case 3
+                                    MessageBox.Show("O seguinte erro ocurriu: '" & ex.Message & "'.", "ERRO", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            End Select
+                            Exit Function
+                        End Try
                         strSQL = "INSERT INTO rol("
                         strSQL += "rol_id, "
                         strSQL += "rol_descripcion, "

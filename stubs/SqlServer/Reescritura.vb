@@ -1,8 +1,8 @@
 ' Stand-in for SQL Server for local runs and tests (stubs/SqlServer): the small T-SQL -> PostgreSQL rewrite,
 ' only for what the program's SQL uses: [brackets], N'..', db.dbo. three-part names, TOP n -> LIMIT n,
-' ISNULL -> COALESCE, CONVERT(type, x) -> CAST(x AS type), and the split of a batch into statements
-' (also where BEGIN TRANSACTION / COMMIT TRANSACTION stand without a semicolon). Functions such as
-' GETDATE, LEN, YEAR, STR and the text + operator live in compat.sql.
+' ISNULL -> COALESCE, CONVERT(type, x) -> CAST(x AS type), table hints WITH (UPDLOCK, HOLDLOCK) dropped, and the
+' split of a batch into statements (also where BEGIN TRANSACTION / COMMIT TRANSACTION stand without a semicolon).
+' Functions such as GETDATE, LEN, YEAR, STR and the text + operator live in compat.sql.
 
 Friend Enum TipoToken
     Palabra
@@ -243,6 +243,15 @@ Friend Module Reescritura
             ElseIf t.Es("ISNULL") Then
                 Dim s As Integer = SiguienteIndice(toks, k)
                 If s > 0 AndAlso toks(s).EsSimbolo("(") Then toks(k) = New Token(TipoToken.Palabra, "COALESCE")
+            ElseIf t.Es("WITH") Then
+                ' tabla WITH (UPDLOCK, HOLDLOCK): PostgreSQL no tiene sugerencias de tabla, así que se quitan
+                Dim s As Integer = SiguienteIndice(toks, k)
+                Dim h As Integer = If(s > 0 AndAlso toks(s).EsSimbolo("("), SiguienteIndice(toks, s), -1)
+                If h > 0 AndAlso (toks(h).Es("UPDLOCK") OrElse toks(h).Es("HOLDLOCK")) Then
+                    For f As Integer = k To toks.FindIndex(h, Function(x) x.EsSimbolo(")"))
+                        toks(f) = New Token(TipoToken.Espacio, "")
+                    Next
+                End If
             End If
         Next
 
