@@ -339,7 +339,7 @@ Partial Public Class frmReembolsos
                                                         ' navigated to, which the detail half matches
                                                         ' against the URL.
                                                         dblFolioConsultado = strId
-                                                        If InStr(1, strFoliosConsultados, strId) = 0 Then
+                                                        If InStr(1, " " & strFoliosConsultados & " ", " " & strId & " ") = 0 Then
                                                             ' intReembProc counts the folios opened in this run
                                                             ' and feeds the "n de total" progress text.
                                                             intReembProc = intReembProc + 1
@@ -753,7 +753,7 @@ Partial Public Class frmReembolsos
                                     dblPenalA = 0
                                 End If
                                 Dim dblTcC As String = Mid$(strHTML, InStr(1, strHTML, "REFUND TO PASSENGER") + 10)
-                                dblTcC = Mid$(strPenalA, InStr(1, strPenalA, "class=money>") + 12)
+                                dblTcC = Mid$(dblTcC, InStr(1, dblTcC, "class=money>") + 12)
                                 If IsNumeric(Trim(Mid$(dblTcC, 1, InStr(1, dblTcC, "<") - 1))) Then
                                     dblReembPaxA = Trim(Mid$(dblTcC, 1, InStr(1, dblTcC, "<") - 1))
                                 Else
@@ -799,10 +799,11 @@ Partial Public Class frmReembolsos
                                     strQry &= "reemb_monto_tc_uno = " & dblTcA & ", "
                                     strQry &= "reemb_tarifa = " & dblTarifaA & ", "
                                     strQry &= "reemb_tarifa_usada = " & dblTarifaUsA & ", "
-                                    If dblComisA > 0 Then
+                                    If dblComisA > 0 And (dblTarifaA - dblTarifaUsA) <> 0 Then
                                         ' Commission as a percentage of the net fare: commission
                                         ' 100 with fare 1500 and 500 used gives 100 / 1000 * 100 =
-                                        ' 10. It is computed only when the commission is above 0.
+                                        ' 10. It is computed only when the commission is above 0
+                                        ' and the net fare is not 0.
                                         strQry &= "reemb_pct_comision = " & (dblComisA / (dblTarifaA - dblTarifaUsA) * 100) & ", "
                                     Else
                                         strQry &= "reemb_pct_comision = 0, "
@@ -996,7 +997,7 @@ Partial Public Class frmReembolsos
                                         dblTaxAmounts = 0
                                     End If
                                     strRefund = Mid$(strHTML, InStr(1, strHTML, "REFUND TO PASSENGER") + 10)
-                                    strRefund = Mid$(strPenalty, InStr(1, strPenalty, "class=money>") + 12)
+                                    strRefund = Mid$(strRefund, InStr(1, strRefund, "class=money>") + 12)
                                     If IsNumeric(Trim(Mid$(strRefund, 1, InStr(1, strRefund, "<") - 1))) Then
                                         intPaxNetRem = Trim(Mid$(strRefund, 1, InStr(1, strRefund, "<") - 1))
                                     Else
@@ -1143,6 +1144,17 @@ Partial Public Class frmReembolsos
                                                 cmd.ExecuteScalar()
                                             Catch exp As Exception
                                                 dbl.Close()
+                                                MessageBox.Show("Ocurrió el siguiente error al guardar el reembolso '" & dblFolioConsultado & "': '" & exp.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                                tssDetener.Visible = False
+                                                tsbDetener.Visible = False
+                                                bActMsg = False
+                                                strMsgAct = ""
+                                                bReembolsosDisp = False
+                                                bNoNavegar = False
+                                                bNavegando = False
+                                                strFoliosConsultados = ""
+                                                intPagina = 1
+                                                intPaginas = 1
                                                 Exit Sub
                                             End Try
                                             strQry = "INSERT INTO bsp.dbo.tsr_reembolso_boleto"
@@ -1182,6 +1194,17 @@ Partial Public Class frmReembolsos
                                                 cmd.ExecuteScalar()
                                             Catch exp As Exception
                                                 dbl.Close()
+                                                MessageBox.Show("Ocurrió el siguiente error al guardar el boleto del reembolso '" & dblFolioConsultado & "': '" & exp.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                                tssDetener.Visible = False
+                                                tsbDetener.Visible = False
+                                                bActMsg = False
+                                                strMsgAct = ""
+                                                bReembolsosDisp = False
+                                                bNoNavegar = False
+                                                bNavegando = False
+                                                strFoliosConsultados = ""
+                                                intPagina = 1
+                                                intPaginas = 1
                                                 Exit Sub
                                             End Try
 
@@ -1318,7 +1341,7 @@ Partial Public Class frmReembolsos
                     Case 2
                         ' ADM detail. The URL may end in either the numeric folio or the text
                         ' folio.
-                        If e.Url.AbsoluteUri = "https://www.bsplink.iata.org/bsplink14b/acdm/acdm_detail.asp?doc=" & dblFolioConsultado Or e.Url.AbsoluteUri = "https://www.bsplink.iata.org/bsplink14b/acdm/acdm_detail.asp?doc=" & strFolioConsultado Then
+                        If e.Url.AbsoluteUri = "https://www.bsplink.iata.org/bsplink14/acdm/acdm_detail.asp?doc=" & dblFolioConsultado Or e.Url.AbsoluteUri = "https://www.bsplink.iata.org/bsplink14/acdm/acdm_detail.asp?doc=" & strFolioConsultado Then
                             Dim arryFr As HtmlWindow = wbBSPLink.Document.Window.Frames("principal")
                             Dim strHTML As String = arryFr.Document.Body.OuterHtml
                             If bAdmDisp Then
