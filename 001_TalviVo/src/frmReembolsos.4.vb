@@ -279,6 +279,7 @@ Partial Public Class frmReembolsos
                             ' connection, so the connection returned here must already be open.
                             If Not Conexion Is Nothing Then
                                 Dim da As New SqlCommand
+                                Try
                                 Dim AuxSQL As String
                                 da.Connection = Conexion
                                 AuxSQL = "SELECT DISTINCT "
@@ -320,7 +321,10 @@ Partial Public Class frmReembolsos
                                 da.CommandText = AuxSQL
                                 txtCMSolicita.Text = CStr(da.ExecuteScalar) & ""
 
-                                Conexion.Close()
+                                Finally
+                                    da.Dispose()
+                                    Conexion.Close()
+                                End Try
                             End If
                         Else
                             Dim Conexion As OdbcConnection = DbIW()
