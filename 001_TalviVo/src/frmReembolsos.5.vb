@@ -167,12 +167,12 @@ Partial Public Class frmReembolsos
             daBSP.Fill(dsBSP, "La")
             cmbLA.ValueMember = "codbsp_codigo"
             cmbLA.DisplayMember = "descripcion"
-            ' Both combos bind to the same DataTable on one form, so they share a BindingContext
-            ' position and selecting in one moves the other.
+            ' Both combos show the same DataTable, but the listing combo binds through its own
+            ' BindingSource, so each keeps its own position.
             cmbLA.DataSource = dsBSP.Tables("La")
             cmbLisLA.ValueMember = "codbsp_codigo"
             cmbLisLA.DisplayMember = "descripcion"
-            cmbLisLA.DataSource = dsBSP.Tables("La")
+            cmbLisLA.DataSource = New BindingSource(dsBSP.Tables("La"), Nothing)
             Select Case intIdioma
                 Case 1
                     ' The selection must use the same literal as the query's "all" row, or nothing
@@ -186,14 +186,16 @@ Partial Public Class frmReembolsos
                     cmbLA.Text = "TODAS"
                     cmbLA.SelectedValue = "TODAS"
             End Select
+            cmbLisLA.SelectedIndex = cmbLA.SelectedIndex
 
             Try
                 ' This runs the same UNION query again, so the list also holds the 'TODAS' or
                 ' 'ALL' key.
+                strLa = ""
                 drBSP = cmdBSP.ExecuteReader
                 While drBSP.Read
-                    ' strLa is a form field and is not cleared here, so each call appends to
-                    ' whatever earlier calls left, as a quoted comma list such as 'X','Y'.
+                    ' strLa is a form field, cleared above, and is built here as a quoted comma
+                    ' list such as 'X','Y'.
                     If Len(strLa) > 0 Then
                         strLa += ",'" & drBSP.Item("codbsp_codigo") & "'"
                     Else
@@ -202,6 +204,8 @@ Partial Public Class frmReembolsos
                 End While
                 drBSP.Close()
             Catch ex As Exception
+                If Not drBSP Is Nothing Then drBSP.Close()
+                cnBSP.Close()
                 Exit Sub
             End Try
             cnBSP.Close()
@@ -258,6 +262,7 @@ Partial Public Class frmReembolsos
         Return strIATAs
     End Function
     Private Sub tsbConciliar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbConciliar.Click
+        If bgwCR.IsBusy Then Exit Sub
         Me.Cursor = Cursors.WaitCursor
         pbCRCargando.BringToFront()
         pbCRCargando.Visible = True
