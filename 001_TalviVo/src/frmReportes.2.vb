@@ -24,9 +24,10 @@ Partial Public Class frmReportes
             chtRep.ChartAreas.Clear()
 
             Dim cmmDatos As SqlCommand
-            Dim drDatos, drDatosInt As SqlDataReader
+            Dim drDatos As SqlDataReader = Nothing, drDatosInt As SqlDataReader = Nothing
             Dim strQuery, strPeriodo, strNacional, strInternacional As String
             Dim clinea As String
+            Try
 
             strQuery = ""
             strPeriodo = ""
@@ -89,7 +90,7 @@ Partial Public Class frmReportes
                         Case 2
                             chtRep.Legends("Default").Title = "MARKET"
                         Case 3
-                            chtRep.Legends("Default").Title = "ENTRADAS"
+                            chtRep.Legends("Default").Title = "MERCADO"
                     End Select
 
                     Select Case intIdioma
@@ -104,7 +105,6 @@ Partial Public Class frmReportes
                             strInternacional = "Internacional"
                     End Select
 
-                    chtRep.ChartAreas.Add(strNacional)
                     chtRep.Series.Add(strNacional)
                     chtRep.Series(strNacional).ChartArea = "Mercado"
                     chtRep.Series(strNacional).Type = Dundas.Charting.WinControl.SeriesChartType.Column
@@ -112,7 +112,6 @@ Partial Public Class frmReportes
                     chtRep.Series(strNacional).LabelFormat = "c"
                     chtRep.Series(strNacional).Color = Color.FromArgb(189, 215, 39)
 
-                    chtRep.ChartAreas.Add(strInternacional)
                     chtRep.Series.Add(strInternacional)
                     chtRep.Series(strInternacional).ChartArea = "Mercado"
                     chtRep.Series(strInternacional).Type = Dundas.Charting.WinControl.SeriesChartType.Column
@@ -373,6 +372,9 @@ Partial Public Class frmReportes
 
                     Select Case strPais
                         Case "ARGENTINA"
+                            chtRep.ChartAreas("LA").AxisY.Title = "%"
+                            chtRep.ChartAreas("LA").AxisY.LabelStyle.Format = "N2"
+                            chtRep.Series("LA").LabelFormat = "N2"
                             Select Case cmbMoneda.Text
                                 Case "PESOS"
                                     strQuery = "SELECT "
@@ -460,8 +462,12 @@ Partial Public Class frmReportes
                     drDatos.Close()
             End Select
 
-            cntResult.Close()
-            Cursor = Cursors.Default
+            Finally
+                If drDatosInt IsNot Nothing Then drDatosInt.Close()
+                If drDatos IsNot Nothing Then drDatos.Close()
+                cntResult.Close()
+                Cursor = Cursors.Default
+            End Try
         End If
     End Sub
 
