@@ -36,14 +36,14 @@ Public Class frmUsuarios
                 sdrRoles = sCmd.ExecuteReader
                 Do While sdrRoles.Read
                     ' Roles are keyed by rol_id so the Rol column can show descriptions for the
-                    ' ids stored in it. A duplicate id throws, and the handler below then leaves
-                    ' the grid unconfigured.
+                    ' ids stored in it. A duplicate id throws, and the handler below then reports
+                    ' the error before the grid is configured.
                     ldRoles.Add(sdrRoles.Item("rol_id"), sdrRoles.Item("rol_descripcion"))
                 Loop
                 sdrRoles.Close()
             Catch ex As Exception
                 dbTalviVo.Close()
-                Exit Sub
+                MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
             dbTalviVo.Close()
         End If
@@ -234,6 +234,8 @@ Public Class frmUsuarios
 
                     trnTalviVo.Commit()
                     dbTalviVo.Close()
+                Else
+                    Exit Sub
                 End If
             End If
             ' The row is removed from the grid directly instead of reloading the list.
