@@ -61,7 +61,12 @@ Public Class frmVista
 
         Dim StrQuery As String
 
-        StrQuery = "SELECT * "
+        StrQuery = "SELECT *, "
+        StrQuery &= "CASE WHEN EXISTS(SELECT 1 FROM tsr_conciliacion_vista "
+        StrQuery &= "WHERE tsr_conciliacion_vista.usr_id = @usr_id AND "
+        StrQuery &= "tsr_conciliacion_vista.convis_modulo = tsr_columnas_modulo.colmod_modulo AND "
+        StrQuery &= "tsr_conciliacion_vista.convis_columna = tsr_columnas_modulo.colmod_columna) "
+        StrQuery &= "THEN 0 ELSE 1 END AS colmod_visible "
         StrQuery &= "FROM "
         StrQuery &= "tsr_columnas_modulo "
         StrQuery &= "WHERE "
@@ -70,6 +75,7 @@ Public Class frmVista
 
         dbCmd.CommandText = StrQuery
         dbCmd.Parameters.AddWithValue("@pais", modTalviVo.strPais)
+        dbCmd.Parameters.AddWithValue("@usr_id", modTalviVo.strUsrId)
 
         Try
             dbRead = dbCmd.ExecuteReader()
@@ -77,8 +83,8 @@ Public Class frmVista
             While dbRead.Read()
                 Me.fgCat.Rows.Add()
                 Me.fgCat.SetData(Me.fgCat.Rows.Count - 1, 0, dbRead.Item("colmod_nombre"))
-                ' Every column loads ticked, whatever was saved before.
-                Me.fgCat.SetData(Me.fgCat.Rows.Count - 1, 1, True)
+                ' A column loads unticked when it was saved as hidden before.
+                Me.fgCat.SetData(Me.fgCat.Rows.Count - 1, 1, CBool(dbRead.Item("colmod_visible")))
                 Me.fgCat.SetData(Me.fgCat.Rows.Count - 1, 2, dbRead.Item("colmod_columna"))
             End While
 
@@ -98,7 +104,7 @@ Public Class frmVista
 #End Region
 
     Private Sub tsbMarcar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbMarcar.Click
-        ' This flag starts True because loading ticks every row. It changes only here, not when
+        ' This flag starts True. It changes only here, not when
         ' boxes are ticked by hand, so a click may set values that are already set.
         If bMarcadas = True Then
             bMarcadas = False
@@ -131,12 +137,13 @@ Public Class frmVista
 
         Dim StrQuery As String
 
-        ' Deletes every hidden-column row of this user for all modules, and then only this
+        ' Deletes the hidden-column rows of this user for this module, and then this
         ' module's unticked columns are inserted again.
-        StrQuery = "DELETE FROM tsr_conciliacion_vista WHERE usr_id = @usr_id"
+        StrQuery = "DELETE FROM tsr_conciliacion_vista WHERE usr_id = @usr_id AND convis_modulo = @modulo"
 
         dbCmd.CommandText = StrQuery
         dbCmd.Parameters.AddWithValue("@usr_id", modTalviVo.strUsrId)
+        dbCmd.Parameters.AddWithValue("@modulo", Modulo)
 
         Try
 
