@@ -278,7 +278,6 @@ Public Class mdiTalviVo
             End If
 
         ElseIf Login() Then
-            objDbConn = DbConn()
             Dim cmdPassword As New SqlCommand
 
             If strUsrId = "ADMIN" Or strUsrId = "admin" Then
@@ -614,12 +613,14 @@ Public Class mdiTalviVo
                 End If
 
             Catch ex As Exception
+                If Not objDbConn Is Nothing Then objDbConn.Close()
                 MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
 
             End Try
 
         Next
+        If Not objDbConn Is Nothing Then objDbConn.Close()
 
     End Sub
     'Concluye proceso
@@ -689,6 +690,7 @@ Public Class mdiTalviVo
                             cmdDBInfo.ExecuteScalar()
 
                         Catch ex As Exception
+                            Exit While
 
                         End Try
 
@@ -853,9 +855,14 @@ Public Class mdiTalviVo
 
         End If
     End Sub
+    Private Sub CerrarNotificaciones()
+        For Each f As Form In Me.MdiChildren
+            If TypeOf f Is frmzalrovo Then f.Close()
+        Next
+    End Sub
     Private Sub tsmiCambiarRazonSocial_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmiCambiarRazonSocial.Click
         If bPermiteAccesoOpciones Then
-            frmzalrovo.Close()
+            CerrarNotificaciones()
             'No se cambia oficina estando una ventana abierta
             If Not ActiveMdiChild Is Nothing Then
                 MessageBox.Show("Debe cerrar todas las ventanas para accesar a esta opción.", "CERRAR VENTANAS", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -880,7 +887,7 @@ Public Class mdiTalviVo
     End Sub
     Private Sub tsmiCambiarOficina_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmiCambiarOficina.Click
         If bPermiteAccesoOpciones Then
-            frmzalrovo.Close()
+            CerrarNotificaciones()
             'No se cambia oficina estando una ventana abierta
             If Not ActiveMdiChild Is Nothing Then
                 MessageBox.Show("Debe cerrar todas las ventanas para accesar a esta opción.", "CERRAR VENTANAS", MessageBoxButtons.OK, MessageBoxIcon.Information)
