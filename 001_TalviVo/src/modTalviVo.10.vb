@@ -24,7 +24,11 @@ Partial Module modTalviVo
 
         blnOK = False
 
-        strTextoPDF = stripper.getText(doc)
+        Try
+            strTextoPDF = stripper.getText(doc)
+        Finally
+            doc.close()
+        End Try
 
         ' An empty text skips both checks. It has no line breaks either, so nothing is inserted
         ' and the function returns True.
@@ -273,7 +277,7 @@ Partial Module modTalviVo
                                     blnSubogada = False
                                 End If
                             Else
-                                If Mid$(strTipoOper, 1, 3) = "REE" Or InStr(1, strTipoOperN, "RFND") > 0 Then
+                                If Mid$(strTipoOper, 1, 3) = "REE" Or InStr(1, strTipoOper, "RFND") > 0 Then
                                     blnSubogada = True
                                 Else
                                     blnSubogada = False
@@ -675,15 +679,15 @@ Partial Module modTalviVo
         ' would never be stored.
         If Len(strCupon) > 0 And IsNumeric(strCupon) Then
             conta2 = conta2 + 1
-            ' This list has no conbsp_otro_uno or conbsp_otro_dos, so the last row stores neither
-            ' dTarjeta nor dTasasIva. Any column added here needs its value at the same position
+            ' As in the loop, dTarjeta and dTasasIva fill conbsp_otro_uno and conbsp_otro_dos.
+            ' Any column added here needs its value at the same position
             ' below.
             mLucky.CommandText = "INSERT INTO tsr_conciliacion_bsp(" & _
                        "concil_id, conbsp_id, conbsp_tipo_boleto, conbsp_codigo, " & _
                        "conbsp_boleto, conbsp_digito, conbsp_cupon, conbsp_fecha_emision, " & _
                        "conbsp_contado, conbsp_credito, " & _
                        "conbsp_impuestos, conbsp_pct_comision, conbsp_comision, conbsp_iva_comision, " & _
-                       "conbsp_gto_anulacion, conbsp_neto, conbsp_tarjeta, conbsp_estatus, conbsp_domint, " & _
+                       "conbsp_gto_anulacion, conbsp_otro_uno, conbsp_otro_dos, conbsp_neto, conbsp_tarjeta, conbsp_estatus, conbsp_domint, " & _
                        "conbsp_observaciones, conbsp_pagina) " & _
                        "VALUES(" & dblIdConcil & ", " & _
                        conta2 & ", "
@@ -766,6 +770,8 @@ Partial Module modTalviVo
             mLucky.CommandText = mLucky.CommandText & dComision & ", "
             mLucky.CommandText = mLucky.CommandText & dIvaCom & ", "
             mLucky.CommandText = mLucky.CommandText & dExceptoCR & ", "
+            mLucky.CommandText = mLucky.CommandText & dTarjeta & ", "
+            mLucky.CommandText = mLucky.CommandText & dTasasIva & ", "
             mLucky.CommandText = mLucky.CommandText & dTotal & ", "
 
             If dCollectN > 0 Or (strTipoRecord = "CONJUNTO") Then
