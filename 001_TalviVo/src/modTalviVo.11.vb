@@ -15,6 +15,7 @@ Partial Module modTalviVo
             Case 10
 
                 Dim cnBackOffice As New OleDb.OleDbConnection
+                Dim drConciliacionBO As SqlClient.SqlDataReader = Nothing
                 ' HDR=YES treats the first sheet row as headers. IMEX=1 reads mixed-type columns
                 ' as text. Columns are then read by position, so the export's column order is a
                 ' precondition.
@@ -162,6 +163,11 @@ Partial Module modTalviVo
 
 
                                 boCoincideNetos = True
+                                boDblContado = dblContado
+                                boDblCredito = dblCredito
+                                boDblImpuestos = dblImpuestos + dblOtrosImpuestos
+                                boDblComision = dblComision
+                                boDblIvaComision = dblIvaComision
 
                                 strSql = "SELECT "
                                 strSql &= "conbsp_tipo_boleto, "
@@ -176,7 +182,6 @@ Partial Module modTalviVo
                                 strSql &= "WHERE "
                                 strSql &= "conbsp_boleto = '" & Replace(drBackOffice.Item(0), "'", "''") & "'"
                                 cmConciliacionBO.CommandText = strSql
-                                Dim drConciliacionBO As SqlClient.SqlDataReader
                                 drConciliacionBO = cmConciliacionBO.ExecuteReader
 
                                 ' Reads every BSP row for the ticket, not only the ADM/ACM ones
@@ -365,7 +370,7 @@ Partial Module modTalviVo
                                 strSql &= "'" & Replace(Trim(drBackOffice.Item(18) & ""), "'", "''") & "'"
                             End If
 
-                            strSql &= "'', "
+                            strSql &= ", "
 
                             strSql &= "'', "
 
@@ -395,6 +400,7 @@ Partial Module modTalviVo
 
                     ' Only the Excel connection is closed here; the SQL connection and transaction
                     ' stay with the caller.
+                    If drConciliacionBO IsNot Nothing Then drConciliacionBO.Close()
                     cnBackOffice.Close()
                     InfoBONetHON = False
 
