@@ -88,7 +88,11 @@ Partial Module modTalviVo
 
         ' The whole document is extracted as one string and then consumed line by line, so memory
         ' grows with page count.
-        strText = texto.getText(myDoc)
+        Try
+            strText = texto.getText(myDoc)
+        Finally
+            myDoc.close()
+        End Try
 
         'Verifica los parámetros de búsqueda con lo que trae el archivo (IATA, periodo)
         If Len(strText) > 0 Then
@@ -388,7 +392,7 @@ Partial Module modTalviVo
                                     bInvertir = False
                                 End If
                             Else
-                                If Mid(strTipoBoleto, 1, 3) = "REE" Or InStr(1, strRen, "REFUND", CompareMethod.Binary) > 0 Then
+                                If Mid(strTipoBoleto, 1, 3) = "REE" Or InStr(1, strTipoBoleto, "REFUND", CompareMethod.Binary) > 0 Then
                                     bInvertir = True
                                 Else
                                     bInvertir = False
@@ -1012,7 +1016,7 @@ Partial Module modTalviVo
         'Cierra la conexión a la base
         cnEabcsa.Close()
 
-        ' The lookup connection is closed here. The PDF and myTrans are left as they are.
+        ' The lookup connection is closed here. The PDF was closed after extraction; myTrans is left as it is.
         Return True    'FIN DEL PROGRAMA EXITOSAMENTE
 
     End Function
