@@ -357,9 +357,9 @@ Partial Module modTalviVo
                                 prmNetBo(24).ParameterName = "@conbo_estatus"
                                 prmNetBo(24).Size = 50
                                 prmNetBo(24).SqlDbType = SqlDbType.NVarChar
-                                ' A zero nota_debito marks the ticket CANCELADO. Any other value
-                                ' marks it ACTIVO.
-                                If CDbl(drFox("nota_debito")) = 0 Then
+                                ' A zero or blank nota_debito marks the ticket CANCELADO. Any other
+                                ' value marks it ACTIVO.
+                                If IsDBNull(drFox("nota_debito")) OrElse CDbl(drFox("nota_debito")) = 0 Then
                                     prmNetBo(24).Value = "CANCELADO"
                                 Else
                                     prmNetBo(24).Value = "ACTIVO"
@@ -476,6 +476,7 @@ Partial Module modTalviVo
                             End If
                         Loop
                         drFox.Close()
+                        cnConexionFox.Close()
 
                         Return True
                     Else
