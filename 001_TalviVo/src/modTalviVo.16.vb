@@ -98,6 +98,7 @@ Partial Module modTalviVo
         bExisteNoNumeric = False
 
         strStringPDF = objPDFStripper.getText(objDoc)
+        objDoc.close()
 
         ' With no text both checks are skipped and the loop ends at once, so nothing is inserted.
         If Len(strStringPDF) > 0 Then
@@ -400,17 +401,17 @@ Partial Module modTalviVo
                             dblOtros = dblOtros * -1
                         End If
 
-                        strConjuntos = strConjuntos & dblTarifa & ", "
-                        strConjuntos = strConjuntos & dblIvaTarifa & ", "
-                        strConjuntos = strConjuntos & dblContado & ", "
-                        strConjuntos = strConjuntos & dblIvaComision & ", "
-                        strConjuntos = strConjuntos & dblComision & ", "
-                        strConjuntos = strConjuntos & dblFee & ", "
-                        strConjuntos = strConjuntos & dblImpuestos & ", "
+                        strConjuntos = strConjuntos & dblTarifa.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                        strConjuntos = strConjuntos & dblIvaTarifa.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                        strConjuntos = strConjuntos & dblContado.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                        strConjuntos = strConjuntos & dblIvaComision.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                        strConjuntos = strConjuntos & dblComision.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                        strConjuntos = strConjuntos & dblFee.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                        strConjuntos = strConjuntos & dblImpuestos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                         strConjuntos = strConjuntos & 0.0 & ", "
                         strConjuntos = strConjuntos & 0.0 & ", "
                         strConjuntos = strConjuntos & 0.0 & ", "
-                        strConjuntos = strConjuntos & dblOtros & ", "
+                        strConjuntos = strConjuntos & dblOtros.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
                         ' Card text is written only when fare VAT is positive or the row is a
                         ' conjunction. After a sign flip a refund's fare VAT is negative, so
@@ -845,17 +846,17 @@ Partial Module modTalviVo
                 dblOtros = dblOtros * -1
             End If
 
-            strConjuntos = strConjuntos & dblTarifa & ", "
-            strConjuntos = strConjuntos & dblIvaTarifa & ", "
-            strConjuntos = strConjuntos & dblContado & ", "
-            strConjuntos = strConjuntos & dblIvaComision & ", "
-            strConjuntos = strConjuntos & dblComision & ", "
-            strConjuntos = strConjuntos & dblFee & ", "
-            strConjuntos = strConjuntos & dblImpuestos & ", "
+            strConjuntos = strConjuntos & dblTarifa.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strConjuntos = strConjuntos & dblIvaTarifa.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strConjuntos = strConjuntos & dblContado.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strConjuntos = strConjuntos & dblIvaComision.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strConjuntos = strConjuntos & dblComision.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strConjuntos = strConjuntos & dblFee.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strConjuntos = strConjuntos & dblImpuestos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
             strConjuntos = strConjuntos & 0.0 & ", "
             strConjuntos = strConjuntos & 0.0 & ", "
             strConjuntos = strConjuntos & 0.0 & ", "
-            strConjuntos = strConjuntos & dblOtros & ", "
+            strConjuntos = strConjuntos & dblOtros.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
             If dblIvaTarifa > 0 Or strTipoCancel = "CONJUNTO" Then
                 strConjuntos = strConjuntos & "@tarjeta, "
@@ -895,6 +896,8 @@ Partial Module modTalviVo
                 Return False
             End Try
         End If
+
+        cnntClone.Close()
 
         ' True does not mean any row was written.
         Return True
