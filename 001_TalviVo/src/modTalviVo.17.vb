@@ -109,8 +109,8 @@ Partial Module modTalviVo
                             If IsNumeric(strNumBole) Then
 
                                 dblNumBole = CType(strNumBole, Double)
-                                dblImpBase = CType(rstBO.Item(2), Double)
                                 If Not IsDBNull(rstBO.Item(2)) Then
+                                    dblImpBase = CType(rstBO.Item(2), Double)
                                     strSQL = "SELECT codbsp_codigo FROM tsr_codigo_bsp " & _
                                              "WHERE codbsp_clave_la = @clave"
                                     cmdOtr.CommandText = strSQL
@@ -253,12 +253,13 @@ Partial Module modTalviVo
                                 cmdOtr.Parameters.AddWithValue("@codigo", strCodProve)
                                 cmdOtr.ExecuteScalar()
 
-                                rstCodigo.Close()
+                                If rstCodigo IsNot Nothing Then rstCodigo.Close()
 
                             End If
 
                         End While
                         rstBO.Close()
+                        db.Close()
                         InfoBONetBAR = True
                     Else
                         InfoBONetBAR = False
