@@ -47,13 +47,16 @@ Partial Module modTalviVo
         ' Pages are appended with nothing added between them. Where one page's last line ends and
         ' the next page's first line begins therefore depends only on the line feeds the
         ' extraction strategy emits.
+        Try
         For intPageNumber = 1 To objPdfReader.NumberOfPages
             Dim objStrategy As iTextSharp.text.pdf.parser.ITextExtractionStrategy = New iTextSharp.text.pdf.parser.SimpleTextExtractionStrategy
             textFromPage = PdfTextExtractor.GetTextFromPage(objPdfReader, intPageNumber, objStrategy)
             strContenido &= textFromPage
         Next
 
+        Finally
         objPdfReader.Close()
+        End Try
 
         ' An empty extraction skips the agency and period checks. The loop then never runs, and
         ' the function returns True with nothing inserted.
@@ -400,9 +403,10 @@ siguelinea:
                             ' Refund headings flip every amount, even though each was already
                             ' signed by its own trailing minus. A cash field printed 1500.00 with
                             ' no minus is stored as -1500.00, and one printed 1500.00- is stored
-                            ' as 1500.00. Inside the loop dblOtro keeps its parsed sign.
+                            ' as 1500.00. dblOtro is flipped together with the other amounts.
                             If bRenglonMenos Then
                                 dblContado = dblContado * -1
+                                dblOtro = dblOtro * -1
                                 dblCredito = dblCredito * -1
                                 dblImpuestos = dblImpuestos * -1
                                 dblComision = dblComision * -1
@@ -416,6 +420,7 @@ siguelinea:
                                 ' substring test, so "ACMs IMPUESTO" headings also match.
                                 If InStr(1, strLineaAux, "ACM", CompareMethod.Binary) > 0 Or InStr(1, strConcepto, "ACM", CompareMethod.Binary) > 0 And Not bFinContinua Or InStr(1, strConcepto, "ACM", CompareMethod.Binary) > 0 And Len(strLineaAux) = 0 And Not bFinContinua Then
                                     dblContado = dblContado * -1
+                                    dblOtro = dblOtro * -1
                                     dblCredito = dblCredito * -1
                                     dblImpuestos = dblImpuestos * -1
                                     dblComision = dblComision * -1
@@ -430,6 +435,7 @@ siguelinea:
                                     dblAnula = dblAnula * -1
                                     dblComisionIva = dblComisionIva * -1
                                     dblNeto = dblNeto * -1
+                                    dblOtro = dblOtro * -1
                                 End If
 
                             End If
@@ -644,6 +650,7 @@ siguelinea:
                                 ' caller's myTrans, before returning False. The caller receives
                                 ' False with that connection already closed.
                                 cnObj.Close()
+                                cnLocal.Close()
                                 InfoPDFNetCOS = False
                                 Select Case intIdioma
                                     Case 1
@@ -1302,6 +1309,7 @@ siguelinea:
                 dblDepts = 0
             Catch exp As Exception
                 cnObj.Close()
+                cnLocal.Close()
                 InfoPDFNetCOS = False
                 Select Case intIdioma
                     Case 1
@@ -1317,6 +1325,7 @@ siguelinea:
 
         ' True is returned only when every lookup and insert succeeded. Committing myTrans is left
         ' to the caller.
+        cnLocal.Close()
         InfoPDFNetCOS = True
 
     End Function
