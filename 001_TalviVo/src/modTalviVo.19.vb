@@ -293,6 +293,7 @@ Partial Module modTalviVo
                     strConsulta = strConsulta & "a.bolinfo_estatus = 0 AND "
                     strConsulta = strConsulta & "a.bolinfo_fecha_emision BETWEEN '" & Format(dtFecIni, "yyyyMMdd") & "' AND '" & Format(dtFecFin, "yyyyMMdd") & "' AND "
                     strConsulta = strConsulta & "b.iata = @iata "
+                    strConsulta = strConsulta & "ORDER BY boleto "
 
 
                     ' @iata is bound once and used by both branches of the UNION.
@@ -883,7 +884,7 @@ Partial Module modTalviVo
                                     ' A payment type other than CASH stores the card from column
                                     ' 54. CASH stores an empty card.
                                     If Not IsDBNull(objRsBO(54)) Then
-                                        If objRsBO(53) <> "CASH" Then
+                                        If objRsBO(53) & "" <> "CASH" Then
                                             strTarjeta = objRsBO(54)
                                         Else
                                             strTarjeta = ""
@@ -894,12 +895,12 @@ Partial Module modTalviVo
                                     ' even. A cash total of 1160.00 with taxes of 160.00 gives
                                     ' 1000.00, and 10.125 rounds to 10.12. A zero total leaves the
                                     ' amount at 0.
-                                    If Not IsDBNull(objRsBO(17)) And objRsBO(17) <> 0 Then
-                                        dblContado = CDbl(objRsBO(17)) - CDbl(objRsBO(16))
+                                    If Not IsDBNull(objRsBO(17)) AndAlso objRsBO(17) <> 0 Then
+                                        dblContado = CDbl(objRsBO(17)) - If(IsDBNull(objRsBO(16)), 0, CDbl(objRsBO(16)))
                                         dblContado = Math.Round(dblContado, 2, MidpointRounding.ToEven)
                                     End If
-                                    If Not IsDBNull(objRsBO(18)) And objRsBO(18) <> 0 Then
-                                        dblCredito = CDbl(objRsBO(18)) - CDbl(objRsBO(16))
+                                    If Not IsDBNull(objRsBO(18)) AndAlso objRsBO(18) <> 0 Then
+                                        dblCredito = CDbl(objRsBO(18)) - If(IsDBNull(objRsBO(16)), 0, CDbl(objRsBO(16)))
                                         dblCredito = Math.Round(dblCredito, 2, MidpointRounding.ToEven)
                                     End If
                                     If Not IsDBNull(objRsBO(16)) Then
@@ -1561,6 +1562,7 @@ Partial Module modTalviVo
                         ' Reaching the end of the sheet returns True even when rows were skipped
                         ' for a non-numeric ticket.
                         objRsBO.Close()
+                        conBase.Close()
                         Return True
 
                     End If
