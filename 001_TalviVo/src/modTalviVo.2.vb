@@ -26,6 +26,7 @@ Partial Module modTalviVo
         Dim blnCol As Boolean = False
 
         strTextPDF = stripper.getText(pdfLec)
+        pdfLec.close()
 
         If Len(strTextPDF) > 0 Then
             If Not bIATAFree Then
@@ -331,7 +332,8 @@ EsBoleto:
                             End If
                             rsESPEscDataBsp.Close()
                         Catch dbEx As Exception
-                            rsESPEscDataBsp.Close()
+                            If rsESPEscDataBsp IsNot Nothing Then rsESPEscDataBsp.Close()
+                            cnEsp.Close()
                             InfoPDFNetARG = False
                             GoTo fin
                         End Try
@@ -768,7 +770,11 @@ EsBoleto:
             strSQL = strSQL & "VALUES("
             strSQL = strSQL & dblIdConcil & ", "
             strSQL = strSQL & intContBsp & ", "
-
+            If Len(strTipoTktBspAnt) > 0 Then
+                strTipoBolAsoc = strTipoTktBspAnt
+            Else
+                strTipoBolAsoc = strTipoTktBsp
+            End If
             strSQL = strSQL & "@tipo_boleto, "
             strSQL = strSQL & "'" & Trim(vClave_ctrl & "") & "', "
             strSQL = strSQL & "'" & Trim(clave & "") & "', "
@@ -846,7 +852,7 @@ EsBoleto:
                 End If
                 rsESPEscDataBsp.Close()
             Catch dbEx As Exception
-                rsESPEscDataBsp.Close()
+                If rsESPEscDataBsp IsNot Nothing Then rsESPEscDataBsp.Close()
                 InfoPDFNetARG = False
                 GoTo fin
             End Try
