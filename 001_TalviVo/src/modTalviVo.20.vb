@@ -88,6 +88,7 @@ Partial Module modTalviVo
 
         'for the first request, use text as string
         text = stripper.getText(doc)
+        doc.close()
         ' If the PDF yields no text, both checks are skipped, the loop ends at once, nothing is
         ' written and the function returns True.
         If (Len(text) > 0) Then
@@ -333,17 +334,17 @@ Partial Module modTalviVo
                             ' comision, mCmp05 iva_comision, mCmp06 gto_anulacion, three zeros for
                             ' otro_uno to otro_tres, and mCmp07 neto. Reordering either list
                             ' shifts every amount into the wrong column.
-                            strSQL = strSQL & mCmp01 & ", "
-                            strSQL = strSQL & mCmp02 & ", "
-                            strSQL = strSQL & mCmp04 & ", "
-                            strSQL = strSQL & mCmp09 & ", "
-                            strSQL = strSQL & mCmp03 & ", "
-                            strSQL = strSQL & mCmp05 & ", "
-                            strSQL = strSQL & mCmp06 & ", "
+                            strSQL = strSQL & mCmp01.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            strSQL = strSQL & mCmp02.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            strSQL = strSQL & mCmp04.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            strSQL = strSQL & mCmp09.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            strSQL = strSQL & mCmp03.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            strSQL = strSQL & mCmp05.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            strSQL = strSQL & mCmp06.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                             strSQL = strSQL & "0, "
                             strSQL = strSQL & "0, "
                             strSQL = strSQL & "0, "
-                            strSQL = strSQL & mCmp07 & ", "
+                            strSQL = strSQL & mCmp07.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
                             ' The card text is stored only when credito is still positive after
                             ' the sign rules, or for a CNJ record. Otherwise an empty string is
@@ -755,17 +756,17 @@ Partial Module modTalviVo
                 mCmp07 *= -1
             End If
 
-            strSQL = strSQL & mCmp01 & ", "
-            strSQL = strSQL & mCmp02 & ", "
-            strSQL = strSQL & mCmp04 & ", "
-            strSQL = strSQL & mCmp09 & ", "
-            strSQL = strSQL & mCmp03 & ", "
-            strSQL = strSQL & mCmp05 & ", "
-            strSQL = strSQL & mCmp06 & ", "
+            strSQL = strSQL & mCmp01.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strSQL = strSQL & mCmp02.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strSQL = strSQL & mCmp04.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strSQL = strSQL & mCmp09.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strSQL = strSQL & mCmp03.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strSQL = strSQL & mCmp05.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strSQL = strSQL & mCmp06.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
             strSQL = strSQL & "0, "
             strSQL = strSQL & "0, "
             strSQL = strSQL & "0, "
-            strSQL = strSQL & mCmp07 & ", "
+            strSQL = strSQL & mCmp07.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
             If (mCmp02 > 0 Or strCmp05 = "CONJUNTO") Then
                 strSQL = strSQL & "@tarjeta, "
