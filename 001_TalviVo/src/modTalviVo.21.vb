@@ -411,7 +411,7 @@ Partial Module modTalviVo
                                 ' main ticket and swaps the rest for Conjunto minus its first
                                 ' character. For example, Boleto 1234567890 with Conjunto "X891"
                                 ' gives 1234567891.
-                                strBoleto = strBoleto.Replace(Trim(Mid(strBoleto, 8)), Trim(Mid(drOLDB("Conjunto"), 2)))
+                                strBoleto = Mid(strBoleto, 1, 7) & Trim(Mid(drOLDB("Conjunto"), 2))
 
                                 paramConcilId.Value = dblIdConcil
                                 paramID.Value = intID
