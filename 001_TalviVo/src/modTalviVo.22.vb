@@ -90,7 +90,11 @@ Partial Module modTalviVo
         Dim pdfDoc As PDDocument = PDDocument.load(strArchBSP)
         Dim stripper As New PDFTextStripper
         bArchOk = False
-        lecBsp = stripper.getText(pdfDoc)
+        Try
+            lecBsp = stripper.getText(pdfDoc)
+        Finally
+            pdfDoc.close()
+        End Try
         If Len(lecBsp) > 0 Then
             If bIATAFree = False Then
                 ' The agency code passes if strIata occurs anywhere in the "CI" setting stored
