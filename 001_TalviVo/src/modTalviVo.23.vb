@@ -153,11 +153,11 @@ Partial Module modTalviVo
                                 ' example, 1500 paid with 300 tax stores 1200. A zero or empty
                                 ' column leaves the amount at 0.
                                 If Not IsDBNull(drExcel(18)) AndAlso drExcel(18) <> 0 Then
-                                    dblContado = drExcel(18) - drExcel(15)
+                                    dblContado = drExcel(18) - IIf(IsDBNull(drExcel(15)), 0, drExcel(15))
                                 End If
 
                                 If Not IsDBNull(drExcel(19)) AndAlso drExcel(19) <> 0 Then
-                                    dblCredito = drExcel(19) - drExcel(15)
+                                    dblCredito = drExcel(19) - IIf(IsDBNull(drExcel(15)), 0, drExcel(15))
                                 End If
 
                                 If Not IsDBNull(drExcel(15)) Then
@@ -292,7 +292,7 @@ Partial Module modTalviVo
                                 ParamImpComision.Precision = 18
                                 ParamImpComision.Scale = 2
                                 ParamImpComision.DbType = DbType.Double
-                                ParamImpComision.Value = 0
+                                ParamImpComision.Value = dblImpComision
                                 ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
 
                                 Dim ParamOtro1 As New SqlParameter
@@ -448,6 +448,7 @@ Partial Module modTalviVo
                             End If   'End IF
                         Loop
                         drExcel.Close()
+                        cnBoleto.Close()
                         InfoBONetSAL = True
                     Else
                         InfoBONetSAL = False
