@@ -91,7 +91,12 @@ Partial Module modTalviVo
         Dim bCajero As Boolean = False
 
         'PARA PDFBox - El archivo a procesar
-        Dim buffer As String = objStripper.getText(objDocument)
+        Dim buffer As String
+        Try
+            buffer = objStripper.getText(objDocument)
+        Finally
+            objDocument.close()
+        End Try
 
         ' With no extracted text both checks are skipped. The loop then finds no line, and the
         ' function returns True without writing.
@@ -405,7 +410,7 @@ Partial Module modTalviVo
                                 bNegativo = False
                             End If
                         Else
-                            If Mid(strFormaPago, 1, 3) = "REE" Or InStr(1, strOtrosExtras, "REFUND") > 0 Then
+                            If Mid(strFormaPago, 1, 3) = "REE" Or InStr(1, strFormaPago, "REFUND") > 0 Then
                                 bNegativo = True
                             Else
                                 bNegativo = False
