@@ -16,6 +16,7 @@ Imports System.Drawing.Color
 Imports System.Math
 Imports iTextSharp.text
 Imports iTextSharp.text.pdf
+Imports System.Globalization
 
 
 Partial Module modTalviVo
@@ -153,6 +154,14 @@ Partial Module modTalviVo
                                                 ' sheet order for each import. Only rows that reach
                                                 ' this point consume an id.
                                                 contador = contador + 1
+                                                dblFee = 0
+                                                dblCredito = 0
+                                                dblDeposito = 0
+                                                dblMontoafavor = 0
+                                                dblneto = 0
+                                                dblCreditoF = 0
+                                                dblMaximoconcil = 0
+                                                strobservaciones = ""
 
                                                 'boleto
                                                 If IsNumeric(rdReporte1(1)) Then
@@ -304,7 +313,7 @@ Partial Module modTalviVo
 
                                                             rdReporte_2.Close()
                                                         Catch ex As Exception
-                                                            rdReporte_2.Close()
+                                                            If rdReporte_2 IsNot Nothing Then rdReporte_2.Close()
                                                             OleDbCn.Close()
                                                             InfoBONetPAN = False
                                                             ' The message language follows the module-level
@@ -324,7 +333,7 @@ Partial Module modTalviVo
                                                     End If
 
                                                 Catch ex As Exception
-                                                    rdReporte.Close()
+                                                    If rdReporte IsNot Nothing Then rdReporte.Close()
                                                     OleDbCn.Close()
                                                     InfoBONetPAN = False
                                                     Select Case intIdioma
@@ -354,7 +363,7 @@ Partial Module modTalviVo
                                                         ' A ticket with no settlement record is stored with
                                                         ' today's date as its issue date and an empty status
                                                         ' and flag.
-                                                        dtFechaBoleto = Format(Now(), "dd/MM/yyyy")
+                                                        dtFechaBoleto = Now().Date
                                                         strTipoBoleto = "NA"
                                                         strEstatus = ""
                                                         domint = ""
@@ -419,16 +428,16 @@ Partial Module modTalviVo
                                                 ' way by SQL Server whatever the session language or
                                                 ' DATEFORMAT is.
                                                 strSQLa &= "'" & Format(dtFechaBoleto, "yyyyMMdd") & "', "
-                                                strSQLa &= dblFee & ", "
-                                                strSQLa &= dblCredito & ", "
-                                                strSQLa &= dblMontoafavor & ", "
-                                                strSQLa &= dblneto & ", "
-                                                strSQLa &= dblCreditoF & ", "
-                                                strSQLa &= dblIvaComision & ", "
+                                                strSQLa &= dblFee.ToString(CultureInfo.InvariantCulture) & ", "
+                                                strSQLa &= dblCredito.ToString(CultureInfo.InvariantCulture) & ", "
+                                                strSQLa &= dblMontoafavor.ToString(CultureInfo.InvariantCulture) & ", "
+                                                strSQLa &= dblneto.ToString(CultureInfo.InvariantCulture) & ", "
+                                                strSQLa &= dblCreditoF.ToString(CultureInfo.InvariantCulture) & ", "
+                                                strSQLa &= dblIvaComision.ToString(CultureInfo.InvariantCulture) & ", "
                                                 ' conbo_neto is the chosen deposit plus column 15.
                                                 ' For example, a deposit of 100 and 20.5 in column
                                                 ' 15 store 120.5.
-                                                strSQLa &= dblDeposito + dblMaximoconcil & ", "
+                                                strSQLa &= (dblDeposito + dblMaximoconcil).ToString(CultureInfo.InvariantCulture) & ", "
                                                 strSQLa &= "@tarjeta, "
                                                 strSQLa &= "@estatus, "
                                                 strSQLa &= "'', "
@@ -470,6 +479,7 @@ Partial Module modTalviVo
 
                         End While
                         rdReporte1.Close()
+                        OleDbCn.Close()
 
 
                         ' Rows are inserted inside the caller's transaction, so committing or
