@@ -16,6 +16,7 @@ Partial Module modTalviVo
         Dim stripper As New org.pdfbox.util.PDFTextStripper
         Dim blnEncontre As Boolean = False
         Dim strTextos As String = stripper.getText(doc)
+        doc.close()
 
         ' With no extracted text both checks are skipped, nothing is written, and the function
         ' returns True.
@@ -553,6 +554,7 @@ Partial Module modTalviVo
                                 ' Closing cnObj rolls back myTrans, which discards every ticket
                                 ' already inserted in that transaction, including the caller's own
                                 ' work.
+                                cn.Close()
                                 cnObj.Close()
                                 Select Case intIdioma
                                     Case 1
@@ -622,11 +624,12 @@ Partial Module modTalviVo
                             ' The coupon is columns 30 to 33.
                             strCoupon = Trim(Mid$(strTextosTmp, 30, 4))
 
-                            ' If the seven characters are not a date under the current culture,
-                            ' the current date and time is stored instead.
+                            ' If the seven characters are a date neither under the current culture
+                            ' nor as day, month abbreviation and two-digit year, the current date
+                            ' and time is stored instead.
                             If IsDate(Mid$(strTextosTmp, 36, 7)) = True Then
                                 dtFechaEmision = CDate(Mid$(strTextosTmp, 36, 7))
-                            Else
+                            ElseIf Not Date.TryParseExact(Mid$(strTextosTmp, 36, 7), "ddMMMyy", System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, dtFechaEmision) Then
                                 dtFechaEmision = Now
                             End If
 
@@ -643,10 +646,11 @@ Partial Module modTalviVo
                                 blnNeg1 = False
                             End If
 
-                            ' A field is used only if its text, with commas turned into dots,
-                            ' passes IsNumeric. Otherwise it counts as 0. CDbl still converts the
-                            ' unaltered text under the current culture.
-                            If IsNumeric(Replace(Trim(Mid$(strTextosTmp, 43, 15)), ",", ".")) = True Then
+                            ' A field is used only if its text, with commas turned into dots (or,
+                            ' for the cash amount, as written), passes IsNumeric. Otherwise it
+                            ' counts as 0. CDbl still converts the unaltered text under the
+                            ' current culture.
+                            If IsNumeric(Trim(Mid$(strTextosTmp, 43, 16))) Or IsNumeric(Replace(Trim(Mid$(strTextosTmp, 43, 15)), ",", ".")) = True Then
                                 If blnNeg1 = True Then
                                     ' Cash amount from column 43, with its sign in column 59.
                                     dblBoletosNegativos = CDbl(Trim(Mid$(strTextosTmp, 43, 16))) * -1
@@ -935,9 +939,8 @@ Partial Module modTalviVo
             paramConImpCONTITID.ParameterName = "@conbsp_codigo"
             paramConImpNotas.Size = 50
             paramConImpCONTITID.SqlDbType = SqlDbType.NVarChar
-            ' This uses strCodBSP, the last code found anywhere in the report, not
-            ' strCodBSPAuxiliar.
-            paramConImpCONTITID.Value = strCodBSP
+            ' This uses strCodBSPAuxiliar, the code held back for the pending ticket.
+            paramConImpCONTITID.Value = strCodBSPAuxiliar
             Dim paramConImpMCOID As New SqlParameter
             paramConImpMCOID.ParameterName = "@conbsp_boleto"
             paramConImpMCOID.Precision = 18
@@ -960,9 +963,7 @@ Partial Module modTalviVo
             paramConImpFechaCompraTicket.SqlDbType = SqlDbType.DateTime
             paramConImpFechaCompraTicket.Value = dtFechaEmision
 
-            ' This writer repeats the in-loop one but its branches differ: refunds are recomputed,
-            ' there is no AUTO case, and the fallback requires credit <> 0 And contado = 0. A
-            ' change to one writer does not carry over to the other.
+            ' This writer repeats the in-loop one. A change to one writer must be made in the other.
             If Mid$(strTipoBoletoTmp, 1, 3) = "REE" Then
                 blnIsTrans = True
             Else
@@ -971,19 +972,19 @@ Partial Module modTalviVo
 
             If blnIsTrans = True Then
                 If dblValorPeruano <> 0 And dblBoletosNegativos = 0 Then
-                    dblImporteBoleto = dblBoletosNegativos + (dblComision + dblGastosAnulacion + dblIvaSobreComision)
+                    dblImporteBoleto = dblImporteBoleto
                 Else
-                    dblImporteBoleto = dblBoletosNegativos + dblBoletosNegXMit + (dblComision + dblGastosAnulacion + dblIvaSobreComision)
+                    dblImporteBoleto = dblImporteBoleto
                 End If
             Else
-                If InStr(1, strTipoBoletoTmp, "A.D.M") > 0 Or InStr(1, strTipoBoletoTmp, "A.D.M") > 0 And blnIsBoletoViejo = False Or _
-                    InStr(1, strTipoBoletoTmp, "A.D.M") > 0 And Len(strTipoBoletoTmp) = 0 Then
+                If InStr(1, strTipoBoletoTmp, "A.D.M") > 0 Or InStr(1, strTipoBoletoTmp, "ADM") > 0 Then
                     dblImporteBoleto = dblBoletosNegativos + dblBoletosNegXMit + (dblComision + dblGastosAnulacion + dblIvaSobreComision)
-                ElseIf InStr(1, strTipoBoletoTmp, "A.C.M") > 0 Or InStr(1, strTipoBoletoTmp, "A.C.M") > 0 And blnIsBoletoViejo = False Or _
-                    InStr(1, strTipoBoletoTmp, "A.C.M") > 0 And Len(strTipoBoletoTmp) = 0 Then
+                ElseIf InStr(1, strTipoBoletoTmp, "A.C.M") > 0 Or InStr(1, strTipoBoletoTmp, "ACM") > 0 Then
                     dblImporteBoleto = dblBoletosNegativos + dblBoletosNegXMit + (dblComision + dblGastosAnulacion + dblIvaSobreComision)
+                ElseIf InStr(1, strTipoBoletoTmp, "AUT") > 0 Then
+                    dblImporteBoleto = dblBoletosNegativos + dblIvaNegX + (dblComision + dblGastosAnulacion + dblIvaSobreComision)
                 Else
-                    If dblValorPeruano <> 0 And dblBoletosNegativos = 0 Then
+                    If dblValorPeruano <> 0 Or dblBoletosNegativos = 0 Then
                         dblImporteBoleto = dblBoletosNegativos + dblIvaNegX + (dblComision + dblGastosAnulacion + dblIvaSobreComision)
                     Else
                         If dblImporteBoleto = 0 Then
@@ -1167,6 +1168,7 @@ Partial Module modTalviVo
             Catch ex As Exception
                 ' As in the loop, closing cnObj ends the caller's transaction along with this
                 ' call's inserts.
+                cn.Close()
                 cnObj.Close()
                 Select Case intIdioma
                     Case 1
