@@ -150,7 +150,7 @@ Partial Module modTalviVo
                                         Case eIdioma.Español
                                             strStatus = "ACTIVO"
                                         Case eIdioma.Ingles
-                                            strStatus = "ACTIVED"
+                                            strStatus = "ACTIVE"
                                         Case eIdioma.Portugues
                                             strStatus = "ACTIVO"
                                     End Select
@@ -390,6 +390,7 @@ Salir:
     Public Function SaldoBSPPolizaCALLANIX(ByVal strIata As String, ByVal dtFecIni As Date, ByVal dtFecFin As Date, ByVal strDomInt As String) As Double
         Dim cnAdmin As SqlConnection = DbConn, cmmd As SqlCommand, dblMontoNeto As Double = 0, strSQL As String
         If Not cnAdmin Is Nothing Then
+            Try
             cmmd = New SqlCommand
             cmmd.Connection = cnAdmin
             cmmd.Parameters.AddWithValue("@iata", strIata)
@@ -458,7 +459,9 @@ Salir:
             strSQL = strSQL & "(a.conbsp_observaciones like '%R. CONV. A CONT%')"
             cmmd.CommandText = strSQL
             dblMontoNeto = dblMontoNeto - Abs(CDbl(cmmd.ExecuteScalar))
-            cnAdmin.Close()
+            Finally
+                cnAdmin.Close()
+            End Try
         Else
             Exit Function
         End If
@@ -472,7 +475,7 @@ Salir:
     ''' Nothing.
     ''' </summary>
     Public Function SaldoBOPolizaCALLANIX(ByVal strIata As String, ByVal dtFecIni As Date, ByVal dtFecFin As Date, ByVal strDomInt As String) As Double
-        Dim cnAdmin As SqlConnection = DbConn, cmmd As SqlCommand, dblMontoNeto As Double = 0, strSQL As String, myReader As SqlDataReader
+        Dim cnAdmin As SqlConnection = DbConn, cmmd As SqlCommand, dblMontoNeto As Double = 0, strSQL As String, myReader As SqlDataReader = Nothing
         If Not cnAdmin Is Nothing Then
             cmmd = New SqlCommand
             cmmd.Connection = cnAdmin
@@ -519,7 +522,7 @@ Salir:
             strSQL = strSQL & "a.conbo_credito = 0 AND "
             strSQL = strSQL & "a.conbo_contado = 0 "
             cmmd.CommandText = strSQL
-            dblMontoNeto = dblMontoNeto + Abs(CDbl(cmmd.ExecuteScalar))
+            dblMontoNeto = dblMontoNeto - Abs(CDbl(cmmd.ExecuteScalar))
             'Ahora te agregamos la forma de pago CC a los saldos en BO:
             strSQL = "SELECT "
             strSQL = strSQL & "(" 'Validamos que el saldo neto sea mayor o igual a 0.
@@ -547,8 +550,8 @@ Salir:
             strSQL = strSQL & "c.iacwt_codfp IN(32) AND "
             strSQL = strSQL & "a.conbo_domint = @domint"
             cmmd.CommandText = strSQL
-            ' Any error here, including a NULL monto, is caught and ignored. The total keeps the
-            ' rows summed before the failure, and the function still returns it.
+            ' Any error here, including a NULL monto, closes the reader and the connection and
+            ' reaches the caller, so no partial total is returned.
             Try
                 myReader = cmmd.ExecuteReader
                 While myReader.Read
@@ -557,7 +560,9 @@ Salir:
                 End While
                 myReader.Close()
             Catch ex As Exception
-
+                If Not myReader Is Nothing Then myReader.Close()
+                cnAdmin.Close()
+                Throw
             End Try
             cnAdmin.Close()
         Else
@@ -627,17 +632,21 @@ Salir:
             strSQL = "SELECT texto_pnr FROM gds_general WHERE Month(fecha_reservacion) = 9"
             cmIw.CommandText = strSQL
             dtrReaIw = cmIw.ExecuteReader
+            Try
             While dtrReaIw.Read
                 i = i + 1
                 strPnr = dtrReaIw.Item("texto_pnr")
                 ' Files are numbered AIR1.txt, AIR2.txt and so on in read order within a fixed
                 ' folder. CreateText overwrites any file already there with the same name.
-                Dim swArchivo As StreamWriter = File.CreateText("C:\Documents and Settings\Owner.PCUSER\My Documents\AIR" & i & ".txt")
+                Using swArchivo As StreamWriter = File.CreateText("C:\Documents and Settings\Owner.PCUSER\My Documents\AIR" & i & ".txt")
                 swArchivo.Write(strPnr)
                 swArchivo.Close()
+                End Using
             End While
-            dtrReaIw.Close()
-            cnIw.Close()
+            Finally
+                dtrReaIw.Close()
+                cnIw.Close()
+            End Try
         End If
     End Sub
 End Module
