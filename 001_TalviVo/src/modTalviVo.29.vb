@@ -88,7 +88,7 @@ Partial Module modTalviVo
             Case Is < 1000000000000.0#
                 Num2Text = Num2Text(Int(value / 1000000)) & " MILLONES "
                 If (value - Int(value / 1000000) * 1000000) Then _
-                   Num2Text = Num2Text & " " & Num2Text(value - Int(value / 1000000) * 1000000)
+                   Num2Text = Num2Text & Num2Text(value - Int(value / 1000000) * 1000000)
             ' BILLON here is 10^12, a million millions.
             Case 1000000000000.0# : Num2Text = "UN BILLON"
             Case Is < 2000000000000.0# _
