@@ -62,6 +62,7 @@ Partial Module modTalviVo
 
         Dim str As String
         str = oPDFTextStripper.getText(oPDFDocument)
+        oPDFDocument.close()
 
         ' Tabs and line breaks are removed so the report becomes one stream of characters. All the
         ' fixed offsets below count positions in this joined text.
@@ -174,7 +175,7 @@ Partial Module modTalviVo
             End If
 
             ' Ten numeric characters with no '.' are taken as the start of a ticket number.
-            If IsNumeric(Mid(str, i, 10)) And InStr(1, Mid(str, i, 10), ".", CompareMethod.Binary) = 0 And InStr(1, Mid(str, i, 3), ",", CompareMethod.Binary) = 0 Then
+            If IsNumeric(Mid(str, i, 10)) And InStr(1, Mid(str, i, 10), ".", CompareMethod.Binary) = 0 And InStr(1, Mid(str, i, 10), ",", CompareMethod.Binary) = 0 Then
                 bNumTkt = True
 
             End If
@@ -213,7 +214,7 @@ Partial Module modTalviVo
                     ' field is read as zero. Digits, '.', ',', '-' and Chr(173) are all kept as
                     ' part of the amount.
                     While bContinuar
-                        If IsNumeric(Mid(str, i, 1)) Or Mid(str, i, 1) = "." Or Mid(str, i, 1) = "," Or Mid(str, i, 1) = "-" Or Asc(Mid(str, i, 1)) = 173 Then
+                        If IsNumeric(Mid(str, i, 1)) Or Mid(str, i, 1) = "." Or Mid(str, i, 1) = "," Or Mid(str, i, 1) = "-" Or Mid(str, i, 1) = Chr(173) Then
                             bCalcTot = True
                             strimporte &= Mid(str, i, 1)
                             i += 1
@@ -243,7 +244,7 @@ Partial Module modTalviVo
                     bContinuar = True
                     strimporte = ""
                     While bContinuar
-                        If IsNumeric(Mid(str, i, 1)) Or Mid(str, i, 1) = "." Or Mid(str, i, 1) = "," Or Mid(str, i, 1) = "-" Or Asc(Mid(str, i, 1)) = 173 Then
+                        If IsNumeric(Mid(str, i, 1)) Or Mid(str, i, 1) = "." Or Mid(str, i, 1) = "," Or Mid(str, i, 1) = "-" Or Mid(str, i, 1) = Chr(173) Then
                             bCalcTot = True
                             strimporte &= Mid(str, i, 1)
                             i += 1
@@ -268,7 +269,7 @@ Partial Module modTalviVo
                     bContinuar = True
                     strimporte = ""
                     While bContinuar
-                        If IsNumeric(Mid(str, i, 1)) Or Mid(str, i, 1) = "." Or Mid(str, i, 1) = "," Or Mid(str, i, 1) = "-" Or Asc(Mid(str, i, 1)) = 173 Then
+                        If IsNumeric(Mid(str, i, 1)) Or Mid(str, i, 1) = "." Or Mid(str, i, 1) = "," Or Mid(str, i, 1) = "-" Or Mid(str, i, 1) = Chr(173) Then
                             bCalcTot = True
                             strimporte &= Mid(str, i, 1)
                             i += 1
@@ -296,7 +297,7 @@ Partial Module modTalviVo
                     bContinuar = True
                     strimporte = ""
                     While bContinuar
-                        If IsNumeric(Mid(str, i, 1)) Or Mid(str, i, 1) = "." Or Mid(str, i, 1) = "," Or Mid(str, i, 1) = "-" Or Asc(Mid(str, i, 1)) = 173 Then
+                        If IsNumeric(Mid(str, i, 1)) Or Mid(str, i, 1) = "." Or Mid(str, i, 1) = "," Or Mid(str, i, 1) = "-" Or Mid(str, i, 1) = Chr(173) Then
                             bCalcTot = True
                             strimporte &= Mid(str, i, 1)
                             i += 1
@@ -322,7 +323,7 @@ Partial Module modTalviVo
                     bContinuar = True
                     strimporte = ""
                     While bContinuar
-                        If IsNumeric(Mid(str, i, 1)) Or Mid(str, i, 1) = "." Or Mid(str, i, 1) = "," Or Mid(str, i, 1) = "-" Or Asc(Mid(str, i, 1)) = 173 Then
+                        If IsNumeric(Mid(str, i, 1)) Or Mid(str, i, 1) = "." Or Mid(str, i, 1) = "," Or Mid(str, i, 1) = "-" Or Mid(str, i, 1) = Chr(173) Then
                             bCalcTot = True
                             strimporte &= Mid(str, i, 1)
                             i += 1
@@ -347,7 +348,7 @@ Partial Module modTalviVo
                     bContinuar = True
                     strimporte = ""
                     While bContinuar
-                        If IsNumeric(Mid(str, i, 1)) Or Mid(str, i, 1) = "." Or Mid(str, i, 1) = "," Or Mid(str, i, 1) = "-" Or Asc(Mid(str, i, 1)) = 173 Then
+                        If IsNumeric(Mid(str, i, 1)) Or Mid(str, i, 1) = "." Or Mid(str, i, 1) = "," Or Mid(str, i, 1) = "-" Or Mid(str, i, 1) = Chr(173) Then
                             bCalcTot = True
                             strimporte &= Mid(str, i, 1)
                             i += 1
@@ -372,7 +373,7 @@ Partial Module modTalviVo
                     bContinuar = True
                     strimporte = ""
                     While bContinuar
-                        If IsNumeric(Mid(str, i, 1)) Or Mid(str, i, 1) = "." Or Mid(str, i, 1) = "," Or Mid(str, i, 1) = "-" Or Asc(Mid(str, i, 1)) = 173 Then
+                        If IsNumeric(Mid(str, i, 1)) Or Mid(str, i, 1) = "." Or Mid(str, i, 1) = "," Or Mid(str, i, 1) = "-" Or Mid(str, i, 1) = Chr(173) Then
                             bCalcTot = True
                             strimporte &= Mid(str, i, 1)
                             i += 1
@@ -397,7 +398,7 @@ Partial Module modTalviVo
                     bContinuar = True
                     strimporte = ""
                     While bContinuar
-                        If IsNumeric(Mid(str, i, 1)) Or Mid(str, i, 1) = "." Or Mid(str, i, 1) = "," Or Mid(str, i, 1) = "-" Or Asc(Mid(str, i, 1)) = 173 Then
+                        If IsNumeric(Mid(str, i, 1)) Or Mid(str, i, 1) = "." Or Mid(str, i, 1) = "," Or Mid(str, i, 1) = "-" Or Mid(str, i, 1) = Chr(173) Then
                             bCalcTot = True
                             strimporte &= Mid(str, i, 1)
                             i += 1
@@ -462,14 +463,14 @@ Partial Module modTalviVo
                     ' Unseparated yyyyMMdd is read by SQL Server the same way whatever the
                     ' session's language or DATEFORMAT setting is.
                     sSQL &= "'" & Format(dtFechaBol, "yyyyMMdd") & "', "
-                    sSQL &= dblPRF & ", "
-                    sSQL &= dblINT & ", "
-                    sSQL &= dblTUA & ", "
-                    sSQL &= dblIVAPERESP & ", "
-                    sSQL &= dblIVAEMB & ", "
-                    sSQL &= dblIVAPER & ", "
-                    sSQL &= dblTER & ", "
-                    sSQL &= dblPromConcil & ", "
+                    sSQL &= dblPRF.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                    sSQL &= dblINT.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                    sSQL &= dblTUA.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                    sSQL &= dblIVAPERESP.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                    sSQL &= dblIVAEMB.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                    sSQL &= dblIVAPER.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                    sSQL &= dblTER.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                    sSQL &= dblPromConcil.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                     sSQL &= "'', "
                     sSQL &= "'ACTIVO', "
                     If bDomIntl Then
