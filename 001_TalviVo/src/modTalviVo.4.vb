@@ -60,7 +60,11 @@ Partial Module modTalviVo
         Dim strEstatus As String
         Dim strSQL As String
 
-        strTextoBSP = stripper.getText(doc)
+        Try
+            strTextoBSP = stripper.getText(doc)
+        Finally
+            doc.close()
+        End Try
 
         If Len(strTextoBSP) > 0 Then
             If Not bIATAFree Then
@@ -826,6 +830,8 @@ siguiente:
                     End If
                 End If
             End If
+
+            dblTotalBSP = dblTotalBSP + dblCargoExtra
 
             strSQL = strSQL & dblTarContado & ", "
             strSQL = strSQL & dblTarCredito & ", "
