@@ -16,7 +16,7 @@ Partial Module modTalviVo
         ' hold the labels A, B, C … T used below. IMEX=1 reads mixed-type columns as text.
         cnObj.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;" & _
                                  "Data Source=" & strArchBSP & ";Extended Properties=""Excel 8.0;HDR=YES;IMEX=1"""
-        Dim bEsLinea As Boolean, bAgregar As Boolean
+        Dim bEsLinea As Boolean, bAgregar As Boolean, bRepetir As Boolean, bFin As Boolean
         Dim cmdObj As OleDbCommand, cmd As SqlClient.SqlCommand
         Dim dblContado As Double, dblCredito As Double, dblImpuestos As Double, _
         dblNeto As Double, dblComisionVenta As Double, dblPctComision As Double, _
@@ -50,15 +50,24 @@ Partial Module modTalviVo
                     ' later pass, once bAgregar is set, and header values (Tipo_ven, cPer,
                     ' tipo_boleto) carry over to every following ticket until another header
                     ' changes them.
-                    While m_dataReader.Read()
-                        If Not IsDBNull(m_dataReader("A")) Then
+                    While bRepetir OrElse Not bFin
+                        ' A row held back for a pending save is handled again without moving
+                        ' the reader. Once the reader is exhausted, one last pass saves a
+                        ' pending ticket.
+                        If Not bRepetir Then
+                            bFin = Not m_dataReader.Read()
+                        End If
+                        bRepetir = False
+                        If bFin Then
+                            bAgregar = bEsLinea
+                        ElseIf Not IsDBNull(m_dataReader("A")) Then
                             ' A row with text in A that follows a ticket row triggers the save of
-                            ' that pending ticket. The save runs at the end of this same pass, so
-                            ' any header text matched below on this row is already applied when
-                            ' the pending ticket is written.
+                            ' that pending ticket. The save runs at the end of this pass, before
+                            ' this row is read, and the row itself is handled on the next pass.
                             If bEsLinea Then
                                 bAgregar = True
-                            End If
+                                bRepetir = True
+                            Else
                             If InStr(1, Trim(m_dataReader("A")), "DOMESTICO") Then
                                 Tipo_ven = "DOMESTICO"
                             End If
@@ -255,8 +264,10 @@ Partial Module modTalviVo
                                         ' the observations instead.
                                         If InStr(1, Trim(Trim(Replace(m_dataReader("T"), Chr(160), "")) & ""), "CA") > 0 Or InStr(1, Trim(Trim(Replace(m_dataReader("T"), Chr(160), "")) & ""), "AX") > 0 Or InStr(1, Trim(Trim(Replace(m_dataReader("T"), Chr(160), "")) & ""), "VI") > 0 Or InStr(1, Trim(Trim(Replace(m_dataReader("T"), Chr(160), "")) & ""), "DC") > 0 Or InStr(1, Trim(Trim(Replace(m_dataReader("T"), Chr(160), "")) & ""), "MC") > 0 Or InStr(1, Trim(Trim(Replace(m_dataReader("T"), Chr(160), "")) & ""), "TP") > 0 Then
                                             tipo_tarjeta = Trim(Trim(Replace(m_dataReader("T"), Chr(160), "")) & "")
+                                            Ltarjeta = ""
                                         Else
                                             Ltarjeta = Trim(Trim(Replace(m_dataReader("T"), Chr(160), "")) & "")
+                                            tipo_tarjeta = ""
                                         End If
                                     Else
                                         tipo_tarjeta = ""
@@ -299,9 +310,11 @@ Partial Module modTalviVo
                                     dblGtoAnulacion = 0
                                     dblNeto = 0
                                     tipo_tarjeta = "CONJUNTO"
+                                    Ltarjeta = ""
 
                                 End If
 
+                            End If
                             End If
                         Else
                             ' A row with a blank A directly after a ticket adds its column J tax
@@ -580,6 +593,7 @@ Partial Module modTalviVo
                     End While
 
                     m_dataReader.Close()
+                    cnObj.Close()
 
                 Catch ex As Exception
                     ' Only errors raised while reading or saving are shown to the user. An error
