@@ -57,6 +57,7 @@ Partial Module modTalviVo
         Dim dblIvaCom As Double
         bHayCodigo = False
         strTextoBSP = stripper.getText(docBSP)
+        docBSP.close()
         ' With no extracted text the IATA and period checks are skipped. The loop then ends at
         ' once, nothing is inserted and the function returns True.
         If Len(strTextoBSP) > 0 Then
@@ -264,7 +265,7 @@ Partial Module modTalviVo
                                 bEsReembolso = False
                             End If
                         Else
-                            If Mid(strTipoPagAux, 1, 3) = "REE" Or InStr(1, strTipoPago, "REFUND") > 0 Then
+                            If Mid(strTipoPagAux, 1, 3) = "REE" Or InStr(1, strTipoPagAux, "REFUND") > 0 Then
                                 bEsReembolso = True
                             Else
                                 bEsReembolso = False
