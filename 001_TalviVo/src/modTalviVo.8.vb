@@ -82,7 +82,7 @@ Partial Module modTalviVo
                         strSql = strSql & "'I' AS id_alcance_serv, "
                         strSql = strSql & "doc AS seriefac, "
                         strSql = strSql & "'' AS detalle_reporte_la_ruta, "
-                        strSql = strSql & "1 AS id_stat "
+                        strSql = strSql & "0 AS id_stat "
                         strSql = strSql & "FROM [BO$] "
                         cmdexcel.CommandText = strSql
                         rdrexcel = cmdexcel.ExecuteReader()
@@ -268,6 +268,7 @@ Partial Module modTalviVo
                 Catch ex As Exception
                     ' The SQL transaction belongs to the caller, so rolling back rows inserted so
                     ' far is left to the caller.
+                    If rdr IsNot Nothing AndAlso Not rdr.IsClosed Then rdr.Close()
                     cnexcel.Close()
                     Return False
                 End Try
@@ -335,10 +336,28 @@ Partial Module modTalviVo
         Select Case intBO
             Case 7
                 If Len(Trim(strArchBO)) > 0 Then
-                    oDoc = org.pdfbox.pdmodel.PDDocument.load(strArchBO)
-                    oPDF2Text = New org.pdfbox.util.PDFTextStripper
+                    Try
+                        oDoc = org.pdfbox.pdmodel.PDDocument.load(strArchBO)
+                        oPDF2Text = New org.pdfbox.util.PDFTextStripper
 
-                    sPDFTexto = oPDF2Text.getText(oDoc)
+                        sPDFTexto = oPDF2Text.getText(oDoc)
+                    Catch ex As Exception
+                        myTrans.Rollback()
+                        cnSql.Close()
+                        InfoBONetCOL = False
+
+                        Select Case intIdioma
+                            Case 1
+                                MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            Case 2
+                                MessageBox.Show("An error has occurred: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            Case 3
+                                MessageBox.Show("O seguinte erro ocurriu: " & ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        End Select
+                        Exit Function
+                    Finally
+                        If oDoc IsNot Nothing Then oDoc.close()
+                    End Try
                     ' Every hyphen is removed, including minus signs, so amounts parse as
                     ' positive. Spaces become tabs so that fields split on tabs; consecutive
                     ' spaces therefore yield empty fields and shift the field positions used
@@ -370,12 +389,14 @@ Partial Module modTalviVo
                             sTxt = Mid(sTxt, 1, InStr(1, sTxt, vbCr) - 1)
                             ' Pads the first field to 3 characters with leading zeros. Example: 7
                             ' becomes 007 and 45 becomes 045.
-                            Select Case Len(Trim(Mid(sTxt, 1, InStr(1, sTxt, vbTab) - 1)))
-                                Case 1
-                                    sTxt = "00" & sTxt
-                                Case 2
-                                    sTxt = "0" & sTxt
-                            End Select
+                            If InStr(1, sTxt, vbTab) > 0 Then
+                                Select Case Len(Trim(Mid(sTxt, 1, InStr(1, sTxt, vbTab) - 1)))
+                                    Case 1
+                                        sTxt = "00" & sTxt
+                                    Case 2
+                                        sTxt = "0" & sTxt
+                                End Select
+                            End If
 
                             ' A line counts as a ticket only when its first 3 characters are a
                             ' known BSP code other than 000; headers and totals are skipped.
@@ -423,6 +444,7 @@ Partial Module modTalviVo
                                 ' Each pass drops the text up to and including the next tab, so
                                 ' case n reads the field that follows the nth tab. Fields after
                                 ' the twelfth are ignored.
+                                Try
                                 Do While InStr(1, sTxt, vbTab) > 0
                                     iCont2 = iCont2 + 1
                                     sTxt = Mid(sTxt, InStr(1, sTxt, vbTab) + 1)
@@ -468,6 +490,21 @@ Partial Module modTalviVo
                                     End Select
 
                                 Loop
+                                Catch ex As Exception
+                                    myTrans.Rollback()
+                                    cnSql.Close()
+                                    InfoBONetCOL = False
+
+                                    Select Case intIdioma
+                                        Case 1
+                                            MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        Case 2
+                                            MessageBox.Show("An error has occurred: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        Case 3
+                                            MessageBox.Show("O seguinte erro ocurriu: " & ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                    End Select
+                                    Exit Function
+                                End Try
 
                                 ' If several BSP rows exist for the ticket in this reconciliation,
                                 ' the last row read supplies the date, cancel fee, status and memo
