@@ -1,5 +1,6 @@
 Imports System.Data.OleDb
 Imports System.Data.SqlClient
+Imports System.Globalization
 
 Partial Module modTalviVo
 
@@ -137,7 +138,7 @@ Partial Module modTalviVo
                             '-----------------------------------------------
                             If bLecturaRegistro = False Then
                                 If IsDBNull(DatosBO(11)) = False Then
-                                    If InStr(1, DatosBO(11), "F.") <= 0 Or Not InStr(1, DatosBO(11), "RVE") Or Not InStr(1, DatosBO(11), "Conj") Then
+                                    If InStr(1, DatosBO(11), "F.") <= 0 And InStr(1, DatosBO(11), "RVE") <= 0 And InStr(1, DatosBO(11), "Conj") <= 0 Then
                                         CmbFechaEmisionBO = DatosBO(11)
                                         CmbFechaEmisionBO_aux4 = Mid(CmbFechaEmisionBO, 1, 2)
                                         CmbFechaEmisionBO_aux3 = Mid(CmbFechaEmisionBO, 4, 2)
@@ -289,11 +290,11 @@ Partial Module modTalviVo
                                         If IsDBNull(DatosBO(4)) = False Then
                                             ' Credit takes column 6 when column 4 is nonzero and
                                             ' the commission is 0. It takes column 4 when both are
-                                            ' nonzero, and 0 otherwise. Column 3 is converted here
-                                            ' even when it may be null.
-                                            If CDbl(DatosBO(4)) <> 0 And CDbl(DatosBO(3)) = 0 Then
-                                                dblCredito = DatosBO(6)
-                                            ElseIf CDbl(DatosBO(4)) <> 0 And CDbl(DatosBO(3)) <> 0 Then
+                                            ' nonzero, and 0 otherwise. A null column 3 or 6 counts
+                                            ' as 0.
+                                            If CDbl(DatosBO(4)) <> 0 And dblComision = 0 Then
+                                                dblCredito = If(IsDBNull(DatosBO(6)), 0.0, CDbl(DatosBO(6)))
+                                            ElseIf CDbl(DatosBO(4)) <> 0 And dblComision <> 0 Then
                                                 dblCredito = DatosBO(4)
                                             Else
                                                 dblCredito = 0.0
@@ -304,7 +305,7 @@ Partial Module modTalviVo
                                         If IsDBNull(DatosBO(6)) = False Then
                                             ' Cash is commission plus column 4 minus column 6. For
                                             ' example, 100 + 50 − 30 = 120.
-                                            dblContado = CDbl(DatosBO(3)) + CDbl(DatosBO(4)) - CDbl(DatosBO(6))  '********************************************************
+                                            dblContado = dblComision + If(IsDBNull(DatosBO(4)), 0.0, CDbl(DatosBO(4))) - CDbl(DatosBO(6))  '********************************************************
                                         Else
                                             dblContado = 0.0
                                         End If
@@ -495,23 +496,23 @@ Partial Module modTalviVo
                                         CadenaSql = CadenaSql & "conbo_otro_cuatro) "
                                         CadenaSql = CadenaSql & "VALUES("
                                         '###
-                                        CadenaSql = CadenaSql & dblIdConcil & ", "
+                                        CadenaSql = CadenaSql & dblIdConcil.ToString(CultureInfo.InvariantCulture) & ", "
                                         CadenaSql = CadenaSql & intRegistros & ", "
                                         CadenaSql = CadenaSql & "@codigo, "
                                         CadenaSql = CadenaSql & "@boleto, "
                                         ' The unseparated yyyyMMdd literal is read the same way by
                                         ' SQL Server under any session language or date format.
                                         CadenaSql = CadenaSql & "'" & Format(dtFechaEmisionBO, "yyyyMMdd") & "', "
-                                        CadenaSql = CadenaSql & dblImpuestos & ", "
-                                        CadenaSql = CadenaSql & dblCredito & ", "
-                                        CadenaSql = CadenaSql & dblContado & ", "
-                                        CadenaSql = CadenaSql & dblPctComision & ", "
-                                        CadenaSql = CadenaSql & dblIvaComision & ", "
-                                        CadenaSql = CadenaSql & dblOtroUno_aux & ", "
-                                        CadenaSql = CadenaSql & dblOtroDos_aux & ", "
-                                        CadenaSql = CadenaSql & dblOtroUno & ", "
-                                        CadenaSql = CadenaSql & dblOtroDos & ", "
-                                        CadenaSql = CadenaSql & dblNeto & ", "
+                                        CadenaSql = CadenaSql & dblContado.ToString(CultureInfo.InvariantCulture) & ", "
+                                        CadenaSql = CadenaSql & dblCredito.ToString(CultureInfo.InvariantCulture) & ", "
+                                        CadenaSql = CadenaSql & dblImpuestos.ToString(CultureInfo.InvariantCulture) & ", "
+                                        CadenaSql = CadenaSql & dblPctComision.ToString(CultureInfo.InvariantCulture) & ", "
+                                        CadenaSql = CadenaSql & dblComision.ToString(CultureInfo.InvariantCulture) & ", "
+                                        CadenaSql = CadenaSql & dblIvaComision.ToString(CultureInfo.InvariantCulture) & ", "
+                                        CadenaSql = CadenaSql & dblOtroUno.ToString(CultureInfo.InvariantCulture) & ", "
+                                        CadenaSql = CadenaSql & dblOtroDos.ToString(CultureInfo.InvariantCulture) & ", "
+                                        CadenaSql = CadenaSql & dblOtroTres.ToString(CultureInfo.InvariantCulture) & ", "
+                                        CadenaSql = CadenaSql & dblNeto.ToString(CultureInfo.InvariantCulture) & ", "
                                         CadenaSql = CadenaSql & "'', "
                                         CadenaSql = CadenaSql & "'', "
 
