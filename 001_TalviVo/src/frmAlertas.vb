@@ -70,7 +70,7 @@ Public Class frmAlertas
             dr.Close()
 
         Catch ex As Exception
-
+            tsbGuardar.Visible = False
         End Try
 
         dbConexion.Close()

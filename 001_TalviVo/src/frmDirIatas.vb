@@ -63,7 +63,8 @@ Public Class frmDirIatas
                 End While
                 dr.Close()
             Catch ex As Exception
-
+                tsbEdit.Visible = False
+                tmiEdit.Visible = False
             End Try
 
             cnn.Close()

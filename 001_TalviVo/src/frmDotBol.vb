@@ -74,6 +74,9 @@ Public Class frmDotBol
                 Loop
                 dbRead.Close()
             Catch ex As Exception
+                tsbNew.Visible = False
+                tsbEdit.Visible = False
+                tsbDel.Visible = False
             End Try
             dbCon.Close()
         End If
