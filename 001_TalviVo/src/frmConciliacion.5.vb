@@ -544,7 +544,7 @@ Partial Public Class frmConciliacion
                                     fgCat.SetData(fgCat.Rows.Count - 1, 43, selSqlDtRd("conbo_id"))
                                     fgCat.SetData(fgCat.Rows.Count - 1, 44, selSqlDtRd("conbo_seriefac"))
                                     fgCat.SetData(fgCat.Rows.Count - 1, 45, selSqlDtRd("conbo_numfac"))
-                                    fgCat.SetData(fgCat.Rows.Count - 1, 47, selSqlDtRd("conbo_ruta"))
+                                    fgCat.SetData(fgCat.Rows.Count - 1, 46, selSqlDtRd("conbo_ruta"))
 
                                     doFinBo = doFinBo + CDbl(selSqlDtRd("conbo_contado"))
                                     doTotNeto = doTotNeto + CDbl(fgCat.GetData(fgCat.Rows.Count - 1, 11))
@@ -1198,7 +1198,7 @@ Partial Public Class frmConciliacion
                                 fgCat.SetData(fgCat.Rows.Count - 1, 43, selSqlDtRd("conbo_id"))
                                 fgCat.SetData(fgCat.Rows.Count - 1, 44, selSqlDtRd("conbo_seriefac"))
                                 fgCat.SetData(fgCat.Rows.Count - 1, 45, selSqlDtRd("conbo_numfac"))
-                                fgCat.SetData(fgCat.Rows.Count - 1, 47, selSqlDtRd("conbo_ruta"))
+                                fgCat.SetData(fgCat.Rows.Count - 1, 46, selSqlDtRd("conbo_ruta"))
 
                                 Select Case strProductKey
                                     Case "QAWPYCBHMKSFEUGVYA"
