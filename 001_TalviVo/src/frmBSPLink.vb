@@ -735,7 +735,7 @@ Partial Public Class frmBSPLink
                                                         ' Double form of the folio.
                                                         strFolioConsultado = strFolioSel
 
-                                                        If InStr(1, strFoliosConsultados, strFolioSel) = 0 Then
+                                                        If InStr(1, " " & strFoliosConsultados & " ", " " & strFolioSel & " ") = 0 Then
                                                             intAdmProc += 1
                                                             If Len(strFoliosConsultados) > 0 Then
                                                                 strFoliosConsultados = strFoliosConsultados & " " & strFolioSel
@@ -880,7 +880,7 @@ Partial Public Class frmBSPLink
                                                         dblFolioConsultado = strFolioSel
                                                         strFolioConsultado = strFolioSel
 
-                                                        If InStr(1, strFoliosConsultados, strFolioSel) = 0 Then
+                                                        If InStr(1, " " & strFoliosConsultados & " ", " " & strFolioSel & " ") = 0 Then
                                                             intAcmProc += 1
                                                             If Len(strFoliosConsultados) > 0 Then
                                                                 strFoliosConsultados = strFoliosConsultados & " " & strFolioSel
@@ -1147,9 +1147,9 @@ Partial Public Class frmBSPLink
                                     cmConDBE.Parameters.AddWithValue("@tarifa_usada", db4)
                                     ' The percentage is the commission over the refunded fare.
                                     ' Example: 50 / (1000 − 500) × 100 = 10. A commission of 0 or
-                                    ' less stores a literal 0 percent, while reemb_comision still
-                                    ' receives db5.
-                                    If db5 > 0 Then
+                                    ' less, or a refunded fare of 0, stores a literal 0 percent,
+                                    ' while reemb_comision still receives db5.
+                                    If db5 > 0 And (db3 - db4) <> 0 Then
                                         strQryDBE += "reemb_pct_comision = @pct_comision, "
                                         cmConDBE.Parameters.AddWithValue("@pct_comision", db5 / (db3 - db4) * 100)
                                     Else
@@ -1600,7 +1600,7 @@ Partial Public Class frmBSPLink
                                                 cmConDBE.Parameters.AddWithValue("@tarifa", dblPF2)
                                                 strQryDBE += "@tarifa_usada, "
                                                 cmConDBE.Parameters.AddWithValue("@tarifa_usada", dblImp2)
-                                                If dblPF3 > 0 Then
+                                                If dblPF3 > 0 And (dblPF2 - dblImp2) <> 0 Then
                                                     strQryDBE += "@pct_comision, "
                                                     cmConDBE.Parameters.AddWithValue("@pct_comision", dblPF3 / (dblPF2 - dblImp2) * 100)
                                                 Else

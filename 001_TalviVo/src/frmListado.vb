@@ -647,10 +647,8 @@ Partial Public Class frmListado
                                             ' 1, so "X/1234567" gives "1234567". A value with no
                                             ' "/" is used whole, because InStr returns 0 and Mid
                                             ' then starts at 1. strFoliosConsultados is a
-                                            ' space-separated list searched as one string, so a
-                                            ' folio that appears inside an earlier one also counts
-                                            ' as visited.
-                                            If InStr(1, strFoliosConsultados, Trim(Mid(fgLis.GetData(i, 1), InStr(1, fgLis.GetData(i, 1), "/") + 1))) = 0 Then
+                                            ' space-separated list searched for the whole folio.
+                                            If InStr(1, " " & strFoliosConsultados & " ", " " & Trim(Mid(fgLis.GetData(i, 1), InStr(1, fgLis.GetData(i, 1), "/") + 1)) & " ") = 0 Then
                                                 ' The Double in dblFolioConsultado is turned back
                                                 ' into text by the detail branch to match the URL.
                                                 ' The folio must read the same after that round trip
@@ -799,7 +797,7 @@ NoPaginasReemb:
                                                             ' opened. The list lasts across page loads, which is
                                                             ' how the scan resumes where it stopped after each
                                                             ' GoBack.
-                                                            If InStr(1, strFoliosConsultados, foliodetail) = 0 Then
+                                                            If InStr(1, " " & strFoliosConsultados & " ", " " & foliodetail & " ") = 0 Then
                                                                 intReembProc += 1
                                                                 If Len(strFoliosConsultados) > 0 Then
                                                                     strFoliosConsultados &= " " & foliodetail
@@ -944,7 +942,7 @@ NoPaginasAdm:
                                                             ' detail branch accepts a URL built from either one.
                                                             dblFolioConsultado = foliodetail
                                                             strFolioConsultado = foliodetail
-                                                            If InStr(1, strFoliosConsultados, foliodetail) = 0 Then
+                                                            If InStr(1, " " & strFoliosConsultados & " ", " " & foliodetail & " ") = 0 Then
                                                                 intAdmProc += 1
                                                                 If Len(strFoliosConsultados) > 0 Then
                                                                     strFoliosConsultados &= " " & foliodetail
@@ -1078,7 +1076,7 @@ NoPaginasAcm:
                                                             foliodetail = Trim(Mid(foliodetail, 1, InStr(1, foliodetail, "name=") - 1))
                                                             dblFolioConsultado = foliodetail
                                                             strFolioConsultado = foliodetail
-                                                            If InStr(1, strFoliosConsultados, foliodetail) = 0 Then
+                                                            If InStr(1, " " & strFoliosConsultados & " ", " " & foliodetail & " ") = 0 Then
                                                                 intAcmProc += 1
                                                                 If Len(strFoliosConsultados) > 0 Then
                                                                     strFoliosConsultados &= " " & foliodetail
@@ -1320,12 +1318,10 @@ NoPaginasAcm:
                                         strSQL &= "reemb_tarifa = " & tarGross & ", "
                                         strSQL &= "reemb_tarifa_usada = " & tarUtilizada & ", "
 
-                                        If tarComision > 0 Then
+                                        If tarComision > 0 AndAlso (tarGross - tarUtilizada) <> 0 Then
                                             ' The commission percent is the commission over the
                                             ' fare not used. For example, 80 / (1000 - 200) * 100
-                                            ' = 10. When gross equals used, the Double division
-                                            ' gives Infinity, whose text is not valid SQL, and the
-                                            ' update ends in the Catch below.
+                                            ' = 10. When gross equals used, 0 is stored.
                                             strSQL &= "reemb_pct_comision = " & (tarComision / (tarGross - tarUtilizada)) * 100 & ", "
                                         Else
                                             strSQL &= "reemb_pct_comision = 0, "
@@ -1633,6 +1629,7 @@ NoPaginasAcm:
                                                         dblId = cmdRef.ExecuteScalar
                                                     Catch ex As Exception
                                                         cnnRef.Close()
+                                                        MessageBox.Show("Ocurrió el siguiente error al guardar el reembolso '" & dblFolioConsultado & "': '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                                         Exit Sub
                                                     End Try
 
@@ -1811,8 +1808,7 @@ NoPaginasAcm:
                                                         cmdRef.ExecuteScalar()
                                                     Catch ex As Exception
                                                         cnnRef.Close()
-
-
+                                                        MessageBox.Show("Ocurrió el siguiente error al guardar el boleto del reembolso '" & dblFolioConsultado & "': '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                                         Exit Sub
                                                     End Try
                                                 End If

@@ -210,13 +210,11 @@ Public Class frmPerfiles
 
     ' Manda habilitar el filtro.
     Private Sub tscmbFiltro_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tscmbFiltro.SelectedIndexChanged
-        ' Only the Spanish item texts are matched; for other texts the search box keeps its
-        ' current text and enabled state.
         Select Case Me.tscmbFiltro.Text
-            Case "Todos", "Activos", "Inactivos"
+            Case "Todos", "All", "Activos", "Inactivos"
                 Me.tstxtFiltro.Text = ""
                 Me.tstxtFiltro.Enabled = False
-            Case "Clave", "Nombre"
+            Case "Clave", "Nombre", "ID", "Name", "Chave", "Nome"
                 Me.tstxtFiltro.Enabled = True
         End Select
     End Sub

@@ -207,10 +207,10 @@ Partial Public Class frmReembolsos
                                         If fgLis.GetData(i, 3) = "PENDIENTE" Or fgLis.GetData(i, 3) = "MODIFICADO POR AGENTE" Or fgLis.GetData(i, 3) = "MODIFICADO" Or fgLis.GetData(i, 3) = "BAJO REVISIÓN" Then
                                             ' Column 1 holds "prefix/folio", and the folio is the
                                             ' trimmed text after the first "/": for example
-                                            ' "AB/1234567" gives "1234567". The consulted check is
-                                            ' a plain substring search over the space-separated
+                                            ' "AB/1234567" gives "1234567". The consulted check
+                                            ' looks for the whole folio in the space-separated
                                             ' strFoliosConsultados.
-                                            If InStr(1, strFoliosConsultados, Trim(Mid(fgLis.GetData(i, 1), InStr(1, fgLis.GetData(i, 1), "/") + 1))) = 0 Then
+                                            If InStr(1, " " & strFoliosConsultados & " ", " " & Trim(Mid(fgLis.GetData(i, 1), InStr(1, fgLis.GetData(i, 1), "/") + 1)) & " ") = 0 Then
                                                 ' dblFolioConsultado must hold the folio being
                                                 ' opened, because the detail half acts only when the
                                                 ' loaded URL ends in this value.
@@ -471,7 +471,7 @@ Partial Public Class frmReembolsos
                                                         ' because the detail half accepts a URL ending in
                                                         ' either form.
                                                         strFolioConsultado = strId
-                                                        If InStr(1, strFoliosConsultados, strId) = 0 Then
+                                                        If InStr(1, " " & strFoliosConsultados & " ", " " & strId & " ") = 0 Then
                                                             intAdmProc = intAdmProc + 1
                                                             If Len(strFoliosConsultados) > 0 Then
                                                                 strFoliosConsultados = strFoliosConsultados & " " & strId
@@ -589,7 +589,7 @@ Partial Public Class frmReembolsos
                                                         strId = Trim(Mid$(strId, 1, InStr(1, strId, "name=") - 1))
                                                         dblFolioConsultado = strId
                                                         strFolioConsultado = strId
-                                                        If InStr(1, strFoliosConsultados, strId) = 0 Then
+                                                        If InStr(1, " " & strFoliosConsultados & " ", " " & strId & " ") = 0 Then
                                                             intAcmProc = intAcmProc + 1
                                                             If Len(strFoliosConsultados) > 0 Then
                                                                 strFoliosConsultados = strFoliosConsultados & " " & strId
@@ -1044,6 +1044,17 @@ Partial Public Class frmReembolsos
                                                 dblReemId = cmd.ExecuteScalar
                                             Catch exp As Exception
                                                 dbl.Close()
+                                                MessageBox.Show("Ocurrió el siguiente error al guardar el reembolso '" & dblFolioConsultado & "': '" & exp.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                                tssDetener.Visible = False
+                                                tsbDetener.Visible = False
+                                                bActMsg = False
+                                                strMsgAct = ""
+                                                bReembolsosDisp = False
+                                                bNoNavegar = False
+                                                bNavegando = False
+                                                strFoliosConsultados = ""
+                                                intPagina = 1
+                                                intPaginas = 1
                                                 Exit Sub
                                             End Try
                                             ' Values follow this column order. The second card is
@@ -1130,7 +1141,7 @@ Partial Public Class frmReembolsos
                                             strQry &= "'T', "
                                             strQry &= dblTfFare & ", "
                                             strQry &= dblLessTfUsedAmount & ", "
-                                            If dblComms > 0 Then
+                                            If dblComms > 0 And (dblTfFare - dblLessTfUsedAmount) <> 0 Then
                                                 strQry &= (dblComms / (dblTfFare - dblLessTfUsedAmount) * 100) & ", "
                                             Else
                                                 strQry &= "0, "

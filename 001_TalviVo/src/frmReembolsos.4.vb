@@ -330,6 +330,7 @@ Partial Public Class frmReembolsos
                             Dim Conexion As OdbcConnection = DbIW()
                             If Not Conexion Is Nothing Then
                                 Dim da As New OdbcCommand
+                                Try
                                 Dim AuxSQL As String
                                 da.Connection = Conexion
                                 AuxSQL = "SELECT DISTINCT "
@@ -365,7 +366,10 @@ Partial Public Class frmReembolsos
                                 da.CommandText = AuxSQL
                                 txtCMSolicita.Text = CStr(da.ExecuteScalar) & ""
 
-                                Conexion.Close()
+                                Finally
+                                    da.Dispose()
+                                    Conexion.Close()
+                                End Try
                             End If
                         End If
 
@@ -423,10 +427,9 @@ Partial Public Class frmReembolsos
                         txtCMTarifaUsada.Text = Format(AcomTarifa, "c")
                         txtCMTarifaReemb.Text = Format(Tarifa - AcomTarifa, "c")
                         ' Commission is shown as a share of the refundable fare: 80 / (1000 - 200)
-                        ' = 0.1, formatted as a percentage. When fare and fare used are equal, the
-                        ' Double division does not throw. It gives Infinity, or NaN when the
-                        ' commission is also 0, and that text lands in the box.
-                        txtCMComision.Text = Format(Comision / (Tarifa - AcomTarifa), "p")
+                        ' = 0.1, formatted as a percentage. When fare and fare used are equal, 0 is
+                        ' shown.
+                        txtCMComision.Text = Format(If(Tarifa - AcomTarifa <> 0, Comision / (Tarifa - AcomTarifa), 0), "p")
                         txtCMMontoCom.Text = Format(Comision, "c")
                         txtCMImpuestos.Text = Format(ImpTbo, "c")
                         txtCMPenalidad.Text = Format(Penalidad, "c")
