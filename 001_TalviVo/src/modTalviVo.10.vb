@@ -235,8 +235,8 @@ Partial Module modTalviVo
                             ' Values are matched to this column list by position. intPagina fills
                             ' conbsp_digito, strTipoBoleto fills conbsp_cupon, dTarjeta and
                             ' dTasasIva fill conbsp_otro_uno and conbsp_otro_dos, and
-                            ' conbsp_pagina is always 0. Numbers are appended as text, so they
-                            ' must render with a dot decimal separator in the current culture.
+                            ' conbsp_pagina is always 0. Amounts are appended as text with a dot
+                            ' decimal separator whatever the current culture.
                             mLucky.CommandText = "INSERT INTO tsr_conciliacion_bsp(" & _
                                     "concil_id, conbsp_id, conbsp_tipo_boleto, conbsp_codigo, " & _
                                     "conbsp_boleto, conbsp_digito, conbsp_cupon, conbsp_fecha_emision, " & _
@@ -350,16 +350,16 @@ Partial Module modTalviVo
                                     End If
                                 End If
                             End If
-                            mLucky.CommandText = mLucky.CommandText & TotalFC & ", "
-                            mLucky.CommandText = mLucky.CommandText & dCollectN & ", "
-                            mLucky.CommandText = mLucky.CommandText & dTasas & ", "
-                            mLucky.CommandText = mLucky.CommandText & dImpComPor & ", "
-                            mLucky.CommandText = mLucky.CommandText & dComision & ", "
-                            mLucky.CommandText = mLucky.CommandText & dIvaCom & ", "
-                            mLucky.CommandText = mLucky.CommandText & dExceptoCR & ", "
-                            mLucky.CommandText = mLucky.CommandText & dTarjeta & ", "
-                            mLucky.CommandText = mLucky.CommandText & dTasasIva & ", "
-                            mLucky.CommandText = mLucky.CommandText & dTotal & ", "
+                            mLucky.CommandText = mLucky.CommandText & TotalFC.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            mLucky.CommandText = mLucky.CommandText & dCollectN.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            mLucky.CommandText = mLucky.CommandText & dTasas.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            mLucky.CommandText = mLucky.CommandText & dImpComPor.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            mLucky.CommandText = mLucky.CommandText & dComision.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            mLucky.CommandText = mLucky.CommandText & dIvaCom.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            mLucky.CommandText = mLucky.CommandText & dExceptoCR.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            mLucky.CommandText = mLucky.CommandText & dTarjeta.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            mLucky.CommandText = mLucky.CommandText & dTasasIva.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            mLucky.CommandText = mLucky.CommandText & dTotal.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                             ' The record type goes into conbsp_tarjeta only for rows with a
                             ' positive collect amount or CONJUNTO rows; all others store an empty
                             ' string.
@@ -763,16 +763,16 @@ Partial Module modTalviVo
                     End If
                 End If
             End If
-            mLucky.CommandText = mLucky.CommandText & TotalFC & ", "
-            mLucky.CommandText = mLucky.CommandText & dCollectN & ", "
-            mLucky.CommandText = mLucky.CommandText & dTasas & ", "
-            mLucky.CommandText = mLucky.CommandText & dImpComPor & ", "
-            mLucky.CommandText = mLucky.CommandText & dComision & ", "
-            mLucky.CommandText = mLucky.CommandText & dIvaCom & ", "
-            mLucky.CommandText = mLucky.CommandText & dExceptoCR & ", "
-            mLucky.CommandText = mLucky.CommandText & dTarjeta & ", "
-            mLucky.CommandText = mLucky.CommandText & dTasasIva & ", "
-            mLucky.CommandText = mLucky.CommandText & dTotal & ", "
+            mLucky.CommandText = mLucky.CommandText & TotalFC.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            mLucky.CommandText = mLucky.CommandText & dCollectN.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            mLucky.CommandText = mLucky.CommandText & dTasas.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            mLucky.CommandText = mLucky.CommandText & dImpComPor.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            mLucky.CommandText = mLucky.CommandText & dComision.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            mLucky.CommandText = mLucky.CommandText & dIvaCom.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            mLucky.CommandText = mLucky.CommandText & dExceptoCR.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            mLucky.CommandText = mLucky.CommandText & dTarjeta.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            mLucky.CommandText = mLucky.CommandText & dTasasIva.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            mLucky.CommandText = mLucky.CommandText & dTotal.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
             If dCollectN > 0 Or (strTipoRecord = "CONJUNTO") Then
                 mLucky.CommandText = mLucky.CommandText & "@tarjeta, "

@@ -261,27 +261,25 @@ Partial Module modTalviVo
                             strSql &= "'" & Format(CDate(drBackOffice.Item(1)), "yyyyMMdd") & "', "
 
                             If boCoincideNetos = True Then
-                                ' Numbers are joined using the current culture, so the SQL is
-                                ' valid only where the decimal separator is a period.
-                                strSql &= boDblContado & ", "
+                                strSql &= boDblContado.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
-                                strSql &= boDblCredito & ", "
+                                strSql &= boDblCredito.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
-                                strSql &= boDblImpuestos & ", "
+                                strSql &= boDblImpuestos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
-                                strSql &= dblPctComisionBO & ", "
+                                strSql &= dblPctComisionBO.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
-                                strSql &= boDblComision & ", "
+                                strSql &= boDblComision.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
-                                strSql &= boDblIvaComision & ", "
+                                strSql &= boDblIvaComision.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                             Else
-                                strSql &= dblContado & ", "
+                                strSql &= dblContado.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
-                                strSql &= dblCredito & ", "
+                                strSql &= dblCredito.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
-                                strSql &= (dblImpuestos + dblOtrosImpuestos) & ", "
+                                strSql &= (dblImpuestos + dblOtrosImpuestos).ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
-                                strSql &= dblPctComisionBO & ", "
+                                strSql &= dblPctComisionBO.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
                                 ' Rounds twice, to one decimal and then to a whole number, both to
                                 ' even. So 3.46 becomes 3.5 and then 4, where rounding once would
@@ -289,11 +287,11 @@ Partial Module modTalviVo
                                 ' matched ticket stores the unrounded commission.
                                 strSql &= Math.Round(Math.Round(dblComision, 1, MidpointRounding.ToEven), 0, MidpointRounding.ToEven) & ", "
 
-                                strSql &= dblIvaComision & ", "
+                                strSql &= dblIvaComision.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                             End If
 
 
-                            strSql &= dblNeto & ", "
+                            strSql &= dblNeto.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                             ' conbo_tarjeta is always stored empty.
                             strSql &= "'', "
 

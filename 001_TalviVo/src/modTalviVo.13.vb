@@ -505,6 +505,7 @@ Partial Module modTalviVo
                         End While
 
                         myRecord.Close()
+                        cnn.Close()
 
                         ' True is returned only after every row of the sheet has been read without
                         ' an error.

@@ -86,6 +86,7 @@ Partial Module modTalviVo
         blnCNJ = False
 
         sText = stripper.getText(doc)
+        doc.close()
 
         ' Empty text skips validation. The loop then finds no line break, nothing is inserted, and
         ' the function returns True.
@@ -354,7 +355,7 @@ Partial Module modTalviVo
                                     blnNegativo = False
                                 End If
                             Else
-                                If Mid(strAuxSTS, 1, 3) = "REE" Or InStr(1, strTODAUX, "REFUND", CompareMethod.Binary) > 0 Then
+                                If Mid(strAuxSTS, 1, 3) = "REE" Or InStr(1, strAuxSTS, "REFUND", CompareMethod.Binary) > 0 Then
                                     blnNegativo = True
                                 Else
                                     blnNegativo = False
@@ -392,18 +393,18 @@ Partial Module modTalviVo
 
                             End If
 
-                            strsSQL = strsSQL & dblAuxContado & ", "
-                            strsSQL = strsSQL & dblAuxCredito & ", "
-                            strsSQL = strsSQL & dblAuxImpuestos & ", "
-                            strsSQL = strsSQL & dblAuxPct_Comision & ", "
-                            strsSQL = strsSQL & dblAuxComision & ", "
-                            strsSQL = strsSQL & dblAuxIva & ", "
+                            strsSQL = strsSQL & dblAuxContado.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            strsSQL = strsSQL & dblAuxCredito.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            strsSQL = strsSQL & dblAuxImpuestos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            strsSQL = strsSQL & dblAuxPct_Comision.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            strsSQL = strsSQL & dblAuxComision.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            strsSQL = strsSQL & dblAuxIva.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                             strsSQL = strsSQL & dblAuxCancel & ", "
                             strsSQL = strsSQL & "0, "
                             strsSQL = strsSQL & "0, "
                             strsSQL = strsSQL & "0, "
                             strsSQL = strsSQL & "0, "
-                            strsSQL = strsSQL & dblAuxNeto & ", "
+                            strsSQL = strsSQL & dblAuxNeto.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
                             ' The card text from column 113 is stored only for credit sales or
                             ' conjunction tickets. All other rows get an empty string.
@@ -816,18 +817,18 @@ Partial Module modTalviVo
 
             End If
 
-            strsSQL = strsSQL & dblAuxContado & ", "
-            strsSQL = strsSQL & dblAuxCredito & ", "
-            strsSQL = strsSQL & dblAuxImpuestos & ", "
-            strsSQL = strsSQL & dblAuxPct_Comision & ", "
-            strsSQL = strsSQL & dblAuxComision & ", "
-            strsSQL = strsSQL & dblAuxIva & ", "
+            strsSQL = strsSQL & dblAuxContado.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strsSQL = strsSQL & dblAuxCredito.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strsSQL = strsSQL & dblAuxImpuestos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strsSQL = strsSQL & dblAuxPct_Comision.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strsSQL = strsSQL & dblAuxComision.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strsSQL = strsSQL & dblAuxIva.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
             strsSQL = strsSQL & dblAuxCancel & ", "
             strsSQL = strsSQL & "0, "
             strsSQL = strsSQL & "0, "
             strsSQL = strsSQL & "0, "
             strsSQL = strsSQL & "0, "
-            strsSQL = strsSQL & dblAuxNeto & ", "
+            strsSQL = strsSQL & dblAuxNeto.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
             If dblAuxCredito > 0 Or strAuxCNJ = "CONJUNTO" Then
                 strsSQL = strsSQL & "@tarjeta, "

@@ -218,19 +218,19 @@ Partial Module modTalviVo
                                 'conbo_fecha_emision
                                 strSQL += "'" & Format(dtFecFin, "yyyyMMdd") & "', "
                                 'conbo_contado
-                                strSQL += CStr(dblImgTax) & ", "
+                                strSQL += dblImgTax.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                                 'conbo_credito
-                                strSQL += CStr(dblTarCred) & ", "
+                                strSQL += dblTarCred.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                                 'conbo_impuestos
                                 strSQL += CStr(0.0) & ", "
                                 'conbo_pct_comision 
-                                strSQL += CStr(dblCom) & ", "
+                                strSQL += dblCom.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                                 'conbo_comision
-                                strSQL += CStr(dblPct) & ", "
+                                strSQL += dblPct.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                                 'conbo_iva_comision
                                 strSQL += CStr(0.0) & ", "
                                 'conbo_neto 
-                                strSQL += CStr(dblTot) & ", "
+                                strSQL += dblTot.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                                 'conbo_tarjeta
                                 strSQL += "'', "
                                 'conbo_estatus
@@ -238,7 +238,7 @@ Partial Module modTalviVo
                                 'conbo_seriefac
                                 strSQL += "'', "
                                 'conbo_numfac
-                                strSQL += CStr(dblImpBase) & ", "
+                                strSQL += dblImpBase.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                                 'conbo_domint
                                 strSQL += "'', "
                                 'conbo_observaciones

@@ -853,6 +853,7 @@ EsBoleto:
                 rsESPEscDataBsp.Close()
             Catch dbEx As Exception
                 If rsESPEscDataBsp IsNot Nothing Then rsESPEscDataBsp.Close()
+                cnEsp.Close()
                 InfoPDFNetARG = False
                 GoTo fin
             End Try

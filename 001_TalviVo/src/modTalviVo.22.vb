@@ -312,18 +312,18 @@ Partial Module modTalviVo
                             ' comision dblAdmBsp, iva_comision dblRFBsp and gto_anulacion
                             ' dblComisBsp. This order must stay in step with the column list
                             ' above.
-                            SQLstr = SQLstr & dblImpPDF & ", "
-                            SQLstr = SQLstr & dblReeBsp & ", "
-                            SQLstr = SQLstr & dblAcmBsp & ", "
-                            SQLstr = SQLstr & dblIvaBsp & ", "
-                            SQLstr = SQLstr & dblAdmBsp & ", "
-                            SQLstr = SQLstr & dblRFBsp & ", "
+                            SQLstr = SQLstr & dblImpPDF.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            SQLstr = SQLstr & dblReeBsp.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            SQLstr = SQLstr & dblAcmBsp.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            SQLstr = SQLstr & dblIvaBsp.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            SQLstr = SQLstr & dblAdmBsp.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            SQLstr = SQLstr & dblRFBsp.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
-                            SQLstr = SQLstr & dblComisBsp & ", "
+                            SQLstr = SQLstr & dblComisBsp.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                             SQLstr = SQLstr & "0, "
                             SQLstr = SQLstr & "0, "
                             SQLstr = SQLstr & "0, "
-                            SQLstr = SQLstr & dblNetoBsp & ", "
+                            SQLstr = SQLstr & dblNetoBsp.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                             ' This test runs after the sign flip, so a refund row whose credit was
                             ' printed negative still gets the card text.
                             If dblReeBsp > 0 Or sTinfo = "CONJUNTO" Then
@@ -691,18 +691,18 @@ Partial Module modTalviVo
                     dblNetoBsp = dblNetoBsp * -1
                 End If
             End If
-            SQLstr = SQLstr & dblImpPDF & ", "
-            SQLstr = SQLstr & dblReeBsp & ", "
-            SQLstr = SQLstr & dblAcmBsp & ", "
-            SQLstr = SQLstr & dblIvaBsp & ", "
-            SQLstr = SQLstr & dblAdmBsp & ", "
-            SQLstr = SQLstr & dblRFBsp & ", "
+            SQLstr = SQLstr & dblImpPDF.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            SQLstr = SQLstr & dblReeBsp.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            SQLstr = SQLstr & dblAcmBsp.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            SQLstr = SQLstr & dblIvaBsp.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            SQLstr = SQLstr & dblAdmBsp.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            SQLstr = SQLstr & dblRFBsp.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
-            SQLstr = SQLstr & dblComisBsp & ", "
+            SQLstr = SQLstr & dblComisBsp.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
             SQLstr = SQLstr & "0, "
             SQLstr = SQLstr & "0, "
             SQLstr = SQLstr & "0, "
-            SQLstr = SQLstr & dblNetoBsp & ", "
+            SQLstr = SQLstr & dblNetoBsp.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
             If dblReeBsp > 0 Or sTinfo = "CONJUNTO" Then
                 SQLstr = SQLstr & "@tarjeta, "
                 objCommand.Parameters.AddWithValue("@tarjeta", Trim(sTinfo & ""))

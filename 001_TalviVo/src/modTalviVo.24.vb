@@ -452,23 +452,22 @@ Partial Module modTalviVo
                         ' conbsp_pct_comision, dblAnul to conbsp_comision, dblTar to
                         ' conbsp_iva_comision, dblICA to conbsp_gto_anulacion and dblOtroUno to
                         ' conbsp_otro_uno. Keep this order in step with the column list above and
-                        ' with the copy after the loop. Doubles are written in the current
-                        ' culture's format, so the statement needs a period as the decimal
-                        ' separator.
-                        strRegBSP = strRegBSP & dblMonto & ", "
-                        strRegBSP = strRegBSP & dblCom & ", "
-                        strRegBSP = strRegBSP & dblIva & ", "
-                        strRegBSP = strRegBSP & dblComEmp & ", "
-                        strRegBSP = strRegBSP & dblAnul & ", "
-                        strRegBSP = strRegBSP & dblTar & ", "
-                        strRegBSP = strRegBSP & dblICA & ", "
-                        strRegBSP = strRegBSP & dblOtroUno & ", "
+                        ' with the copy after the loop. Amounts are written with a period as
+                        ' the decimal separator whatever the current culture.
+                        strRegBSP = strRegBSP & dblMonto.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                        strRegBSP = strRegBSP & dblCom.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                        strRegBSP = strRegBSP & dblIva.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                        strRegBSP = strRegBSP & dblComEmp.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                        strRegBSP = strRegBSP & dblAnul.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                        strRegBSP = strRegBSP & dblTar.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                        strRegBSP = strRegBSP & dblICA.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                        strRegBSP = strRegBSP & dblOtroUno.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
                         'DOS CAMPOS DE OTROS IMPUESTOS EN BLANCO
                         strRegBSP = strRegBSP & "0, "
                         strRegBSP = strRegBSP & "0, "
 
-                        strRegBSP = strRegBSP & dblImpTot & ", "
+                        strRegBSP = strRegBSP & dblImpTot.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
                         ' conbsp_tarjeta gets the text from column 113 on only for a positive
                         ' dblCom or a CNJ line. Otherwise it is an empty string.
@@ -937,20 +936,20 @@ Partial Module modTalviVo
 
             End If
 
-            strRegBSP = strRegBSP & dblMonto & ", "
-            strRegBSP = strRegBSP & dblCom & ", "
-            strRegBSP = strRegBSP & dblIva & ", "
-            strRegBSP = strRegBSP & dblComEmp & ", "
-            strRegBSP = strRegBSP & dblAnul & ", "
-            strRegBSP = strRegBSP & dblTar & ", "
-            strRegBSP = strRegBSP & dblICA & ", "
-            strRegBSP = strRegBSP & dblOtroUno & ", "
+            strRegBSP = strRegBSP & dblMonto.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strRegBSP = strRegBSP & dblCom.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strRegBSP = strRegBSP & dblIva.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strRegBSP = strRegBSP & dblComEmp.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strRegBSP = strRegBSP & dblAnul.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strRegBSP = strRegBSP & dblTar.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strRegBSP = strRegBSP & dblICA.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strRegBSP = strRegBSP & dblOtroUno.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
             'DOS CAMPOS DE OTROS IMPUESTOS EN BLANCO
             strRegBSP = strRegBSP & "0, "
             strRegBSP = strRegBSP & "0, "
 
-            strRegBSP = strRegBSP & dblImpTot & ", "
+            strRegBSP = strRegBSP & dblImpTot.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
             If dblCom > 0 Or strTipEmision = "CONJUNTO" Then
                 strRegBSP = strRegBSP & "@conbsp_tarjeta, "

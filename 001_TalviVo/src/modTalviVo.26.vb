@@ -646,10 +646,9 @@ Partial Module modTalviVo
                                 blnNeg1 = False
                             End If
 
-                            ' A field is used only if its text, with commas turned into dots (or,
-                            ' for the cash amount, as written), passes IsNumeric. Otherwise it
-                            ' counts as 0. CDbl still converts the unaltered text under the
-                            ' current culture.
+                            ' A field is used only if its text, as written or with commas turned
+                            ' into dots, passes IsNumeric. Otherwise it counts as 0. CDbl still
+                            ' converts the unaltered text under the current culture.
                             If IsNumeric(Trim(Mid$(strTextosTmp, 43, 16))) Or IsNumeric(Replace(Trim(Mid$(strTextosTmp, 43, 15)), ",", ".")) = True Then
                                 If blnNeg1 = True Then
                                     ' Cash amount from column 43, with its sign in column 59.
@@ -673,7 +672,7 @@ Partial Module modTalviVo
 
                             ' The column 60 to 71 amount (sign in column 72) is added to both
                             ' running sums, which continuation lines extend.
-                            If IsNumeric(Replace(Trim(Mid$(strTextosTmp, 60, 12)), ",", ".")) = True Then
+                            If IsNumeric(Trim(Mid$(strTextosTmp, 60, 12))) Or IsNumeric(Replace(Trim(Mid$(strTextosTmp, 60, 12)), ",", ".")) = True Then
                                 If blnNeg2 = True Then
                                     dblBoletosNegXMit += CDbl(Trim(Mid$(strTextosTmp, 60, 12))) * -1
                                     dblIvaNegX += CDbl(Trim(Mid$(strTextosTmp, 60, 12))) * -1
@@ -704,7 +703,7 @@ Partial Module modTalviVo
 
                             ' Credit amount from columns 80 to 87, with its sign taken from column
                             ' 89.
-                            If IsNumeric(Replace(Trim(Mid$(strTextosTmp, 80, 8)), ",", ".")) = True Then
+                            If IsNumeric(Trim(Mid$(strTextosTmp, 80, 8))) Or IsNumeric(Replace(Trim(Mid$(strTextosTmp, 80, 8)), ",", ".")) = True Then
                                 If blnNeg3 = True Then
                                     dblValorPeruano = CDbl(Trim(Mid$(strTextosTmp, 80, 8))) * -1
                                 Else
@@ -714,7 +713,7 @@ Partial Module modTalviVo
                                 dblValorPeruano = 0
                             End If
 
-                            If IsNumeric(Replace(Trim(Mid$(strTextosTmp, 89, 12)), ",", ".")) = True Then
+                            If IsNumeric(Trim(Mid$(strTextosTmp, 89, 12))) Or IsNumeric(Replace(Trim(Mid$(strTextosTmp, 89, 12)), ",", ".")) = True Then
                                 dblImpuestosLinea += CDbl(Trim(Mid$(strTextosTmp, 89, 12)))
                             Else
                                 dblBoletosNegXMit += 0
@@ -722,7 +721,7 @@ Partial Module modTalviVo
                             End If
 
                             ' The commission rate has no sign column and is read as written.
-                            If IsNumeric(Replace(Trim(Mid$(strTextosTmp, 121, 6)), ",", ".")) = True Then
+                            If IsNumeric(Trim(Mid$(strTextosTmp, 121, 6))) Or IsNumeric(Replace(Trim(Mid$(strTextosTmp, 121, 6)), ",", ".")) = True Then
                                 dblComisionRate = CDbl(Trim(Mid$(strTextosTmp, 121, 6)))
                             Else
                                 dblComisionRate = 0
@@ -739,7 +738,7 @@ Partial Module modTalviVo
                             End If
 
                             ' Commission from columns 133 to 138, with its sign in column 139.
-                            If IsNumeric(Replace(Trim(Mid$(strTextosTmp, 133, 6)), ",", ".")) = True Then
+                            If IsNumeric(Trim(Mid$(strTextosTmp, 133, 6))) Or IsNumeric(Replace(Trim(Mid$(strTextosTmp, 133, 6)), ",", ".")) = True Then
                                 If blnNeg4 = True Then
                                     dblComision = CDbl(Trim(Mid$(strTextosTmp, 133, 6))) * -1
                                 Else
@@ -761,7 +760,7 @@ Partial Module modTalviVo
 
                             ' Columns 144 to 151, with the sign in column 152, feed dblOtroUno,
                             ' which is added to the net.
-                            If IsNumeric(Replace(Trim(Mid$(strTextosTmp, 144, 8)), ",", ".")) = True Then
+                            If IsNumeric(Trim(Mid$(strTextosTmp, 144, 8))) Or IsNumeric(Replace(Trim(Mid$(strTextosTmp, 144, 8)), ",", ".")) = True Then
                                 If blnNeg5 = True Then
                                     dblOtroUno = CDbl(Trim(Mid$(strTextosTmp, 144, 8))) * -1
                                 Else
@@ -773,7 +772,7 @@ Partial Module modTalviVo
 
                             ' IVA on commission has no sign column. Any sign has to be part of the
                             ' text itself.
-                            If IsNumeric(Replace(Trim(Mid$(strTextosTmp, 103, 17)), ",", ".")) = True Then
+                            If IsNumeric(Trim(Mid$(strTextosTmp, 103, 17))) Or IsNumeric(Replace(Trim(Mid$(strTextosTmp, 103, 17)), ",", ".")) = True Then
                                 dblIvaSobreComision = CDbl(Trim(Mid$(strTextosTmp, 103, 17)))
                             Else
                                 dblIvaSobreComision = 0
@@ -781,7 +780,7 @@ Partial Module modTalviVo
 
                             ' The cancellation charge is read from the 30 characters starting at
                             ' column 140.
-                            If IsNumeric(Replace(Trim(Mid$(strTextosTmp, 140, 30)), ",", ".")) = True Then
+                            If IsNumeric(Trim(Mid$(strTextosTmp, 140, 30))) Or IsNumeric(Replace(Trim(Mid$(strTextosTmp, 140, 30)), ",", ".")) = True Then
                                 dblGastosAnulacion = CDbl(Trim(Mid$(strTextosTmp, 140, 30)))
                             Else
                                 dblGastosAnulacion = 0
@@ -789,7 +788,7 @@ Partial Module modTalviVo
 
                             ' The imported amount comes from columns 171 to 179, with the sign in
                             ' column 180 applied below.
-                            If IsNumeric(Replace(Trim(Mid$(strTextosTmp, 171, 9)), ",", ".")) = True Then
+                            If IsNumeric(Trim(Mid$(strTextosTmp, 171, 9))) Or IsNumeric(Replace(Trim(Mid$(strTextosTmp, 171, 9)), ",", ".")) = True Then
                                 dblImporteBoleto = CDbl(Trim(Mid$(strTextosTmp, 171, 9)))
                                 dblPerroNumero = CDbl(Trim(Mid$(strTextosTmp, 171, 9)))
                             Else
@@ -876,7 +875,7 @@ Partial Module modTalviVo
 
                     ' Continuation lines add their column-60 amount (sign in column 72) to the
                     ' pending ticket, unless a TOT line has been seen since that ticket row.
-                    If IsNumeric(Replace(Trim(Mid$(strTextosTmp, 60, 12)), ",", ".")) = True And blnAgrupaPerro = False Then
+                    If (IsNumeric(Trim(Mid$(strTextosTmp, 60, 12))) Or IsNumeric(Replace(Trim(Mid$(strTextosTmp, 60, 12)), ",", ".")) = True) And blnAgrupaPerro = False Then
                         If blnNeg2 = True Then
                             dblBoletosNegXMit += CDbl(Trim(Mid$(strTextosTmp, 60, 12))) * -1
                             dblIvaNegX += CDbl(Trim(Mid$(strTextosTmp, 60, 12))) * -1
@@ -889,7 +888,7 @@ Partial Module modTalviVo
                         dblIvaNegX += 0
                     End If
 
-                    If IsNumeric(Replace(Trim(Mid$(strTextosTmp, 89, 12)), ",", ".")) = True Then
+                    If IsNumeric(Trim(Mid$(strTextosTmp, 89, 12))) Or IsNumeric(Replace(Trim(Mid$(strTextosTmp, 89, 12)), ",", ".")) = True Then
                         dblImpuestosLinea += CDbl(Trim(Mid$(strTextosTmp, 89, 12)))
                     Else
                         dblBoletosNegXMit += 0

@@ -477,6 +477,7 @@ Salir:
     Public Function SaldoBOPolizaCALLANIX(ByVal strIata As String, ByVal dtFecIni As Date, ByVal dtFecFin As Date, ByVal strDomInt As String) As Double
         Dim cnAdmin As SqlConnection = DbConn, cmmd As SqlCommand, dblMontoNeto As Double = 0, strSQL As String, myReader As SqlDataReader = Nothing
         If Not cnAdmin Is Nothing Then
+            Try
             cmmd = New SqlCommand
             cmmd.Connection = cnAdmin
             cmmd.Parameters.AddWithValue("@iata", strIata)
@@ -564,7 +565,9 @@ Salir:
                 cnAdmin.Close()
                 Throw
             End Try
-            cnAdmin.Close()
+            Finally
+                cnAdmin.Close()
+            End Try
         Else
             Exit Function
         End If

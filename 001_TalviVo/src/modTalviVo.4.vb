@@ -359,14 +359,14 @@ siguiente:
                             ' document line is parsed.
                             dblTotalBSP = dblTotalBSP + dblCargoExtra
 
-                            strSQL = strSQL & dblTarContado & ", "
-                            strSQL = strSQL & dblTarCredito & ", "
-                            strSQL = strSQL & dblImpuestos & ", "
-                            strSQL = strSQL & dblAsigImpBSP & ", "
-                            strSQL = strSQL & dblAsigIvaBSP & ", "
-                            strSQL = strSQL & dblIvaCom & ", "
-                            strSQL = strSQL & dblGtoAnul & ", "
-                            strSQL = strSQL & dblTotalBSP & ", "
+                            strSQL = strSQL & dblTarContado.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            strSQL = strSQL & dblTarCredito.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            strSQL = strSQL & dblImpuestos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            strSQL = strSQL & dblAsigImpBSP.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            strSQL = strSQL & dblAsigIvaBSP.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            strSQL = strSQL & dblIvaCom.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            strSQL = strSQL & dblGtoAnul.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            strSQL = strSQL & dblTotalBSP.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
                             ' The card text is stored only for credit-paid or conjunction rows.
                             ' Other rows store an empty string.
@@ -464,11 +464,12 @@ siguiente:
                                 intNumCupon = 0
                             End If
                             strFecha = Trim(Mid(strTextoAuxBSP, 30, 4))
-                            ' When columns 36-42 are not a date, the current time is stored as the
-                            ' issue date.
+                            ' When columns 36-42 are a date neither under the current culture nor
+                            ' as day, month abbreviation and two-digit year, the current time is
+                            ' stored as the issue date.
                             If IsDate(Mid(strTextoAuxBSP, 36, 7)) Then
                                 dtFecha = CDate(Mid(strTextoAuxBSP, 36, 7))
-                            Else
+                            ElseIf Not Date.TryParseExact(Mid(strTextoAuxBSP, 36, 7), "ddMMMyy", System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, dtFecha) Then
                                 dtFecha = Now
                             End If
 
@@ -833,14 +834,14 @@ siguiente:
 
             dblTotalBSP = dblTotalBSP + dblCargoExtra
 
-            strSQL = strSQL & dblTarContado & ", "
-            strSQL = strSQL & dblTarCredito & ", "
-            strSQL = strSQL & dblImpuestos & ", "
-            strSQL = strSQL & dblAsigImpBSP & ", "
-            strSQL = strSQL & dblAsigIvaBSP & ", "
-            strSQL = strSQL & dblIvaCom & ", "
-            strSQL = strSQL & dblGtoAnul & ", "
-            strSQL = strSQL & dblTotalBSP & ", "
+            strSQL = strSQL & dblTarContado.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strSQL = strSQL & dblTarCredito.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strSQL = strSQL & dblImpuestos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strSQL = strSQL & dblAsigImpBSP.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strSQL = strSQL & dblAsigIvaBSP.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strSQL = strSQL & dblIvaCom.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strSQL = strSQL & dblGtoAnul.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strSQL = strSQL & dblTotalBSP.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
             If dblTarCredito > 0 Or strTarjeta = "CONJUNTO" Then
                 strSQL = strSQL & "@tarjeta, "
                 cmdConc.Parameters.AddWithValue("@tarjeta", Trim(strTarjeta & ""))

@@ -245,6 +245,7 @@ Partial Module modTalviVo
                             cmdTSRBONetPER.ExecuteScalar()
                         End While
                         drExcelBONetPER.Close()
+                        cnExcelBONetPER.Close()
                         Return True
                     End If
                 Catch ex As Exception
@@ -484,6 +485,7 @@ Partial Module modTalviVo
                             End If
                         End While
                         drExcelBOAlredor.Close()
+                        cnExcelBOAlredor.Close()
                         Return True
                     End If
                 Catch ex As Exception
@@ -1433,6 +1435,7 @@ Partial Module modTalviVo
                             strRuta = ""
                         End If
 
+                        cnExcelBOAlredor.Close()
                         Return True
                     End If
                 Catch ex As Exception

@@ -311,14 +311,14 @@ Partial Module modTalviVo
                         ' dblComAplic, conbsp_pct_comision gets dbl2Penalidad, conbsp_comision
                         ' gets dblPenalidad, conbsp_iva_comision gets dblImpuestos,
                         ' conbsp_gto_anulacion gets dblComAUX and conbsp_neto gets dblRemanente.
-                        strSQL = strSQL & dblContado & ", "
-                        strSQL = strSQL & dblCredito & ", "
-                        strSQL = strSQL & dblComAplic & ", "
-                        strSQL = strSQL & dbl2Penalidad & ", "
-                        strSQL = strSQL & dblPenalidad & ", "
-                        strSQL = strSQL & dblImpuestos & ", "
-                        strSQL = strSQL & dblComAUX & ", "
-                        strSQL = strSQL & dblRemanente & ", "
+                        strSQL = strSQL & dblContado.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                        strSQL = strSQL & dblCredito.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                        strSQL = strSQL & dblComAplic.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                        strSQL = strSQL & dbl2Penalidad.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                        strSQL = strSQL & dblPenalidad.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                        strSQL = strSQL & dblImpuestos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                        strSQL = strSQL & dblComAUX.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                        strSQL = strSQL & dblRemanente.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                         If dblCredito > 0 Or strFormaPago = "CONJUNTO" Then
                             strSQL = strSQL & "@tarjeta, "
                             cmmInsert.Parameters.AddWithValue("@tarjeta", Trim(strFormaPago & ""))
@@ -701,14 +701,14 @@ Partial Module modTalviVo
                     dblRemanente = dblContado + dblComAplic - (dblPenalidad + dblImpuestos)
                 End If
             End If
-            strSQL = strSQL & dblContado & ", "
-            strSQL = strSQL & dblCredito & ", "
-            strSQL = strSQL & dblComAplic & ", "
-            strSQL = strSQL & dbl2Penalidad & ", "
-            strSQL = strSQL & dblPenalidad & ", "
-            strSQL = strSQL & dblImpuestos & ", "
-            strSQL = strSQL & dblComAUX & ", "
-            strSQL = strSQL & dblRemanente & ", "
+            strSQL = strSQL & dblContado.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strSQL = strSQL & dblCredito.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strSQL = strSQL & dblComAplic.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strSQL = strSQL & dbl2Penalidad.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strSQL = strSQL & dblPenalidad.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strSQL = strSQL & dblImpuestos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strSQL = strSQL & dblComAUX.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            strSQL = strSQL & dblRemanente.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
             If dblCredito > 0 Or strFormaPago = "CONJUNTO" Then
                 strSQL = strSQL & "@tarjeta, "
                 cmmInsert.Parameters.AddWithValue("@tarjeta", Trim(strFormaPago & ""))

@@ -203,21 +203,21 @@ Partial Module modTalviVo
                             ' For a ticket with a memo, the amounts come from the matched BSP row;
                             ' only the commission percentage still comes from the sheet.
                             If bTieneNC Then
-                                strSql = strSql & dblContadoOriginal & ", "
-                                strSql = strSql & dblCreditoOriginal & ", "
-                                strSql = strSql & dblImpuestosOriginal & ", "
-                                strSql = strSql & CDbl(rdrexcel("por_comis_agen")) & ", "
-                                strSql = strSql & dblComisionOriginal & ", "
-                                strSql = strSql & dblIvaComOriginal & ", "
+                                strSql = strSql & dblContadoOriginal.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                                strSql = strSql & dblCreditoOriginal.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                                strSql = strSql & dblImpuestosOriginal.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                                strSql = strSql & CDbl(rdrexcel("por_comis_agen")).ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                                strSql = strSql & dblComisionOriginal.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                                strSql = strSql & dblIvaComOriginal.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                             Else
-                                strSql = strSql & CDbl(rdrexcel("contado")) & ", "
-                                strSql = strSql & CDbl(rdrexcel("credito")) & ", "
-                                strSql = strSql & CDbl(rdrexcel("impuestos")) & ", "
-                                strSql = strSql & CDbl(rdrexcel("por_comis_agen")) & ", "
+                                strSql = strSql & CDbl(rdrexcel("contado")).ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                                strSql = strSql & CDbl(rdrexcel("credito")).ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                                strSql = strSql & CDbl(rdrexcel("impuestos")).ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                                strSql = strSql & CDbl(rdrexcel("por_comis_agen")).ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                                 strSql = strSql & Round(Round(CDbl(rdrexcel("comis_agen")), 1, MidpointRounding.ToEven), 0, MidpointRounding.ToEven) & ", "
-                                strSql = strSql & CDbl(rdrexcel("ivas_comis")) & ", "
+                                strSql = strSql & CDbl(rdrexcel("ivas_comis")).ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                             End If
-                            strSql = strSql & dblNetoCalculado & ", "
+                            strSql = strSql & dblNetoCalculado.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                             strSql = strSql & "'', "
                             '####### mod 2014/05/13
                             If CInt(rdrexcel("id_stat")) = 0 Then
@@ -260,6 +260,7 @@ Partial Module modTalviVo
                             cmdSql.ExecuteScalar()
                         Loop
                         rdrexcel.Close()
+                        cnexcel.Close()
 
                         Return True
                     Else
@@ -606,13 +607,13 @@ Partial Module modTalviVo
                                 strSql = strSql & "@codigo, "
                                 strSql = strSql & "@boleto, "
                                 strSql = strSql & "'" & Format(dtFecEmi, "yyyyMMdd") & "', "
-                                strSql = strSql & dblContado & ", "
-                                strSql = strSql & dblCredito & ", "
-                                strSql = strSql & dblCont4 & ", "
-                                strSql = strSql & dblComisionPct & ", "
-                                strSql = strSql & dblComision & ", "
-                                strSql = strSql & dblIVAComision & ", "
-                                strSql = strSql & dblNeto & ", "
+                                strSql = strSql & dblContado.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                                strSql = strSql & dblCredito.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                                strSql = strSql & dblCont4.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                                strSql = strSql & dblComisionPct.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                                strSql = strSql & dblComision.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                                strSql = strSql & dblIVAComision.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                                strSql = strSql & dblNeto.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                                 strSql = strSql & "'', "
                                 strSql = strSql & "@estatus, "
                                 strSql = strSql & "'', "
