@@ -164,9 +164,9 @@ Public Class mdiTalviVo
         Idioma()
 
         'Cargamos Ventanas de Notificaciones
-        Dim frmzalrovo As New frmzalrovo
-        frmzalrovo.MdiParent = Me
-        frmzalrovo.Show()
+        Dim notificaciones As New frmNotificaciones
+        notificaciones.MdiParent = Me
+        notificaciones.Show()
 
         If bLicenciaVig = False Then 'Licencia de Mantenimiento Vencida
             If bLicenciaVen = True Then
@@ -857,7 +857,7 @@ Public Class mdiTalviVo
     End Sub
     Private Sub CerrarNotificaciones()
         For Each f As Form In Me.MdiChildren
-            If TypeOf f Is frmzalrovo Then f.Close()
+            If TypeOf f Is frmNotificaciones Then f.Close()
         Next
     End Sub
     Private Sub tsmiCambiarRazonSocial_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmiCambiarRazonSocial.Click

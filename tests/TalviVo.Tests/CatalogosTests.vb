@@ -227,7 +227,7 @@ Public Class CatalogosTests
         Assert.Contains("Código del producto: XXXXXX XXXXXX XXXXXX", info)
         acerca.Close()
 
-        Dim noticias As New frmzalrovo With {.MdiParent = mdi}
+        Dim noticias As New frmNotificaciones With {.MdiParent = mdi}
         noticias.Show()
         Assert.False(CType(M(noticias, "wbInicio"), Control).Visible)
 

@@ -38,7 +38,7 @@ Public Class MenuTests
                 item.PerformClick()
                 Espera(100)
                 If Application.OpenForms.Count + abiertas.Count = antes Then faltan.Add(item.Name)
-                For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x IsNot mdi AndAlso x.GetType().Name <> "frmzalrovo").ToList()
+                For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x IsNot mdi AndAlso x.GetType().Name <> "frmNotificaciones").ToList()
                     f.Close()
                 Next
             Next

@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class frmzalrovo
+Partial Class frmNotificaciones
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
@@ -22,7 +22,7 @@ Partial Class frmzalrovo
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmzalrovo))
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmNotificaciones))
         Me.tsOpciones = New System.Windows.Forms.ToolStrip
         Me.tsbCerrar = New System.Windows.Forms.ToolStripButton
         Me.wbInicio = New System.Windows.Forms.WebBrowser
@@ -61,7 +61,7 @@ Partial Class frmzalrovo
         Me.wbInicio.TabIndex = 143
         Me.wbInicio.Url = New System.Uri("", System.UriKind.Relative)
         '
-        'frmzalrovo
+        'frmNotificaciones
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(7.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
@@ -73,7 +73,7 @@ Partial Class frmzalrovo
         Me.Font = New System.Drawing.Font("Verdana", 8.25!)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
-        Me.Name = "frmzalrovo"
+        Me.Name = "frmNotificaciones"
         Me.Text = "VELVERO Technology Company"
         Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
         Me.tsOpciones.ResumeLayout(False)

@@ -1,4 +1,4 @@
-Public Class frmzalrovo
+Public Class frmNotificaciones
 
     Private Sub frmzalrovo_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.WindowState = FormWindowState.Maximized
