@@ -1781,15 +1781,15 @@ Partial Public Class frmBSPLink
                                                 ' swallowed, and the refund keeps its empty client
                                                 ' fields.
                                                 Try
-                                                    Dim cnBIowa As OdbcConnection = DbIW()
-                                                    If cnBIowa IsNot Nothing Then
-                                                        Dim cmBIowa As OdbcCommand = New OdbcCommand
+                                                    Dim cnIw As OdbcConnection = DbIW()
+                                                    If cnIw IsNot Nothing Then
+                                                        Dim cmIw As OdbcCommand = New OdbcCommand
                                                         Dim strIdCte As String
                                                         Dim dblIdCte As Double
                                                         Dim strSolicita As String
                                                         Dim strVendedor As String
 
-                                                        cmBIowa.Connection = cnBIowa
+                                                        cmIw.Connection = cnIw
                                                         Try
 
                                                         strQryDBE = "SELECT DISTINCT "
@@ -1807,15 +1807,15 @@ Partial Public Class frmBSPLink
                                                         ' Add calls matters. Parameters.Clear() before each
                                                         ' query keeps the one marker bound to the one value.
                                                         strQryDBE += "b.numero_bol = ?"
-                                                        cmBIowa.Parameters.AddWithValue("@numero_bol", dblFReemb)
-                                                        cmBIowa.CommandText = strQryDBE
-                                                        strIdCte = CStr(cmBIowa.ExecuteScalar) & ""
+                                                        cmIw.Parameters.AddWithValue("@numero_bol", dblFReemb)
+                                                        cmIw.CommandText = strQryDBE
+                                                        strIdCte = CStr(cmIw.ExecuteScalar) & ""
 
                                                         ' On this path reemb_solicita receives the seller id
                                                         ' (id_vendedor_tit), whereas the bAnt path stores a
                                                         ' contact name.
                                                         strQryDBE = "SELECT DISTINCT "
-                                                        cmBIowa.Parameters.Clear()
+                                                        cmIw.Parameters.Clear()
                                                         strQryDBE += "a.id_vendedor_tit "
                                                         strQryDBE += "FROM "
                                                         strQryDBE += "dba.datos_factura a, "
@@ -1826,9 +1826,9 @@ Partial Public Class frmBSPLink
                                                         strQryDBE += "b.id_sucursal = a.id_sucursal AND "
                                                         strQryDBE += "a.id_stat = 1 AND "
                                                         strQryDBE += "b.numero_bol = ?"
-                                                        cmBIowa.Parameters.AddWithValue("@numero_bol", dblFReemb)
-                                                        cmBIowa.CommandText = strQryDBE
-                                                        strVendedor = CStr(cmBIowa.ExecuteScalar) & ""
+                                                        cmIw.Parameters.AddWithValue("@numero_bol", dblFReemb)
+                                                        cmIw.CommandText = strQryDBE
+                                                        strVendedor = CStr(cmIw.ExecuteScalar) & ""
 
                                                         strQryDBE = "UPDATE tsr_reembolso "
                                                         cmConDBE.Parameters.Clear()
@@ -1848,7 +1848,7 @@ Partial Public Class frmBSPLink
                                                         strSolicita = ""
                                                         dblIdCte = 0
                                                         Finally
-                                                        cnBIowa.Close()
+                                                        cnIw.Close()
                                                         End Try
                                                     End If
                                                 Catch ex As Exception
@@ -2354,13 +2354,13 @@ Partial Public Class frmBSPLink
                                                         End If
                                                     Else
                                                         Try
-                                                            Dim cnBIowa As OdbcConnection = DbIW()
-                                                            If cnBIowa IsNot Nothing Then
-                                                                Dim cmBIowa As OdbcCommand = New OdbcCommand
+                                                            Dim cnIw As OdbcConnection = DbIW()
+                                                            If cnIw IsNot Nothing Then
+                                                                Dim cmIw As OdbcCommand = New OdbcCommand
                                                                 Dim strIdCte As String
                                                                 Dim strSolicita As String
 
-                                                                cmBIowa.Connection = cnBIowa
+                                                                cmIw.Connection = cnIw
 
                                                                 strQryDBE = "SELECT DISTINCT "
                                                                 strQryDBE += "a.id_cliente "
@@ -2373,12 +2373,12 @@ Partial Public Class frmBSPLink
                                                                 strQryDBE += "b.id_sucursal = a.id_sucursal AND "
                                                                 strQryDBE += "a.id_stat = 1 AND "
                                                                 strQryDBE += "b.numero_bol = ?"
-                                                                cmBIowa.Parameters.AddWithValue("@numero_bol", dr("numdocto"))
-                                                                cmBIowa.CommandText = strQryDBE
-                                                                strIdCte = CStr(cmBIowa.ExecuteScalar) & ""
+                                                                cmIw.Parameters.AddWithValue("@numero_bol", dr("numdocto"))
+                                                                cmIw.CommandText = strQryDBE
+                                                                strIdCte = CStr(cmIw.ExecuteScalar) & ""
 
                                                                 strQryDBE = "SELECT DISTINCT "
-                                                                cmBIowa.Parameters.Clear()
+                                                                cmIw.Parameters.Clear()
                                                                 strQryDBE += "a.id_vendedor_tit "
                                                                 strQryDBE += "FROM "
                                                                 strQryDBE += "dba.datos_factura a, "
@@ -2389,9 +2389,9 @@ Partial Public Class frmBSPLink
                                                                 strQryDBE += "b.id_sucursal = a.id_sucursal AND "
                                                                 strQryDBE += "a.id_stat = 1 AND "
                                                                 strQryDBE += "b.numero_bol = ?"
-                                                                cmBIowa.Parameters.AddWithValue("@numero_bol", dr("numdocto"))
-                                                                cmBIowa.CommandText = strQryDBE
-                                                                strSolicita = CStr(cmBIowa.ExecuteScalar) & ""
+                                                                cmIw.Parameters.AddWithValue("@numero_bol", dr("numdocto"))
+                                                                cmIw.CommandText = strQryDBE
+                                                                strSolicita = CStr(cmIw.ExecuteScalar) & ""
 
                                                                 strQryDBE = "UPDATE tsr_adm "
                                                                 cmConDBE.Parameters.Clear()
@@ -2408,7 +2408,7 @@ Partial Public Class frmBSPLink
                                                                     cmConDBE.ExecuteScalar()
                                                                 Catch ex As Exception
                                                                 End Try
-                                                                cnBIowa.Close()
+                                                                cnIw.Close()
                                                             End If
                                                         Catch ex As Exception
                                                         End Try
@@ -2863,13 +2863,13 @@ Partial Public Class frmBSPLink
                                                         End If
                                                     Else
                                                         Try
-                                                            Dim cnBIowa As OdbcConnection = DbIW()
-                                                            If cnBIowa IsNot Nothing Then
-                                                                Dim cmBIowa As OdbcCommand = New OdbcCommand
+                                                            Dim cnIw As OdbcConnection = DbIW()
+                                                            If cnIw IsNot Nothing Then
+                                                                Dim cmIw As OdbcCommand = New OdbcCommand
                                                                 Dim strIdCte As String
                                                                 Dim strSolicita As String
 
-                                                                cmBIowa.Connection = cnBIowa
+                                                                cmIw.Connection = cnIw
 
                                                                 strQryDBE = "SELECT DISTINCT "
                                                                 strQryDBE += "a.id_cliente "
@@ -2882,12 +2882,12 @@ Partial Public Class frmBSPLink
                                                                 strQryDBE += "b.id_sucursal = a.id_sucursal AND "
                                                                 strQryDBE += "a.id_stat = 1 AND "
                                                                 strQryDBE += "b.numero_bol = ?"
-                                                                cmBIowa.Parameters.AddWithValue("@numero_bol", dr("numdocto"))
-                                                                cmBIowa.CommandText = strQryDBE
-                                                                strIdCte = CStr(cmBIowa.ExecuteScalar) & ""
+                                                                cmIw.Parameters.AddWithValue("@numero_bol", dr("numdocto"))
+                                                                cmIw.CommandText = strQryDBE
+                                                                strIdCte = CStr(cmIw.ExecuteScalar) & ""
 
                                                                 strQryDBE = "SELECT DISTINCT "
-                                                                cmBIowa.Parameters.Clear()
+                                                                cmIw.Parameters.Clear()
                                                                 strQryDBE += "a.id_vendedor_tit "
                                                                 strQryDBE += "FROM "
                                                                 strQryDBE += "dba.datos_factura a, "
@@ -2898,9 +2898,9 @@ Partial Public Class frmBSPLink
                                                                 strQryDBE += "b.id_sucursal = a.id_sucursal AND "
                                                                 strQryDBE += "a.id_stat = 1 AND "
                                                                 strQryDBE += "b.numero_bol = ?"
-                                                                cmBIowa.Parameters.AddWithValue("@numero_bol", dr("numdocto"))
-                                                                cmBIowa.CommandText = strQryDBE
-                                                                strSolicita = CStr(cmBIowa.ExecuteScalar) & ""
+                                                                cmIw.Parameters.AddWithValue("@numero_bol", dr("numdocto"))
+                                                                cmIw.CommandText = strQryDBE
+                                                                strSolicita = CStr(cmIw.ExecuteScalar) & ""
 
                                                                 strQryDBE = "UPDATE tsr_acm "
                                                                 cmConDBE.Parameters.Clear()
@@ -2917,7 +2917,7 @@ Partial Public Class frmBSPLink
                                                                     cmConDBE.ExecuteScalar()
                                                                 Catch ex As Exception
                                                                 End Try
-                                                                cnBIowa.Close()
+                                                                cnIw.Close()
                                                             End If
                                                         Catch ex As Exception
                                                         End Try

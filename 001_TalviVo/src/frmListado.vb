@@ -1365,7 +1365,7 @@ NoPaginasAcm:
                                         ' Capture mode inserts new refunds. A folio already in
                                         ' tsr_reembolso is not inserted again, but the client
                                         ' lookup below still runs.
-                                        Dim dblFavoritedByStar, dblFileNum, dblReembolso, dblMontBOF, dblMontBAG, dblMontoPenaBOF, dblMontoPenaBAG, dblTarifa, dblCommission, dblIvaComision, dblImpuestos, dblMontoPasajero As Double
+                                        Dim dblTarifaUsada, dblFileNum, dblReembolso, dblMontBOF, dblMontBAG, dblMontoPenaBOF, dblMontoPenaBAG, dblTarifa, dblCommission, dblIvaComision, dblImpuestos, dblMontoPasajero As Double
                                         Dim strReembolso, strDomInt, strFechaEmisionOriginal, strCodigoPagNum, strCodigoPagText, strCodigoPaisAG, strPasajeroNom, strConcepto, strCurrency, strCardType, strSolicita, panTC_bash As String
                                         Dim tmpD, tmpD1 As Date
 
@@ -1396,7 +1396,7 @@ NoPaginasAcm:
                                         strCardType = ""
                                         strSolicita = ""
                                         dblTarifa = 0
-                                        dblFavoritedByStar = 0
+                                        dblTarifaUsada = 0
                                         dblCommission = 0
                                         dblIvaComision = 0
                                         dblImpuestos = 0
@@ -1527,11 +1527,11 @@ NoPaginasAcm:
                                             strCurrency = Mid(innerHTML, InStr(1, innerHTML, "Less Gross Fare Used") + 20)
                                             strCurrency = Mid(strCurrency, InStr(1, strCurrency, "class=money>") + 12)
                                             If IsNumeric(Trim(Mid(strCurrency, 1, InStr(1, strCurrency, "<") - 1))) Then
-                                                ' dblFavoritedByStar holds the "Less Gross Fare
+                                                ' dblTarifaUsada holds the "Less Gross Fare
                                                 ' Used" amount and is written to reemb_tarifa_usada.
-                                                dblFavoritedByStar = Trim(Mid(strCurrency, 1, InStr(1, strCurrency, "<") - 1))
+                                                dblTarifaUsada = Trim(Mid(strCurrency, 1, InStr(1, strCurrency, "<") - 1))
                                             Else
-                                                dblFavoritedByStar = 0
+                                                dblTarifaUsada = 0
                                             End If
 
                                             'COMISION
@@ -1573,7 +1573,7 @@ NoPaginasAcm:
                                             End If
 
                                             ' This uses the same tax formula as the update branch.
-                                            dblImpuestos = Math.Round(((dblMontoPasajero + dblMontoPenaBOF + dblMontoPenaBAG) - (dblTarifa - dblFavoritedByStar)), 2)
+                                            dblImpuestos = Math.Round(((dblMontoPasajero + dblMontoPenaBOF + dblMontoPenaBAG) - (dblTarifa - dblTarifaUsada)), 2)
 
                                             'PERÍODO
                                             If intStatus <> 4 Then
@@ -1721,9 +1721,9 @@ NoPaginasAcm:
                                                     strSQL &= "0, "
                                                     strSQL &= "'T', "
                                                     strSQL &= dblTarifa & ", "
-                                                    strSQL &= dblFavoritedByStar & ", "
-                                                    If dblCommission > 0 AndAlso (dblTarifa - dblFavoritedByStar) <> 0 Then
-                                                        strSQL &= (dblCommission / (dblTarifa - dblFavoritedByStar)) * 100 & ", "
+                                                    strSQL &= dblTarifaUsada & ", "
+                                                    If dblCommission > 0 AndAlso (dblTarifa - dblTarifaUsada) <> 0 Then
+                                                        strSQL &= (dblCommission / (dblTarifa - dblTarifaUsada)) * 100 & ", "
                                                     Else
                                                         strSQL &= "0, "
                                                     End If

@@ -846,7 +846,7 @@ Partial Public Class frmReembolsos
                                 Dim strAgtLoc As String = ""
                                 Dim strContactName As String = ""
                                 Dim strRef As String = ""
-                                Dim dblAcBnkNum As Double = 0
+                                Dim dblBoletoOriginal As Double = 0
                                 Dim strDoc As String = ""
                                 Dim strPaxCoupons As String = ""
                                 Dim dblChgAmount As Double = 0
@@ -854,14 +854,14 @@ Partial Public Class frmReembolsos
                                 Dim intAcNetRem As Double = 0
                                 Dim strAcCardNum As String = ""
                                 Dim strAcCardType As String = ""
-                                Dim strCallingSta2 As String = ""
+                                Dim strNumTarjetaReemb As String = ""
                                 Dim dblTfFare As Double = 0
                                 Dim strTfCurcy As String = ""
                                 Dim dblLessTfUsedAmount As Double = 0
                                 Dim strLessTfUsedCurcy As String = ""
                                 Dim dblComms As Double = 0
                                 Dim strComms As String = ""
-                                Dim intTfTwCurcy As Double = 0
+                                Dim dblImpuestosReemb As Double = 0
                                 Dim dblTaxAmounts As Double = 0
                                 Dim strPenalty As String = ""
                                 Dim intPaxNetRem As Double = 0
@@ -924,11 +924,11 @@ Partial Public Class frmReembolsos
                                     strDoc = Mid$(strHTML, InStr(1, strHTML, "DOCUMENTS For REFUND:") + 21)
                                     Dim dtFechaOrig As Date
                                     ' The first ticket under "DOCUMENTS For REFUND:" is 10
-                                    ' characters after "<BIG>". If it is not numeric, dblAcBnkNum
+                                    ' characters after "<BIG>". If it is not numeric, dblBoletoOriginal
                                     ' stays 0 and dtFechaOrig keeps Date's default value, and the
                                     ' ticket row receives those.
                                     If IsNumeric(Mid$(strDoc, InStr(1, strDoc, "<BIG>") + 5, 10)) Then
-                                        dblAcBnkNum = Mid$(strDoc, InStr(1, strDoc, "<BIG>") + 5, 10)
+                                        dblBoletoOriginal = Mid$(strDoc, InStr(1, strDoc, "<BIG>") + 5, 10)
                                         strDoc = Mid$(strDoc, InStr(1, strDoc, "<BIG>") + 5)
                                         strPaxCoupons = Mid$(strDoc, InStr(1, strDoc, "<NOBR>") + 6)
                                         strPaxCoupons = Trim(Mid$(strPaxCoupons, 1, InStr(1, strPaxCoupons, "<") - 1))
@@ -950,14 +950,14 @@ Partial Public Class frmReembolsos
                                         dblChgAmount = 0
                                     End If
                                     ' Same card reading as in the status update: strAcCardType is
-                                    ' the code, strCallingSta2 the card number and intAcNetRem the
+                                    ' the code, strNumTarjetaReemb the card number and intAcNetRem the
                                     ' card amount. An amount above 0 sets reemb_pago_tc.
                                     If InStr(1, Mid$(strHTML, InStr(1, strHTML, "Card Type") + 106, 2), "AX") > 0 Or InStr(1, Mid$(strHTML, InStr(1, strHTML, "Card Type") + 106, 2), "CA") > 0 Or InStr(1, Mid$(strHTML, InStr(1, strHTML, "Card Type") + 106, 2), "VI") > 0 Or InStr(1, Mid$(strHTML, InStr(1, strHTML, "Card Type") + 106, 2), "TP") > 0 Or InStr(1, Mid$(strHTML, InStr(1, strHTML, "Card Type") + 106, 2), "DC") > 0 Then
                                         strAcCardType = Mid$(strHTML, InStr(1, strHTML, "Card Type") + 106, 2)
-                                        strCallingSta2 = Mid$(strHTML, InStr(1, strHTML, "Card Type") + 106)
-                                        strCallingSta2 = Mid$(strCallingSta2, 14)
-                                        strAcCardNum = Mid$(strCallingSta2, 14)
-                                        strCallingSta2 = Trim(Mid$(strCallingSta2, 1, InStr(1, strCallingSta2, "<") - 1))
+                                        strNumTarjetaReemb = Mid$(strHTML, InStr(1, strHTML, "Card Type") + 106)
+                                        strNumTarjetaReemb = Mid$(strNumTarjetaReemb, 14)
+                                        strAcCardNum = Mid$(strNumTarjetaReemb, 14)
+                                        strNumTarjetaReemb = Trim(Mid$(strNumTarjetaReemb, 1, InStr(1, strNumTarjetaReemb, "<") - 1))
                                         strAcCardNum = Mid$(strAcCardNum, InStr(1, strAcCardNum, "<TD>") + 4)
                                         strAcCardNum = Mid$(strAcCardNum, InStr(1, strAcCardNum, "<TD>") + 4)
                                         If IsNumeric(Trim(Mid$(strAcCardNum, 1, InStr(1, strAcCardNum, "<") - 1))) Then
@@ -1003,9 +1003,9 @@ Partial Public Class frmReembolsos
                                     Else
                                         intPaxNetRem = 0
                                     End If
-                                    ' intTfTwCurcy uses the same tax formula as the status update
+                                    ' dblImpuestosReemb uses the same tax formula as the status update
                                     ' and fills reemb_impuestos.
-                                    intTfTwCurcy = Math.Round(((intPaxNetRem + dblTaxAmounts) - (dblTfFare - dblLessTfUsedAmount)), 2)
+                                    dblImpuestosReemb = Math.Round(((intPaxNetRem + dblTaxAmounts) - (dblTfFare - dblLessTfUsedAmount)), 2)
                                     If intAccion <> 4 Then
                                         Dim arryHTMLElem As HtmlElement = arryFr.Document.GetElementById("tblx")
                                         Dim arryHTMLTble As mshtml.IHTMLTable = arryHTMLElem.DomElement
@@ -1128,9 +1128,9 @@ Partial Public Class frmReembolsos
                                             Else
                                                 strQry &= "'', "
                                             End If
-                                            If Len(strCallingSta2) > 0 Then
+                                            If Len(strNumTarjetaReemb) > 0 Then
                                                 strQry &= "@numero_tc_uno, "
-                                                cmd.Parameters.AddWithValue("@numero_tc_uno", strCallingSta2)
+                                                cmd.Parameters.AddWithValue("@numero_tc_uno", strNumTarjetaReemb)
                                             Else
                                                 strQry &= "'', "
                                             End If
@@ -1147,7 +1147,7 @@ Partial Public Class frmReembolsos
                                                 strQry &= "0, "
                                             End If
                                             strQry &= dblComms & ", "
-                                            strQry &= intTfTwCurcy & ", "
+                                            strQry &= dblImpuestosReemb & ", "
                                             strQry &= dblTaxAmounts & ", "
                                             strQry &= intAccion & ")"
                                             cmd.CommandText = strQry
@@ -1188,7 +1188,7 @@ Partial Public Class frmReembolsos
                                             ' rejected.
                                             cmd.Parameters.Clear()
                                             cmd.Parameters.AddWithValue("@iata", strAgtLoc)
-                                            strQry &= dblAcBnkNum & ", "
+                                            strQry &= dblBoletoOriginal & ", "
                                             strQry &= "'B', "
                                             ' One flag per coupon 1 to 4, set when that digit
                                             ' appears anywhere in the coupon text: "12" gives 1,
@@ -1240,7 +1240,7 @@ Partial Public Class frmReembolsos
                                                 strQry &= "b.doc_folio = a.doc_folio AND "
                                                 strQry &= "b.suc_id = a.suc_id AND "
                                                 strQry &= "a.doc_estatus = 1 AND "
-                                                strQry &= "b.fv_numero = " & dblAcBnkNum
+                                                strQry &= "b.fv_numero = " & dblBoletoOriginal
                                                 cmdd.CommandText = strQry
                                                 ' ExecuteScalar returns the first column of the
                                                 ' first row. With no match the result is an empty
@@ -1259,7 +1259,7 @@ Partial Public Class frmReembolsos
                                                 strQry &= "b.suc_id = a.suc_id AND "
                                                 strQry &= "a.con_id_titular = c.con_id AND "
                                                 strQry &= "a.doc_estatus = 1 AND "
-                                                strQry &= "b.fv_numero = " & dblAcBnkNum
+                                                strQry &= "b.fv_numero = " & dblBoletoOriginal
                                                 cmdd.CommandText = strQry
                                                 Dim strSolicita As String = CStr(cmdd.ExecuteScalar) & ""
                                                 ' The update runs on the main connection through
@@ -1301,7 +1301,7 @@ Partial Public Class frmReembolsos
                                                 strQry &= "b.fac_numero = a.fac_numero AND "
                                                 strQry &= "b.id_sucursal = a.id_sucursal AND "
                                                 strQry &= "a.id_stat = 1 AND "
-                                                strQry &= "b.numero_bol = " & dblAcBnkNum
+                                                strQry &= "b.numero_bol = " & dblBoletoOriginal
                                                 odbciwcmd.CommandText = strQry
                                                 Dim strIdCliente As String = CStr(odbciwcmd.ExecuteScalar) & ""
                                                 strQry = "SELECT DISTINCT "
@@ -1314,7 +1314,7 @@ Partial Public Class frmReembolsos
                                                 strQry &= "b.fac_numero = a.fac_numero AND "
                                                 strQry &= "b.id_sucursal = a.id_sucursal AND "
                                                 strQry &= "a.id_stat = 1 AND "
-                                                strQry &= "b.numero_bol = " & dblAcBnkNum
+                                                strQry &= "b.numero_bol = " & dblBoletoOriginal
                                                 odbciwcmd.CommandText = strQry
                                                 Dim strSolicita As String = CStr(odbciwcmd.ExecuteScalar) & ""
 
@@ -1360,7 +1360,7 @@ Partial Public Class frmReembolsos
                                 Dim dblTfFare As Double = 0
                                 Dim strPeriodo As String = ""
                                 Dim strStat As String = ""
-                                Dim strCallingSta As String = ""
+                                Dim strDomIntReemb As String = ""
                                 Dim strDomInt As String = ""
                                 Dim strAgtNum As String = ""
                                 Dim strRef As String = ""
@@ -1526,9 +1526,9 @@ Partial Public Class frmReembolsos
                                                 Select Case arryTCell.cellIndex
                                                     Case 2
                                                         If InStr(arryTCell.outerText, "D") > 0 Then
-                                                            strCallingSta = "DOM"
+                                                            strDomIntReemb = "DOM"
                                                         Else
-                                                            strCallingSta = "INT"
+                                                            strDomIntReemb = "INT"
                                                         End If
                                                 End Select
                                             Case 2
@@ -1655,7 +1655,7 @@ Partial Public Class frmReembolsos
                                         cmd.Parameters.AddWithValue("@iata", strDomInt)
                                         strQry &= "'" & Format(dtFechaEm, "yyyyMMdd") & "', "
                                         strQry &= dblTfFare & ", "
-                                        strQry &= "'" & strCallingSta & "', "
+                                        strQry &= "'" & strDomIntReemb & "', "
                                         strQry &= "@codigo, "
                                         cmd.Parameters.AddWithValue("@codigo", strStat)
                                         strQry &= "'', "
@@ -1850,7 +1850,7 @@ Partial Public Class frmReembolsos
                                 Dim dblTfFare As Double = 0
                                 Dim strPeriodo As String = ""
                                 Dim strStat As String = ""
-                                Dim strCallingSta As String = ""
+                                Dim strDomIntReemb As String = ""
                                 Dim strDomInt As String = ""
                                 Dim strAgtNum As String = ""
                                 Dim strRef As String = ""
@@ -1989,9 +1989,9 @@ Partial Public Class frmReembolsos
                                                 Select Case arryTCell.cellIndex
                                                     Case 2
                                                         If InStr(arryTCell.outerText, "D") > 0 Then
-                                                            strCallingSta = "DOM"
+                                                            strDomIntReemb = "DOM"
                                                         Else
-                                                            strCallingSta = "INT"
+                                                            strDomIntReemb = "INT"
                                                         End If
                                                 End Select
                                             Case 2
@@ -2113,7 +2113,7 @@ Partial Public Class frmReembolsos
                                         cmd.Parameters.AddWithValue("@iata", strDomInt)
                                         strQry &= "'" & Format(dtFechaEm, "yyyyMMdd") & "', "
                                         strQry &= dblTfFare & ", "
-                                        strQry &= "'" & strCallingSta & "', "
+                                        strQry &= "'" & strDomIntReemb & "', "
                                         strQry &= "@codigo, "
                                         cmd.Parameters.AddWithValue("@codigo", strStat)
                                         strQry &= "'', "

@@ -48,7 +48,7 @@ Partial Module modTalviVo
                 End If
             End If
         End If
-        Dim mLucky As New SqlClient.SqlCommand
+        Dim cmdInsConcilBSP As New SqlClient.SqlCommand
         Dim myCmd, cmdIns As SqlClient.SqlCommand
         Dim myCn, cn As SqlClient.SqlConnection
 
@@ -62,7 +62,7 @@ Partial Module modTalviVo
         Dim strFecFin, strFecTransaccion, strTipoClave, strTkt, strTipoOper, strTipoOperN As String
         Dim dFecEmision As Date
         Dim blnPasajeroDistinto, blnEnTot, blnEsEspecial, blnVoid As Boolean
-        Dim blnMatriz, blnFinCiclo, blnSubogada, blnEmd, blnExcepto, blnProcesaExcepto, blnPrimerRegistro As Boolean
+        Dim blnMatriz, blnFinCiclo, blnEsReembolso, blnEmd, blnExcepto, blnProcesaExcepto, blnPrimerRegistro As Boolean
         Dim strEstP, strEstOri As String
         Dim strSql, strTipoSaldo, strMoneda, strTipoTransaccion, strTipoOperacion, strEstado As String
         Dim dIncentivoTC, dReemb, dImpComPor, dImpCup, dTasaCup, dTotalCup, dTasas, dTotTasas, dTasasIva, dComisionIva, dAux1, dAuxExt1, dAuxExt2, dAuxExt3, dAuxExt4 As Double
@@ -105,8 +105,8 @@ Partial Module modTalviVo
         Dim conta2 As Double
         ' Inserts join the caller's transaction. Nothing here commits or rolls back, so on a False
         ' return the caller decides what happens to rows already inserted.
-        mLucky.Connection = cnObj
-        mLucky.Transaction = myTrans
+        cmdInsConcilBSP.Connection = cnObj
+        cmdInsConcilBSP.Transaction = myTrans
         cncn = DbConn
         myCmd = New SqlClient.SqlCommand
         myCmd.Connection = cncn
@@ -237,7 +237,7 @@ Partial Module modTalviVo
                             ' dTasasIva fill conbsp_otro_uno and conbsp_otro_dos, and
                             ' conbsp_pagina is always 0. Amounts are appended as text with a dot
                             ' decimal separator whatever the current culture.
-                            mLucky.CommandText = "INSERT INTO tsr_conciliacion_bsp(" & _
+                            cmdInsConcilBSP.CommandText = "INSERT INTO tsr_conciliacion_bsp(" & _
                                     "concil_id, conbsp_id, conbsp_tipo_boleto, conbsp_codigo, " & _
                                     "conbsp_boleto, conbsp_digito, conbsp_cupon, conbsp_fecha_emision, " & _
                                     "conbsp_contado, conbsp_credito, " & _
@@ -246,41 +246,41 @@ Partial Module modTalviVo
                                     "conbsp_estatus, conbsp_domint, conbsp_observaciones, conbsp_pagina) " & _
                                     "VALUES(" & dblIdConcil & ", " & _
                                     conta2 & ", "
-                            mLucky.Parameters.Clear()
+                            cmdInsConcilBSP.Parameters.Clear()
                             ' strTipoOperN holds the operation type in force when this row was
                             ' parsed, so a later header line does not relabel it.
                             If Len(strTipoOperN) > 0 Then
                                 strOriginalN = strTipoOperN
-                                mLucky.CommandText = mLucky.CommandText & "@tipo_boleto, "
-                                mLucky.Parameters.AddWithValue("@tipo_boleto", Trim$(Mid$(strTipoOperN, 1, 80) & ""))
+                                cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & "@tipo_boleto, "
+                                cmdInsConcilBSP.Parameters.AddWithValue("@tipo_boleto", Trim$(Mid$(strTipoOperN, 1, 80) & ""))
 
                             Else
                                 strOriginalN = strTipoOper
-                                mLucky.CommandText = mLucky.CommandText & "@tipo_boleto, "
-                                mLucky.Parameters.AddWithValue("@tipo_boleto", Trim$(Mid$(strTipoOper, 1, 80) & ""))
+                                cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & "@tipo_boleto, "
+                                cmdInsConcilBSP.Parameters.AddWithValue("@tipo_boleto", Trim$(Mid$(strTipoOper, 1, 80) & ""))
                             End If
-                            mLucky.CommandText = mLucky.CommandText & "@codigo, "
-                            mLucky.Parameters.AddWithValue("@codigo", Trim$(strOriginal & ""))
-                            mLucky.CommandText = mLucky.CommandText & "@boleto, "
-                            mLucky.Parameters.AddWithValue("@boleto", Trim$(strCupon & ""))
-                            mLucky.CommandText = mLucky.CommandText & intPagina & ", "
-                            mLucky.CommandText = mLucky.CommandText & "@cupon, "
-                            mLucky.Parameters.AddWithValue("@cupon", strTipoBoleto & "")
+                            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & "@codigo, "
+                            cmdInsConcilBSP.Parameters.AddWithValue("@codigo", Trim$(strOriginal & ""))
+                            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & "@boleto, "
+                            cmdInsConcilBSP.Parameters.AddWithValue("@boleto", Trim$(strCupon & ""))
+                            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & intPagina & ", "
+                            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & "@cupon, "
+                            cmdInsConcilBSP.Parameters.AddWithValue("@cupon", strTipoBoleto & "")
                             ' The date is written as a yyyyMMdd literal, which SQL Server reads
                             ' the same way under any language setting.
-                            mLucky.CommandText = mLucky.CommandText & "'" & Format$(dFecEmision, "yyyyMMdd") & "', "
+                            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & "'" & Format$(dFecEmision, "yyyyMMdd") & "', "
 
                             If Len(strTipoOperN) > 0 Then
                                 If Mid$(strTipoOperN, 1, 3) = "REE" Or InStr(1, strTipoOperN, "RFND") > 0 Then
-                                    blnSubogada = True
+                                    blnEsReembolso = True
                                 Else
-                                    blnSubogada = False
+                                    blnEsReembolso = False
                                 End If
                             Else
                                 If Mid$(strTipoOper, 1, 3) = "REE" Or InStr(1, strTipoOper, "RFND") > 0 Then
-                                    blnSubogada = True
+                                    blnEsReembolso = True
                                 Else
-                                    blnSubogada = False
+                                    blnEsReembolso = False
                                 End If
                             End If
 
@@ -290,7 +290,7 @@ Partial Module modTalviVo
                             ' 150, commission 100 and commission IVA 16 become -1000, -150, -100
                             ' and -16. That gives a net of -1000 - 150 + 116 = -1034, since
                             ' dExceptoCR is always 0.
-                            If blnSubogada = True Then
+                            If blnEsReembolso = True Then
                                 TotalFC = TotalFC * -1
                                 dCollectN = dCollectN * -1
                                 dTasas = dTasas * -1
@@ -350,35 +350,35 @@ Partial Module modTalviVo
                                     End If
                                 End If
                             End If
-                            mLucky.CommandText = mLucky.CommandText & TotalFC.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
-                            mLucky.CommandText = mLucky.CommandText & dCollectN.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
-                            mLucky.CommandText = mLucky.CommandText & dTasas.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
-                            mLucky.CommandText = mLucky.CommandText & dImpComPor.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
-                            mLucky.CommandText = mLucky.CommandText & dComision.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
-                            mLucky.CommandText = mLucky.CommandText & dIvaCom.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
-                            mLucky.CommandText = mLucky.CommandText & dExceptoCR.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
-                            mLucky.CommandText = mLucky.CommandText & dTarjeta.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
-                            mLucky.CommandText = mLucky.CommandText & dTasasIva.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
-                            mLucky.CommandText = mLucky.CommandText & dTotal.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & TotalFC.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & dCollectN.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & dTasas.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & dImpComPor.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & dComision.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & dIvaCom.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & dExceptoCR.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & dTarjeta.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & dTasasIva.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & dTotal.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                             ' The record type goes into conbsp_tarjeta only for rows with a
                             ' positive collect amount or CONJUNTO rows; all others store an empty
                             ' string.
                             If dCollectN > 0 Or (strTipoRecord = "CONJUNTO") Then
-                                mLucky.CommandText = mLucky.CommandText & "@tarjeta, "
-                                mLucky.Parameters.AddWithValue("@tarjeta", Trim$(strTipoRecord & ""))
+                                cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & "@tarjeta, "
+                                cmdInsConcilBSP.Parameters.AddWithValue("@tarjeta", Trim$(strTipoRecord & ""))
                             Else
-                                mLucky.CommandText = mLucky.CommandText & "'', "
+                                cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & "'', "
                             End If
 
-                            mLucky.CommandText = mLucky.CommandText & "@estatus, "
-                            mLucky.Parameters.AddWithValue("@estatus", Trim$(strEstado & ""))
-                            mLucky.CommandText = mLucky.CommandText & "@domint, "
-                            mLucky.Parameters.AddWithValue("@domint", Trim$(strTipo & ""))
-                            mLucky.CommandText = mLucky.CommandText & "@observaciones, "
-                            mLucky.Parameters.AddWithValue("@observaciones", Trim$(strTipoSaldo & ""))
-                            mLucky.CommandText = mLucky.CommandText & 0 & ")"
+                            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & "@estatus, "
+                            cmdInsConcilBSP.Parameters.AddWithValue("@estatus", Trim$(strEstado & ""))
+                            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & "@domint, "
+                            cmdInsConcilBSP.Parameters.AddWithValue("@domint", Trim$(strTipo & ""))
+                            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & "@observaciones, "
+                            cmdInsConcilBSP.Parameters.AddWithValue("@observaciones", Trim$(strTipoSaldo & ""))
+                            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & 0 & ")"
                             Try
-                                mLucky.ExecuteScalar()
+                                cmdInsConcilBSP.ExecuteScalar()
                                 ' dTasasIva is reset only here, so it starts from zero for the
                                 ' next parsed line only if this row was written.
                                 dTasas = 0
@@ -682,7 +682,7 @@ Partial Module modTalviVo
             ' As in the loop, dTarjeta and dTasasIva fill conbsp_otro_uno and conbsp_otro_dos.
             ' Any column added here needs its value at the same position
             ' below.
-            mLucky.CommandText = "INSERT INTO tsr_conciliacion_bsp(" & _
+            cmdInsConcilBSP.CommandText = "INSERT INTO tsr_conciliacion_bsp(" & _
                        "concil_id, conbsp_id, conbsp_tipo_boleto, conbsp_codigo, " & _
                        "conbsp_boleto, conbsp_digito, conbsp_cupon, conbsp_fecha_emision, " & _
                        "conbsp_contado, conbsp_credito, " & _
@@ -691,28 +691,28 @@ Partial Module modTalviVo
                        "conbsp_observaciones, conbsp_pagina) " & _
                        "VALUES(" & dblIdConcil & ", " & _
                        conta2 & ", "
-            mLucky.Parameters.Clear()
+            cmdInsConcilBSP.Parameters.Clear()
 
-            mLucky.CommandText = mLucky.CommandText & "@tipo_boleto, "
-            mLucky.Parameters.AddWithValue("@tipo_boleto", Trim$(Mid$(strOriginalN, 1, 80) & ""))
-            mLucky.CommandText = mLucky.CommandText & "@codigo, "
-            mLucky.Parameters.AddWithValue("@codigo", Trim$(strOriginal & ""))
-            mLucky.CommandText = mLucky.CommandText & "@boleto, "
-            mLucky.Parameters.AddWithValue("@boleto", Trim$(strCupon & ""))
-            mLucky.CommandText = mLucky.CommandText & intPagina & ", "
-            mLucky.CommandText = mLucky.CommandText & "@cupon, "
-            mLucky.Parameters.AddWithValue("@cupon", strTipoBoleto & "")
-            mLucky.CommandText = mLucky.CommandText & "'" & Format$(dFecEmision, "yyyyMMdd") & "', "
+            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & "@tipo_boleto, "
+            cmdInsConcilBSP.Parameters.AddWithValue("@tipo_boleto", Trim$(Mid$(strOriginalN, 1, 80) & ""))
+            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & "@codigo, "
+            cmdInsConcilBSP.Parameters.AddWithValue("@codigo", Trim$(strOriginal & ""))
+            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & "@boleto, "
+            cmdInsConcilBSP.Parameters.AddWithValue("@boleto", Trim$(strCupon & ""))
+            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & intPagina & ", "
+            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & "@cupon, "
+            cmdInsConcilBSP.Parameters.AddWithValue("@cupon", strTipoBoleto & "")
+            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & "'" & Format$(dFecEmision, "yyyyMMdd") & "', "
 
             ' Same refund rule as in the loop, but read from strOriginalN, which was last set when
             ' a line was parsed or a row was written.
             If Mid$(strOriginalN, 1, 3) = "REE" Or InStr(1, strOriginalN, "RFND") > 0 Then
-                blnSubogada = True
+                blnEsReembolso = True
             Else
-                blnSubogada = False
+                blnEsReembolso = False
             End If
 
-            If blnSubogada Then
+            If blnEsReembolso Then
                 TotalFC = TotalFC * -1
                 dCollectN = dCollectN * -1
                 dTasas = dTasas * -1
@@ -763,35 +763,35 @@ Partial Module modTalviVo
                     End If
                 End If
             End If
-            mLucky.CommandText = mLucky.CommandText & TotalFC.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
-            mLucky.CommandText = mLucky.CommandText & dCollectN.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
-            mLucky.CommandText = mLucky.CommandText & dTasas.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
-            mLucky.CommandText = mLucky.CommandText & dImpComPor.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
-            mLucky.CommandText = mLucky.CommandText & dComision.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
-            mLucky.CommandText = mLucky.CommandText & dIvaCom.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
-            mLucky.CommandText = mLucky.CommandText & dExceptoCR.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
-            mLucky.CommandText = mLucky.CommandText & dTarjeta.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
-            mLucky.CommandText = mLucky.CommandText & dTasasIva.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
-            mLucky.CommandText = mLucky.CommandText & dTotal.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & TotalFC.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & dCollectN.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & dTasas.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & dImpComPor.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & dComision.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & dIvaCom.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & dExceptoCR.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & dTarjeta.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & dTasasIva.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & dTotal.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
 
             If dCollectN > 0 Or (strTipoRecord = "CONJUNTO") Then
-                mLucky.CommandText = mLucky.CommandText & "@tarjeta, "
-                mLucky.Parameters.AddWithValue("@tarjeta", Trim$(strTipoRecord & ""))
+                cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & "@tarjeta, "
+                cmdInsConcilBSP.Parameters.AddWithValue("@tarjeta", Trim$(strTipoRecord & ""))
             Else
-                mLucky.CommandText = mLucky.CommandText & "'', "
+                cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & "'', "
             End If
 
-            mLucky.CommandText = mLucky.CommandText & "@estatus, "
-            mLucky.Parameters.AddWithValue("@estatus", Trim$(strEstado & ""))
-            mLucky.CommandText = mLucky.CommandText & "@domint, "
-            mLucky.Parameters.AddWithValue("@domint", Trim$(strTipo & ""))
-            mLucky.CommandText = mLucky.CommandText & "@observaciones, "
-            mLucky.Parameters.AddWithValue("@observaciones", Trim$(strTipoSaldo & ""))
+            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & "@estatus, "
+            cmdInsConcilBSP.Parameters.AddWithValue("@estatus", Trim$(strEstado & ""))
+            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & "@domint, "
+            cmdInsConcilBSP.Parameters.AddWithValue("@domint", Trim$(strTipo & ""))
+            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & "@observaciones, "
+            cmdInsConcilBSP.Parameters.AddWithValue("@observaciones", Trim$(strTipoSaldo & ""))
 
-            mLucky.CommandText = mLucky.CommandText & 0 & ")"
+            cmdInsConcilBSP.CommandText = cmdInsConcilBSP.CommandText & 0 & ")"
 
             Try
-                mLucky.ExecuteScalar()
+                cmdInsConcilBSP.ExecuteScalar()
                 dTasas = 0
                 dTarjeta = 0
             Catch excepcion As Exception

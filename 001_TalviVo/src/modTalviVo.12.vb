@@ -37,7 +37,7 @@ Partial Module modTalviVo
         Dim bLibre As Boolean
         Dim myCmd As SqlCommand
         Dim myCmd2 As SqlCommand
-        Dim cnEabcsa As SqlConnection
+        Dim cnAnt As SqlConnection
 
         Dim dblCounter As Double
 
@@ -82,7 +82,7 @@ Partial Module modTalviVo
         Dim bAgente As Boolean
         Dim strAgenteAnt As String
 
-        Dim dblTauxDeChange As Double
+        Dim dblPctComision As Double
 
         bLibre = False
 
@@ -116,7 +116,7 @@ Partial Module modTalviVo
 
         ' Agent-code lookups run on this separate connection, outside myTrans. Each Return after
         ' this point closes it first.
-        cnEabcsa = DbConn()
+        cnAnt = DbConn()
 
         ' Inserts go through the caller's connection and transaction, so rows from a failed run
         ' stay subject to the caller's rollback.
@@ -125,7 +125,7 @@ Partial Module modTalviVo
         myCmd.Transaction = myTrans
 
         myCmd2 = New SqlClient.SqlCommand()
-        myCmd2.Connection = cnEabcsa
+        myCmd2.Connection = cnAnt
 
         ' This stays DOMESTIC only until the first non-CNJ ticket line sets INTERNATIONAL. It is
         ' never set back for the rest of the file.
@@ -190,7 +190,7 @@ Partial Module modTalviVo
                 Catch FalloControlado As Exception
 
                     'Cierra la conexión a la base
-                    cnEabcsa.Close()
+                    cnAnt.Close()
 
                     Select Case intIdioma
 
@@ -462,7 +462,7 @@ Partial Module modTalviVo
                             strSQL = strSQL & CStr(dblTarifa) & ", "                 'Contado
                             strSQL = strSQL & CStr(dblIvaTarifa) & ", "              'Crédito
                             strSQL = strSQL & CStr(dblImporte) & ", "                'Impuestos
-                            strSQL = strSQL & CStr(dblTauxDeChange) & ", "           'Porcentaje de comisión
+                            strSQL = strSQL & CStr(dblPctComision) & ", "           'Porcentaje de comisión
                             strSQL = strSQL & CStr(dblMonto) & ", "                  'Comisión
                             strSQL = strSQL & CStr(dblReembolso) & ", "              'IVA de comisión
                             strSQL = strSQL & CStr(dblIvaComision) & ", "            'Gasto de anulación
@@ -508,7 +508,7 @@ Partial Module modTalviVo
                             Catch FalloControlado As Exception
 
                                 'Cierra la conexión a la base
-                                cnEabcsa.Close()
+                                cnAnt.Close()
 
                                 Select Case intIdioma
 
@@ -670,12 +670,12 @@ Partial Module modTalviVo
                             If IsNumeric(Replace(Replace(Trim(Mid(strRenglon, 63, 6)), ",", "."), "-", "")) = True Then
 
                                 If bNegativo = True Then
-                                    dblTauxDeChange = CDbl(Replace(Replace(Trim(Mid(strRenglon, 63, 6)), ",", "."), "-", "")) * -1
+                                    dblPctComision = CDbl(Replace(Replace(Trim(Mid(strRenglon, 63, 6)), ",", "."), "-", "")) * -1
                                 Else
-                                    dblTauxDeChange = CDbl(Replace(Replace(Trim(Mid(strRenglon, 63, 6)), ",", "."), "-", ""))
+                                    dblPctComision = CDbl(Replace(Replace(Trim(Mid(strRenglon, 63, 6)), ",", "."), "-", ""))
                                 End If
                             Else
-                                dblTauxDeChange = 0
+                                dblPctComision = 0
                             End If
 
                             If Len(Trim(Mid(strRenglon, 78, 1))) > 0 Then   'Validacion para saber si es negativo o positivo
@@ -815,7 +815,7 @@ Partial Module modTalviVo
                         dblTarifa = 0
                         dblIvaTarifa = 0
                         dblImporte = 0
-                        dblTauxDeChange = 0
+                        dblPctComision = 0
                         dblMonto = 0
                         dblReembolso = 0
                         dblIvaComision = 0
@@ -951,7 +951,7 @@ Partial Module modTalviVo
             strSQL = strSQL & CStr(dblTarifa) & ", "                 'Contado
             strSQL = strSQL & CStr(dblIvaTarifa) & ", "              'Crédito
             strSQL = strSQL & CStr(dblImporte) & ", "                'Impuestos
-            strSQL = strSQL & CStr(dblTauxDeChange) & ", "           'Porcentaje de comisión
+            strSQL = strSQL & CStr(dblPctComision) & ", "           'Porcentaje de comisión
             strSQL = strSQL & CStr(dblMonto) & ", "                  'Comisión
             strSQL = strSQL & CStr(dblReembolso) & ", "              'IVA de comisión
             strSQL = strSQL & CStr(dblIvaComision) & ", "            'Gasto de anulación
@@ -992,7 +992,7 @@ Partial Module modTalviVo
             Catch FalloControlado As Exception
 
                 'Cierra la conexión a la base
-                cnEabcsa.Close()
+                cnAnt.Close()
 
                 Select Case intIdioma
 
@@ -1014,7 +1014,7 @@ Partial Module modTalviVo
         End If
 
         'Cierra la conexión a la base
-        cnEabcsa.Close()
+        cnAnt.Close()
 
         ' The lookup connection is closed here. The PDF was closed after extraction; myTrans is left as it is.
         Return True    'FIN DEL PROGRAMA EXITOSAMENTE

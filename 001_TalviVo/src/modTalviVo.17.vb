@@ -31,7 +31,7 @@ Partial Module modTalviVo
         Dim dblTarCred As Double
         Dim strCodProve As String
         Dim dblImpBase As Double
-        Dim dblImgTax As Double
+        Dim dblTarContado As Double
         Dim dblCom As Double
         Dim dblIva As Double
         Dim dblTot As Double
@@ -69,7 +69,7 @@ Partial Module modTalviVo
                         intNumReng = 0
                         strNumBole = ""
                         dblNumBole = 0
-                        dblImgTax = 0
+                        dblTarContado = 0
                         dblTarCred = 0
                         strCodProve = ""
                         dblImpBase = 0
@@ -92,7 +92,7 @@ Partial Module modTalviVo
                             ' the previous ticket's amount or code.
                             strNumBole = ""
                             dblNumBole = 0
-                            dblImgTax = 0
+                            dblTarContado = 0
                             dblTarCred = 0
                             strCodProve = ""
                             dblImpBase = 0
@@ -140,13 +140,13 @@ Partial Module modTalviVo
                                         If rstBO.Item(11) = "C/C" Then
                                             dblTarCred = CType(rstBO.Item(5), Double)
                                         Else
-                                            dblImgTax = CType(rstBO.Item(5), Double)
+                                            dblTarContado = CType(rstBO.Item(5), Double)
                                         End If
                                     Else
-                                        dblImgTax = CType(rstBO.Item(5), Double)
+                                        dblTarContado = CType(rstBO.Item(5), Double)
                                     End If
                                 Else
-                                    dblImgTax = 0
+                                    dblTarContado = 0
                                     dblTarCred = 0
                                 End If
 
@@ -218,7 +218,7 @@ Partial Module modTalviVo
                                 'conbo_fecha_emision
                                 strSQL += "'" & Format(dtFecFin, "yyyyMMdd") & "', "
                                 'conbo_contado
-                                strSQL += dblImgTax.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                                strSQL += dblTarContado.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                                 'conbo_credito
                                 strSQL += dblTarCred.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                                 'conbo_impuestos

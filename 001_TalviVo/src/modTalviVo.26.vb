@@ -61,8 +61,8 @@ Partial Module modTalviVo
         Dim dblContador As Double = 0
         Dim blnTextosTotales As Boolean = True
         Dim blnEsInterline As Boolean = False
-        Dim blnPerroTicket As Boolean = False
-        Dim blnAgrupaPerro As Boolean
+        Dim blnTicketPendiente As Boolean = False
+        Dim blnAgrupaSeccion As Boolean
         Dim strCodBSPAuxiliar As String
         Dim strCodBSP As String
         Dim strTicketNumber As String
@@ -80,16 +80,16 @@ Partial Module modTalviVo
         Dim dblComisionRate As Double
         Dim dblIvaSobreComision As Double
         Dim dblBoletosNegativos As Double
-        Dim dblValorPeruano As Double
-        Dim dblBoletosNegXMit As Double
+        Dim dblCobertura As Double
+        Dim dblIvaBoleto As Double
         Dim dblIvaNegX As Double
         Dim dblImpuestosLinea As Double
         Dim dblAntiguoNegativo As Double
-        Dim blnEsPerro As Boolean
+        Dim blnEsBoletoPrueba As Boolean
         Dim blnCodigoEspecial As Boolean
         Dim dblGastosAnulacion As Double
         Dim strTipoBoleto As String
-        Dim strTipoBoletoPerro As String
+        Dim strTipoBoletoSeccion As String
         Dim blnIsBoletoViejo As Boolean
         Dim strEstatus As String
         Dim strTarjeta As String
@@ -100,7 +100,7 @@ Partial Module modTalviVo
         Dim dblOtroUno As Double
         Dim dblOtroDos As Double
         Dim dblOtroTres As Double
-        Dim dblPerroNumero As Double
+        Dim dblImporteLeido As Double
 
         While blnTextosTotales = True
             Dim strTextosTmp As String = strTextos
@@ -112,7 +112,7 @@ Partial Module modTalviVo
                 ' A TOT line stops column-60 amounts on later continuation lines from being added,
                 ' until the next ticket row clears the flag.
                 If Trim(Mid$(strTextosTmp, 1, 3)) = "TOT" Then
-                    blnAgrupaPerro = True
+                    blnAgrupaSeccion = True
                 End If
 
                 Dim strSql3 As String
@@ -139,7 +139,7 @@ Partial Module modTalviVo
                         strCodBSP = Trim(Mid$(strTextosTmp, 2, 4))
                         ' A code found while a ticket is pending does not replace that ticket's
                         ' code. It is applied once that ticket has been written.
-                        If blnPerroTicket = False Then
+                        If blnTicketPendiente = False Then
                             strCodBSPAuxiliar = strCodBSP
                         End If
                         blnEsInterline = True
@@ -167,64 +167,64 @@ Partial Module modTalviVo
                     Case "ADM"
                         ' A ticket still pending from the previous section keeps that section's
                         ' name in strTipoBoleto, so it is typed by its own section when the next
-                        ' ticket row writes it. strTipoBoletoPerro then takes the new section's
+                        ' ticket row writes it. strTipoBoletoSeccion then takes the new section's
                         ' name.
-                        If strTipoBoleto <> strTipoBoletoPerro Then
-                            strTipoBoleto = strTipoBoletoPerro
+                        If strTipoBoleto <> strTipoBoletoSeccion Then
+                            strTipoBoleto = strTipoBoletoSeccion
                         End If
-                        strTipoBoletoPerro = "BOLETO A.D.M"
+                        strTipoBoletoSeccion = "BOLETO A.D.M"
                         blnEsInterline = True
                         blnNegExceso = False
                     Case "ACM"
-                        If strTipoBoleto <> strTipoBoletoPerro Then
-                            strTipoBoleto = strTipoBoletoPerro
+                        If strTipoBoleto <> strTipoBoletoSeccion Then
+                            strTipoBoleto = strTipoBoletoSeccion
                         End If
-                        strTipoBoletoPerro = "A.C.M BSPLINK"
+                        strTipoBoletoSeccion = "A.C.M BSPLINK"
                         blnEsInterline = True
                         blnNegExceso = False
                     Case "REE"
-                        If strTipoBoleto <> strTipoBoletoPerro Then
-                            strTipoBoleto = strTipoBoletoPerro
+                        If strTipoBoleto <> strTipoBoletoSeccion Then
+                            strTipoBoleto = strTipoBoletoSeccion
                         End If
-                        strTipoBoletoPerro = "REEMB. INDIRECTO BSPLINK"
+                        strTipoBoletoSeccion = "REEMB. INDIRECTO BSPLINK"
                         blnEsInterline = True
                         blnNegExceso = False
                     Case "ELE"
-                        If strTipoBoleto <> strTipoBoletoPerro Then
-                            strTipoBoleto = strTipoBoletoPerro
+                        If strTipoBoleto <> strTipoBoletoSeccion Then
+                            strTipoBoleto = strTipoBoletoSeccion
                         End If
-                        strTipoBoletoPerro = "ELECTRONIC TICKETING"
+                        strTipoBoletoSeccion = "ELECTRONIC TICKETING"
                         blnEsInterline = True
                         blnNegExceso = False
                     Case "MPD"
-                        If strTipoBoleto <> strTipoBoletoPerro Then
-                            strTipoBoleto = strTipoBoletoPerro
+                        If strTipoBoleto <> strTipoBoletoSeccion Then
+                            strTipoBoleto = strTipoBoletoSeccion
                         End If
                         ' MPD, OPT and TRA headers use the whole trimmed line as the ticket type.
-                        strTipoBoletoPerro = Trim(Mid$(strTextosTmp, 1))
+                        strTipoBoletoSeccion = Trim(Mid$(strTextosTmp, 1))
                         blnEsInterline = True
                         blnNegExceso = False
                     Case "OPT"
-                        If strTipoBoleto <> strTipoBoletoPerro Then
-                            strTipoBoleto = strTipoBoletoPerro
+                        If strTipoBoleto <> strTipoBoletoSeccion Then
+                            strTipoBoleto = strTipoBoletoSeccion
                         End If
-                        strTipoBoletoPerro = Trim(Mid$(strTextosTmp, 1))
+                        strTipoBoletoSeccion = Trim(Mid$(strTextosTmp, 1))
                         blnEsInterline = True
                         blnNegExceso = False
                     Case "TRA"
-                        If strTipoBoleto <> strTipoBoletoPerro Then
-                            strTipoBoleto = strTipoBoletoPerro
+                        If strTipoBoleto <> strTipoBoletoSeccion Then
+                            strTipoBoleto = strTipoBoletoSeccion
                         End If
-                        strTipoBoletoPerro = Trim(Mid$(strTextosTmp, 1))
+                        strTipoBoletoSeccion = Trim(Mid$(strTextosTmp, 1))
                         blnEsInterline = True
                         blnNegExceso = False
                         blnEsInterline = True
                         blnNegExceso = False
                     Case "AUT"
-                        If strTipoBoleto <> strTipoBoletoPerro Then
-                            strTipoBoleto = strTipoBoletoPerro
+                        If strTipoBoleto <> strTipoBoletoSeccion Then
+                            strTipoBoleto = strTipoBoletoSeccion
                         End If
-                        strTipoBoletoPerro = "AUTO REFUNDS"
+                        strTipoBoletoSeccion = "AUTO REFUNDS"
                         blnEsInterline = True
                         blnNegExceso = False
                         blnEsInterline = True
@@ -235,7 +235,7 @@ Partial Module modTalviVo
                         ' contain no spaces and pass IsNumeric. And binds tighter than Or, and
                         ' neither short-circuits, so ValidaImpuestosLocales is called for every
                         ' such line whether or not a ticket is pending.
-                        If (blnPerroTicket = True And ValidaImpuestosLocales(strTextosTmp) = False Or IsNumeric(Trim(Mid$(strTextosTmp, 1, 10))) And Len(Trim(Mid$(strTextosTmp, 1, 10))) = 10) And blnNegExceso = False Then
+                        If (blnTicketPendiente = True And ValidaImpuestosLocales(strTextosTmp) = False Or IsNumeric(Trim(Mid$(strTextosTmp, 1, 10))) And Len(Trim(Mid$(strTextosTmp, 1, 10))) = 10) And blnNegExceso = False Then
                             blnEsInterline = True
                         Else
                             blnEsInterline = False
@@ -247,7 +247,7 @@ Partial Module modTalviVo
                 ' A ticket is written only when the next ticket row is reached, so each insert
                 ' below stores the ticket read earlier, not the one on the current line.
                 If blnEsInterline = True Then
-                    If blnPerroTicket = True Then
+                    If blnTicketPendiente = True Then
                         ' The write happens only if a ticket is pending, its number is numeric and
                         ' the current line has a numeric value in columns 12 to 21, which marks
                         ' the current line as the next ticket row.
@@ -280,8 +280,8 @@ Partial Module modTalviVo
                                 ' even though Mid keeps up to 80.
                                 paramConImpNotas.Value = Trim(Mid$(strTipoBoleto, 1, 80) & "")
                             Else
-                                strTipoBoletoTmp = strTipoBoletoPerro
-                                paramConImpNotas.Value = Trim(Mid$(strTipoBoletoPerro, 1, 80) & "")
+                                strTipoBoletoTmp = strTipoBoletoSeccion
+                                paramConImpNotas.Value = Trim(Mid$(strTipoBoletoSeccion, 1, 80) & "")
                             End If
                             Dim paramConImpCONTITID As New SqlParameter
                             paramConImpCONTITID.ParameterName = "@conbsp_codigo"
@@ -319,7 +319,7 @@ Partial Module modTalviVo
                                     blnIsTrans = False
                                 End If
                             Else
-                                If Mid$(strTipoBoletoPerro, 1, 3) = "REE" Then
+                                If Mid$(strTipoBoletoSeccion, 1, 3) = "REE" Then
                                     blnIsTrans = True
                                 Else
                                     blnIsTrans = False
@@ -328,38 +328,38 @@ Partial Module modTalviVo
                             ' For refunds the amount read from columns 171 to 179, signed by
                             ' column 180, is kept unchanged.
                             If blnIsTrans = True Then
-                                If dblValorPeruano <> 0 And dblBoletosNegativos = 0 Then
+                                If dblCobertura <> 0 And dblBoletosNegativos = 0 Then
                                     dblImporteBoleto = dblImporteBoleto
                                 Else
                                     dblImporteBoleto = dblImporteBoleto
                                 End If
                             Else
                                 ' The section is matched in strTipoBoleto, or in
-                                ' strTipoBoletoPerro when strTipoBoleto is empty. Example for
+                                ' strTipoBoletoSeccion when strTipoBoleto is empty. Example for
                                 ' A.D.M: contado 1000 + column-60 total 150 + (commission -30 +
                                 ' cancellation 0 + IVA -4.80) = 1115.20.
-                                If InStr(1, strTipoBoleto, "A.D.M") > 0 Or InStr(1, strTipoBoletoPerro, "A.D.M") > 0 And blnIsBoletoViejo = False Or _
-                                    InStr(1, strTipoBoletoPerro, "A.D.M") > 0 And Len(strTipoBoleto) = 0 Or InStr(1, strTipoBoleto, "ADM") > 0 Or _
-                                    InStr(1, strTipoBoletoPerro, "ADM") > 0 And blnIsBoletoViejo = False Or InStr(1, strTipoBoletoPerro, "ADM") > 0 And _
+                                If InStr(1, strTipoBoleto, "A.D.M") > 0 Or InStr(1, strTipoBoletoSeccion, "A.D.M") > 0 And blnIsBoletoViejo = False Or _
+                                    InStr(1, strTipoBoletoSeccion, "A.D.M") > 0 And Len(strTipoBoleto) = 0 Or InStr(1, strTipoBoleto, "ADM") > 0 Or _
+                                    InStr(1, strTipoBoletoSeccion, "ADM") > 0 And blnIsBoletoViejo = False Or InStr(1, strTipoBoletoSeccion, "ADM") > 0 And _
                                     Len(strTipoBoleto) = 0 Then
-                                    dblImporteBoleto = dblBoletosNegativos + dblBoletosNegXMit + (dblComision + dblGastosAnulacion + dblIvaSobreComision)
-                                ElseIf InStr(1, strTipoBoleto, "A.C.M") > 0 Or InStr(1, strTipoBoletoPerro, "A.C.M") > 0 And blnIsBoletoViejo = False Or _
-                                    InStr(1, strTipoBoletoPerro, "A.C.M") > 0 And Len(strTipoBoleto) = 0 Or InStr(1, strTipoBoleto, "ACM") > 0 Or _
-                                    InStr(1, strTipoBoletoPerro, "ACM") > 0 And blnIsBoletoViejo = False Or InStr(1, strTipoBoletoPerro, "ACM") > 0 And _
+                                    dblImporteBoleto = dblBoletosNegativos + dblIvaBoleto + (dblComision + dblGastosAnulacion + dblIvaSobreComision)
+                                ElseIf InStr(1, strTipoBoleto, "A.C.M") > 0 Or InStr(1, strTipoBoletoSeccion, "A.C.M") > 0 And blnIsBoletoViejo = False Or _
+                                    InStr(1, strTipoBoletoSeccion, "A.C.M") > 0 And Len(strTipoBoleto) = 0 Or InStr(1, strTipoBoleto, "ACM") > 0 Or _
+                                    InStr(1, strTipoBoletoSeccion, "ACM") > 0 And blnIsBoletoViejo = False Or InStr(1, strTipoBoletoSeccion, "ACM") > 0 And _
                                     Len(strTipoBoleto) = 0 Then
-                                    dblImporteBoleto = dblBoletosNegativos + dblBoletosNegXMit + (dblComision + dblGastosAnulacion + dblIvaSobreComision)
-                                ElseIf InStr(1, strTipoBoleto, "AUTO") > 0 Or InStr(1, strTipoBoletoPerro, "AUTO") > 0 And blnIsBoletoViejo = False Or _
-                                    InStr(1, strTipoBoletoPerro, "AUTO") > 0 And Len(strTipoBoleto) = 0 Or InStr(1, strTipoBoleto, "AUT") > 0 Or _
-                                    InStr(1, strTipoBoletoPerro, "AUT") > 0 And blnIsBoletoViejo = False Or InStr(1, strTipoBoletoPerro, "AUT") > 0 And _
+                                    dblImporteBoleto = dblBoletosNegativos + dblIvaBoleto + (dblComision + dblGastosAnulacion + dblIvaSobreComision)
+                                ElseIf InStr(1, strTipoBoleto, "AUTO") > 0 Or InStr(1, strTipoBoletoSeccion, "AUTO") > 0 And blnIsBoletoViejo = False Or _
+                                    InStr(1, strTipoBoletoSeccion, "AUTO") > 0 And Len(strTipoBoleto) = 0 Or InStr(1, strTipoBoleto, "AUT") > 0 Or _
+                                    InStr(1, strTipoBoletoSeccion, "AUT") > 0 And blnIsBoletoViejo = False Or InStr(1, strTipoBoletoSeccion, "AUT") > 0 And _
                                     Len(strTipoBoleto) = 0 Then
                                     ' AUTO refunds use dblIvaNegX, which sums the same column-60
-                                    ' amounts as dblBoletosNegXMit.
+                                    ' amounts as dblIvaBoleto.
                                     dblImporteBoleto = dblBoletosNegativos + dblIvaNegX + (dblComision + dblGastosAnulacion + dblIvaSobreComision)
                                 Else
                                     ' A non-zero credit or a zero cash amount uses the same
                                     ' formula as AUTO. Otherwise a zero imported amount stays
                                     ' zero.
-                                    If dblValorPeruano <> 0 Or dblBoletosNegativos = 0 Then
+                                    If dblCobertura <> 0 Or dblBoletosNegativos = 0 Then
                                         dblImporteBoleto = dblBoletosNegativos + dblIvaNegX + (dblComision + dblGastosAnulacion + dblIvaSobreComision)
                                     Else
                                         If dblImporteBoleto = 0 Then
@@ -385,14 +385,14 @@ Partial Module modTalviVo
                             paramConImpCobertura.Precision = 18
                             paramConImpCobertura.Scale = 2
                             paramConImpCobertura.DbType = DbType.Double
-                            paramConImpCobertura.Value = CDbl(dblValorPeruano)
+                            paramConImpCobertura.Value = CDbl(dblCobertura)
                             Dim paramConImpIvaTicket As New SqlParameter
                             paramConImpIvaTicket.ParameterName = "@conbsp_impuestos"
                             paramConImpIvaTicket.Precision = 18
                             paramConImpIvaTicket.Scale = 2
                             paramConImpIvaTicket.DbType = DbType.Double
                             ' Taxes are the column-60 total collected for this ticket.
-                            paramConImpIvaTicket.Value = CDbl(dblBoletosNegXMit - dblAntiguoNegativo)
+                            paramConImpIvaTicket.Value = CDbl(dblIvaBoleto - dblAntiguoNegativo)
                             Dim paramConImpCommRate As New SqlParameter
                             paramConImpCommRate.ParameterName = "@conbsp_pct_comision"
                             paramConImpCommRate.Precision = 18
@@ -447,7 +447,7 @@ Partial Module modTalviVo
                             paramConImpTarjeta.SqlDbType = SqlDbType.NVarChar
                             ' The card text is sent only for a positive credit amount or a
                             ' conjunction row. Otherwise it is sent as an empty string.
-                            If dblValorPeruano > 0 Or strTarjeta = "CONJUNTO" Then
+                            If dblCobertura > 0 Or strTarjeta = "CONJUNTO" Then
                                 paramConImpTarjeta.Value = Trim(strTarjeta & "")
                             Else
                                 paramConImpTarjeta.Value = ""
@@ -543,7 +543,7 @@ Partial Module modTalviVo
                                 cmdInserta.ExecuteScalar()
                                 ' The per-ticket sums are cleared after a successful write. A
                                 ' conjunction row read next does not clear dblIvaNegX itself.
-                                dblBoletosNegXMit = 0
+                                dblIvaBoleto = 0
                                 dblIvaNegX = 0
                                 dblImpuestosLinea = 0
                                 dblOtroDos = 0
@@ -567,8 +567,8 @@ Partial Module modTalviVo
                                 Return False
                             End Try
                             ' The pending ticket is done. strTipoBoleto is cleared so the next
-                            ' ticket row takes its type from strTipoBoletoPerro.
-                            blnPerroTicket = False
+                            ' ticket row takes its type from strTipoBoletoSeccion.
+                            blnTicketPendiente = False
                             ' The held-back code found since the last ticket row now becomes the
                             ' code for the next ticket.
                             strCodBSPAuxiliar = strCodBSP
@@ -582,17 +582,17 @@ Partial Module modTalviVo
                         ' This flag is set on every line that reaches this point without "CNJ",
                         ' including section headers. Later non-ticket lines are then treated as
                         ' continuations of the current ticket.
-                        blnPerroTicket = True
+                        blnTicketPendiente = True
                         ' A new ticket row needs a numeric ticket number in columns 12 to 21.
                         ' Otherwise the line changes nothing but the pending flag.
                         If IsNumeric(Trim(Mid$(strTextosTmp, 12, 10))) Then
-                            blnAgrupaPerro = False
-                            strTipoBoleto = strTipoBoletoPerro
-                            strTipoBoletoTmp = strTipoBoletoPerro
+                            blnAgrupaSeccion = False
+                            strTipoBoleto = strTipoBoletoSeccion
+                            strTipoBoletoTmp = strTipoBoletoSeccion
 
                             ' The sums are restarted so amounts from the previous ticket do not
                             ' carry into this one.
-                            dblBoletosNegXMit = 0
+                            dblIvaBoleto = 0
                             dblIvaNegX = 0
                             dblImpuestosLinea = 0
                             dblOtroDos = 0
@@ -674,21 +674,21 @@ Partial Module modTalviVo
                             ' running sums, which continuation lines extend.
                             If IsNumeric(Trim(Mid$(strTextosTmp, 60, 12))) Or IsNumeric(Replace(Trim(Mid$(strTextosTmp, 60, 12)), ",", ".")) = True Then
                                 If blnNeg2 = True Then
-                                    dblBoletosNegXMit += CDbl(Trim(Mid$(strTextosTmp, 60, 12))) * -1
+                                    dblIvaBoleto += CDbl(Trim(Mid$(strTextosTmp, 60, 12))) * -1
                                     dblIvaNegX += CDbl(Trim(Mid$(strTextosTmp, 60, 12))) * -1
                                 Else
-                                    dblBoletosNegXMit += CDbl(Trim(Mid$(strTextosTmp, 60, 12)))
+                                    dblIvaBoleto += CDbl(Trim(Mid$(strTextosTmp, 60, 12)))
                                     dblIvaNegX += CDbl(Trim(Mid$(strTextosTmp, 60, 12)))
                                 End If
                             Else
-                                dblBoletosNegXMit += 0
+                                dblIvaBoleto += 0
                                 dblIvaNegX += 0
                             End If
 
                             If strTicketNumber = "5671485312" Then
-                                blnEsPerro = True
+                                blnEsBoletoPrueba = True
                             Else
-                                blnEsPerro = False
+                                blnEsBoletoPrueba = False
                             End If
 
                             If Len(Trim(Mid$(strTextosTmp, 89, 1))) > 0 Then
@@ -705,18 +705,18 @@ Partial Module modTalviVo
                             ' 89.
                             If IsNumeric(Trim(Mid$(strTextosTmp, 80, 8))) Or IsNumeric(Replace(Trim(Mid$(strTextosTmp, 80, 8)), ",", ".")) = True Then
                                 If blnNeg3 = True Then
-                                    dblValorPeruano = CDbl(Trim(Mid$(strTextosTmp, 80, 8))) * -1
+                                    dblCobertura = CDbl(Trim(Mid$(strTextosTmp, 80, 8))) * -1
                                 Else
-                                    dblValorPeruano = CDbl(Trim(Mid$(strTextosTmp, 80, 8)))
+                                    dblCobertura = CDbl(Trim(Mid$(strTextosTmp, 80, 8)))
                                 End If
                             Else
-                                dblValorPeruano = 0
+                                dblCobertura = 0
                             End If
 
                             If IsNumeric(Trim(Mid$(strTextosTmp, 89, 12))) Or IsNumeric(Replace(Trim(Mid$(strTextosTmp, 89, 12)), ",", ".")) = True Then
                                 dblImpuestosLinea += CDbl(Trim(Mid$(strTextosTmp, 89, 12)))
                             Else
-                                dblBoletosNegXMit += 0
+                                dblIvaBoleto += 0
                                 dblImpuestosLinea += 0
                             End If
 
@@ -790,10 +790,10 @@ Partial Module modTalviVo
                             ' column 180 applied below.
                             If IsNumeric(Trim(Mid$(strTextosTmp, 171, 9))) Or IsNumeric(Replace(Trim(Mid$(strTextosTmp, 171, 9)), ",", ".")) = True Then
                                 dblImporteBoleto = CDbl(Trim(Mid$(strTextosTmp, 171, 9)))
-                                dblPerroNumero = CDbl(Trim(Mid$(strTextosTmp, 171, 9)))
+                                dblImporteLeido = CDbl(Trim(Mid$(strTextosTmp, 171, 9)))
                             Else
                                 dblImporteBoleto = 0
-                                dblPerroNumero = 0
+                                dblImporteLeido = 0
                             End If
 
                             If Len(Trim(Mid$(strTextosTmp, 180, 1))) > 0 Then
@@ -836,8 +836,8 @@ Partial Module modTalviVo
                         ' A conjunction row records its number, check digit and coupon, and zeroes
                         ' the amounts. Issue date, status, domestic flag and remarks are not read,
                         ' so the row is written with the previous ticket's values.
-                        blnPerroTicket = True
-                        strTipoBoleto = strTipoBoletoPerro
+                        blnTicketPendiente = True
+                        strTipoBoleto = strTipoBoletoSeccion
                         strTicketNumber = Trim(Mid$(strTextosTmp, 12, 10))
 
                         If IsNumeric(Trim(Mid$(strTextosTmp, 23, 1))) Then
@@ -849,20 +849,20 @@ Partial Module modTalviVo
                         strCoupon = Trim(Mid$(strTextosTmp, 30, 4))
 
                         dblBoletosNegativos = 0
-                        dblValorPeruano = 0
-                        dblBoletosNegXMit = 0
+                        dblCobertura = 0
+                        dblIvaBoleto = 0
                         dblComisionRate = 0
                         dblComision = 0
                         dblIvaSobreComision = 0
                         dblGastosAnulacion = 0
                         dblImporteBoleto = 0
-                        dblPerroNumero = 0
+                        dblImporteLeido = 0
                         dblOtroUno = 0
                         ' "CONJUNTO" makes the card value be sent even though the credit amount is
                         ' zero.
                         strTarjeta = "CONJUNTO"
                     End If
-                ElseIf blnPerroTicket = True Then
+                ElseIf blnTicketPendiente = True Then
                     If Len(Trim(Mid$(strTextosTmp, 72, 1))) > 0 Then
                         If Asc(Trim(Mid$(strTextosTmp, 72, 1))) = 45 Then
                             blnNeg2 = True
@@ -875,23 +875,23 @@ Partial Module modTalviVo
 
                     ' Continuation lines add their column-60 amount (sign in column 72) to the
                     ' pending ticket, unless a TOT line has been seen since that ticket row.
-                    If (IsNumeric(Trim(Mid$(strTextosTmp, 60, 12))) Or IsNumeric(Replace(Trim(Mid$(strTextosTmp, 60, 12)), ",", ".")) = True) And blnAgrupaPerro = False Then
+                    If (IsNumeric(Trim(Mid$(strTextosTmp, 60, 12))) Or IsNumeric(Replace(Trim(Mid$(strTextosTmp, 60, 12)), ",", ".")) = True) And blnAgrupaSeccion = False Then
                         If blnNeg2 = True Then
-                            dblBoletosNegXMit += CDbl(Trim(Mid$(strTextosTmp, 60, 12))) * -1
+                            dblIvaBoleto += CDbl(Trim(Mid$(strTextosTmp, 60, 12))) * -1
                             dblIvaNegX += CDbl(Trim(Mid$(strTextosTmp, 60, 12))) * -1
                         Else
-                            dblBoletosNegXMit += CDbl(Trim(Mid$(strTextosTmp, 60, 12)))
+                            dblIvaBoleto += CDbl(Trim(Mid$(strTextosTmp, 60, 12)))
                             dblIvaNegX += CDbl(Trim(Mid$(strTextosTmp, 60, 12)))
                         End If
                     Else
-                        dblBoletosNegXMit += 0
+                        dblIvaBoleto += 0
                         dblIvaNegX += 0
                     End If
 
                     If IsNumeric(Trim(Mid$(strTextosTmp, 89, 12))) Or IsNumeric(Replace(Trim(Mid$(strTextosTmp, 89, 12)), ",", ".")) = True Then
                         dblImpuestosLinea += CDbl(Trim(Mid$(strTextosTmp, 89, 12)))
                     Else
-                        dblBoletosNegXMit += 0
+                        dblIvaBoleto += 0
                         dblImpuestosLinea += 0
                     End If
 
@@ -970,20 +970,20 @@ Partial Module modTalviVo
             End If
 
             If blnIsTrans = True Then
-                If dblValorPeruano <> 0 And dblBoletosNegativos = 0 Then
+                If dblCobertura <> 0 And dblBoletosNegativos = 0 Then
                     dblImporteBoleto = dblImporteBoleto
                 Else
                     dblImporteBoleto = dblImporteBoleto
                 End If
             Else
                 If InStr(1, strTipoBoletoTmp, "A.D.M") > 0 Or InStr(1, strTipoBoletoTmp, "ADM") > 0 Then
-                    dblImporteBoleto = dblBoletosNegativos + dblBoletosNegXMit + (dblComision + dblGastosAnulacion + dblIvaSobreComision)
+                    dblImporteBoleto = dblBoletosNegativos + dblIvaBoleto + (dblComision + dblGastosAnulacion + dblIvaSobreComision)
                 ElseIf InStr(1, strTipoBoletoTmp, "A.C.M") > 0 Or InStr(1, strTipoBoletoTmp, "ACM") > 0 Then
-                    dblImporteBoleto = dblBoletosNegativos + dblBoletosNegXMit + (dblComision + dblGastosAnulacion + dblIvaSobreComision)
+                    dblImporteBoleto = dblBoletosNegativos + dblIvaBoleto + (dblComision + dblGastosAnulacion + dblIvaSobreComision)
                 ElseIf InStr(1, strTipoBoletoTmp, "AUT") > 0 Then
                     dblImporteBoleto = dblBoletosNegativos + dblIvaNegX + (dblComision + dblGastosAnulacion + dblIvaSobreComision)
                 Else
-                    If dblValorPeruano <> 0 Or dblBoletosNegativos = 0 Then
+                    If dblCobertura <> 0 Or dblBoletosNegativos = 0 Then
                         dblImporteBoleto = dblBoletosNegativos + dblIvaNegX + (dblComision + dblGastosAnulacion + dblIvaSobreComision)
                     Else
                         If dblImporteBoleto = 0 Then
@@ -1008,13 +1008,13 @@ Partial Module modTalviVo
             paramConImpCobertura.Precision = 18
             paramConImpCobertura.Scale = 2
             paramConImpCobertura.DbType = DbType.Double
-            paramConImpCobertura.Value = CDbl(dblValorPeruano)
+            paramConImpCobertura.Value = CDbl(dblCobertura)
             Dim paramConImpIvaTicket As New SqlParameter
             paramConImpIvaTicket.ParameterName = "@conbsp_impuestos"
             paramConImpIvaTicket.Precision = 18
             paramConImpIvaTicket.Scale = 2
             paramConImpIvaTicket.DbType = DbType.Double
-            paramConImpIvaTicket.Value = CDbl(dblBoletosNegXMit - dblAntiguoNegativo)
+            paramConImpIvaTicket.Value = CDbl(dblIvaBoleto - dblAntiguoNegativo)
             Dim paramConImpCommRate As New SqlParameter
             paramConImpCommRate.ParameterName = "@conbsp_pct_comision"
             paramConImpCommRate.Precision = 18
@@ -1066,7 +1066,7 @@ Partial Module modTalviVo
             Dim paramConImpTarjeta As New SqlParameter
             paramConImpTarjeta.ParameterName = "@conbsp_tarjeta"
             paramConImpTarjeta.SqlDbType = SqlDbType.NVarChar
-            If dblValorPeruano > 0 Or strTarjeta = "CONJUNTO" Then
+            If dblCobertura > 0 Or strTarjeta = "CONJUNTO" Then
                 paramConImpTarjeta.Value = Trim(strTarjeta & "")
             Else
                 paramConImpTarjeta.Value = ""
@@ -1158,7 +1158,7 @@ Partial Module modTalviVo
             cmdInserta.Parameters.Add(paramConImpIvaCredito)
             Try
                 cmdInserta.ExecuteScalar()
-                dblBoletosNegXMit = 0
+                dblIvaBoleto = 0
                 dblIvaNegX = 0
                 dblImpuestosLinea = 0
                 dblOtroDos = 0

@@ -31,7 +31,7 @@ Partial Module modTalviVo
         Dim dbl1, dbl2, dbl3, dbl4, dbl5, dbl6, dbl7, dbl8, dbl9, dbl10 As Double, dtmEmision As Date
         Dim strDomInt, strStatus, strBoleto, strSerieFac, strTipoCambio, strLink As String
         Dim myReader As Microsoft.VisualBasic.FileIO.TextFieldParser = Nothing, strFields() As String, strField As String
-        Dim i, intLongNombre As Integer, prmIdConcil, prmBolId, prmBolCod, prmBolNum, prmBolFecEmis, prmBolCred, prmBolCont, prmBolIva, prmBolPct, prmBolCom, prmBolIvaCom, prmBolOtroUno, prmBolOtroDos, prmBolOtroTres, prmBolNet, prmBolTarjeta, prmBolIdImp, prmBolSer, prmBolRta, prmBolNumFac, prmBolMar, prmBolObs, prmBolCami, prmBolCamiNex, prmBoleto_iwpro, prmRuta As SqlParameter
+        Dim i, intLongNombre As Integer, prmIdConcil, prmBolId, prmBolCod, prmBolNum, prmBolFecEmis, prmBolCred, prmBolCont, prmBolIva, prmBolPct, prmBolCom, prmBolIvaCom, prmBolOtroUno, prmBolOtroDos, prmBolOtroTres, prmBolNet, prmBolTarjeta, prmBolIdImp, prmBolSer, prmBolRta, prmBolNumFac, prmBolMar, prmBolObs, prmBolConcilCant, prmBolConcilNum, prmBoleto_iwpro, prmRuta As SqlParameter
         ' Only eBO.URG is handled. Any other intBO skips all work and returns False, the Boolean
         ' default. An empty file returns True with no rows inserted.
         Select Case intBO
@@ -283,14 +283,14 @@ Partial Module modTalviVo
                                 prmBolObs.Size = 255
                                 prmBolObs.SqlDbType = SqlDbType.NVarChar
                                 prmBolObs.Value = CStr("")
-                                prmBolCamiNex = New SqlParameter
-                                prmBolCamiNex.ParameterName = "@conbo_concil_num"
-                                prmBolCamiNex.DbType = DbType.Int16
-                                prmBolCamiNex.Value = CInt(2)
-                                prmBolCami = New SqlParameter
-                                prmBolCami.ParameterName = "@conbo_concil_cant"
-                                prmBolCami.DbType = DbType.Int16
-                                prmBolCami.Value = CInt(2)
+                                prmBolConcilNum = New SqlParameter
+                                prmBolConcilNum.ParameterName = "@conbo_concil_num"
+                                prmBolConcilNum.DbType = DbType.Int16
+                                prmBolConcilNum.Value = CInt(2)
+                                prmBolConcilCant = New SqlParameter
+                                prmBolConcilCant.ParameterName = "@conbo_concil_cant"
+                                prmBolConcilCant.DbType = DbType.Int16
+                                prmBolConcilCant.Value = CInt(2)
                                 prmBoleto_iwpro = New SqlParameter
                                 prmBoleto_iwpro.ParameterName = "@conbo_boleto_iwpro"
                                 prmBoleto_iwpro.Size = 50
@@ -324,8 +324,8 @@ Partial Module modTalviVo
                                 cmmd.Parameters.Add(prmBolNumFac)
                                 cmmd.Parameters.Add(prmBolMar)
                                 cmmd.Parameters.Add(prmBolObs)
-                                cmmd.Parameters.Add(prmBolCamiNex)
-                                cmmd.Parameters.Add(prmBolCami)
+                                cmmd.Parameters.Add(prmBolConcilNum)
+                                cmmd.Parameters.Add(prmBolConcilCant)
                                 cmmd.Parameters.Add(prmBoleto_iwpro)
                                 cmmd.Parameters.Add(prmRuta)
 

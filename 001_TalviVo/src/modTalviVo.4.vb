@@ -43,7 +43,7 @@ Partial Module modTalviVo
         Dim dblTotImpBSP As Double
         Dim dblAsigImpBSP As Double
         Dim dblAsigIvaBSP As Double
-        Dim bEstaCazado As Boolean
+        Dim bLineaValida As Boolean
         Dim strNumBoleto As String
         Dim intNumCupon As Integer
         Dim strFecha As String
@@ -100,7 +100,7 @@ Partial Module modTalviVo
         ' the same ids.
         dblFolio = 0
         bIniMatch = True
-        bEstaCazado = False
+        bLineaValida = False
         bInicio = False
 
         ' Takes one line up to the first vbCr per pass. The loop ends when no vbCr remains, so
@@ -161,14 +161,14 @@ Partial Module modTalviVo
                         If Not bInicio Then
                             strPagina = strCodigoAgentePago
                         End If
-                        bEstaCazado = True
+                        bLineaValida = True
                         GoTo siguiente
                     Else
                         ' A CNJ line is handled even though its code is not in the table.
                         If InStr(1, strTextoAuxBSP, "CNJ") > 0 Then
-                            bEstaCazado = True
+                            bLineaValida = True
                         Else
-                            bEstaCazado = False
+                            bLineaValida = False
                         End If
                     End If
                 Catch ex As Exception
@@ -240,7 +240,7 @@ siguiente:
                 ' contain CNJ, get here. A pending document is written only when the next line
                 ' with numeric columns 12-21 arrives. Each row therefore lags one line behind the
                 ' text, and the last document is written after the loop.
-                If bEstaCazado Then
+                If bLineaValida Then
                     If bInicio Then
                         If Len(strNumBoleto) > 0 And IsNumeric(strNumBoleto) And IsNumeric(Trim(Mid(strTextoAuxBSP, 12, 10))) Then
                             dblFolio = dblFolio + 1

@@ -411,22 +411,22 @@ Partial Module modTalviVo
                                             SqlCommandEncabezadoBUSCAOTRO3.CommandText = CadenaSql
                                             SqlCommandEncabezadoBUSCAOTRO3.Parameters.Clear()
                                             SqlCommandEncabezadoBUSCAOTRO3.Parameters.AddWithValue("@boleto", CmbBoleBO)
-                                            Dim DatosMysqlOTROS3 As SqlDataReader = SqlCommandEncabezadoBUSCAOTRO3.ExecuteReader
-                                            If DatosMysqlOTROS3.Read Then
+                                            Dim drOtros3 As SqlDataReader = SqlCommandEncabezadoBUSCAOTRO3.ExecuteReader
+                                            If drOtros3.Read Then
 
                                                 ' A null in any of these three stored columns cannot
                                                 ' be converted to Double. The exception is caught
                                                 ' below, and the whole import is rolled back.
-                                                dblOtroUnoU = DatosMysqlOTROS3("conbsp_otro_uno")
+                                                dblOtroUnoU = drOtros3("conbsp_otro_uno")
                                                 ' The found flags are set in both branches on every
                                                 ' row, so a match on one ticket never carries over
                                                 ' to the next.
                                                 bOTRO4U = True
 
-                                                dblOtroDosU = DatosMysqlOTROS3("conbsp_otro_dos")
+                                                dblOtroDosU = drOtros3("conbsp_otro_dos")
                                                 bOTRO4 = True
 
-                                                dblOtroTresU = DatosMysqlOTROS3("conbsp_otro_tres")
+                                                dblOtroTresU = drOtros3("conbsp_otro_tres")
                                                 bOTRO4_aux = True
                                             Else
                                                 dblOtroUnoU = 0.0
@@ -440,7 +440,7 @@ Partial Module modTalviVo
 
                                             End If
 
-                                            DatosMysqlOTROS3.Close()
+                                            drOtros3.Close()
 
                                         Catch ex As Exception
 
