@@ -7,7 +7,7 @@ Imports System.Net.Mime.MediaTypeNames
 Imports Microsoft.Win32
 Imports System.Data.OleDb
 Imports System.Security.Cryptography
-Imports DundasWinChart
+Imports Dundas.Charting.WinControl
 Imports C1.Win.C1FlexGrid
 Imports CrystalDecisions.CrystalReports.Engine
 Imports Microsoft.VisualBasic.Compatibility

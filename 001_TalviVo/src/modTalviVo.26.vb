@@ -385,14 +385,14 @@ Partial Module modTalviVo
                             paramConImpCobertura.Precision = 18
                             paramConImpCobertura.Scale = 2
                             paramConImpCobertura.DbType = DbType.Double
-                            paramConImpCobertura.Value = CDbl(dblCobertura)
+                            paramConImpCobertura.Value = dblCobertura
                             Dim paramConImpIvaTicket As New SqlParameter
                             paramConImpIvaTicket.ParameterName = "@conbsp_impuestos"
                             paramConImpIvaTicket.Precision = 18
                             paramConImpIvaTicket.Scale = 2
                             paramConImpIvaTicket.DbType = DbType.Double
                             ' Taxes are the column-60 total collected for this ticket.
-                            paramConImpIvaTicket.Value = CDbl(dblIvaBoleto - dblAntiguoNegativo)
+                            paramConImpIvaTicket.Value = dblIvaBoleto - dblAntiguoNegativo
                             Dim paramConImpCommRate As New SqlParameter
                             paramConImpCommRate.ParameterName = "@conbsp_pct_comision"
                             paramConImpCommRate.Precision = 18
@@ -1008,13 +1008,13 @@ Partial Module modTalviVo
             paramConImpCobertura.Precision = 18
             paramConImpCobertura.Scale = 2
             paramConImpCobertura.DbType = DbType.Double
-            paramConImpCobertura.Value = CDbl(dblCobertura)
+            paramConImpCobertura.Value = dblCobertura
             Dim paramConImpIvaTicket As New SqlParameter
             paramConImpIvaTicket.ParameterName = "@conbsp_impuestos"
             paramConImpIvaTicket.Precision = 18
             paramConImpIvaTicket.Scale = 2
             paramConImpIvaTicket.DbType = DbType.Double
-            paramConImpIvaTicket.Value = CDbl(dblIvaBoleto - dblAntiguoNegativo)
+            paramConImpIvaTicket.Value = dblIvaBoleto - dblAntiguoNegativo
             Dim paramConImpCommRate As New SqlParameter
             paramConImpCommRate.ParameterName = "@conbsp_pct_comision"
             paramConImpCommRate.Precision = 18

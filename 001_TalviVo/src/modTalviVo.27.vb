@@ -286,11 +286,11 @@ Partial Module modTalviVo
                                 prmBolConcilNum = New SqlParameter
                                 prmBolConcilNum.ParameterName = "@conbo_concil_num"
                                 prmBolConcilNum.DbType = DbType.Int16
-                                prmBolConcilNum.Value = CInt(2)
+                                prmBolConcilNum.Value = 2
                                 prmBolConcilCant = New SqlParameter
                                 prmBolConcilCant.ParameterName = "@conbo_concil_cant"
                                 prmBolConcilCant.DbType = DbType.Int16
-                                prmBolConcilCant.Value = CInt(2)
+                                prmBolConcilCant.Value = 2
                                 prmBoleto_iwpro = New SqlParameter
                                 prmBoleto_iwpro.ParameterName = "@conbo_boleto_iwpro"
                                 prmBoleto_iwpro.Size = 50

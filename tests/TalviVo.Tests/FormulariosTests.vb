@@ -1,6 +1,6 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-' Every form of the program opens with its resources and closes (issue: the .resx files the designer code reads).
+' Every form of the program opens with the resources its designer code reads (.resx) and closes.
 Public Class FormulariosTests
     <Fact>
     Public Sub CadaFormularioAbreYCierra()

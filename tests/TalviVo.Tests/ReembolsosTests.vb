@@ -1,4 +1,4 @@
-' Refunds, ADMs and ACMs (issue 10): the listing the Reembolsos menu opens (frmListado, Origen 1), its detail, delete and
+' Refunds, ADMs and ACMs: the listing the Reembolsos menu opens (frmListado, Origen 1), its detail, delete and
 ' export, the manual capture (frmManual) and the refund reconciliation of the refunds module (frmReembolsos, bgwCR).
 Public Class ReembolsosTests
     Private Const IATA As String = "T0REEMB"
