@@ -651,8 +651,9 @@ CREATE TABLE usuario_sitio_web (
     usw_password                     varchar(100)
 );
 
--- Names the program uses next to the tsr_ tables (conciliacion in frmConciliacion.5, conciliacion_bsp in
--- modTalviVo.6, codigo_bsp in modTalviVo.7, tipo_boleto in frmCaptura.7): views onto the same rows.
+-- Names the program uses next to the tsr_ tables (conciliacion in frmConciliacion.ObtieneConNumBol,
+-- conciliacion_bsp in modTalviVo.CargaBOPeru, codigo_bsp in modTalviVo.CargaPdfDominicana, tipo_boleto in
+-- frmCaptura.InfoPDF2): views onto the same rows.
 CREATE VIEW conciliacion AS SELECT * FROM tsr_conciliacion;
 CREATE VIEW conciliacion_bsp AS SELECT * FROM tsr_conciliacion_bsp;
 CREATE VIEW codigo_bsp AS SELECT * FROM tsr_codigo_bsp;
@@ -674,7 +675,7 @@ JOIN proveedor p ON p.prov_codigo_bsp = a.conbsp_codigo
 JOIN tipo_proveedor t ON t.tiprov_id = p.tiprov_id AND t.tiprov_bsp = 1
 GROUP BY a.concil_id, p.prov_id, p.prov_razon_social, c.concil_periodo_bsp, c.concil_nombre;
 
--- The second catalog `bsp` (frmCargarInfoAdicional and frmReembolsos.3 write `bsp.dbo.tsr_*`): schema bsp
+-- The second catalog `bsp` (frmCargarInfoAdicional and frmReembolsos.NavegacionBSPLink write `bsp.dbo.tsr_*`): schema bsp
 -- holds one view per tsr_ table onto the same rows in public; simple views take INSERT/UPDATE/DELETE.
 CREATE SCHEMA bsp;
 DO $$

@@ -3,10 +3,10 @@
 -- The SQL Server stand-in calls them as SELECT * FROM name(arg => value, ...): every argument has a
 -- default, so a caller may leave any of them out, and values sent as untyped literals (or as the types
 -- below) resolve the call.
---   InsertaBSP, InsertaBSPConsolid      one row into tsr_conciliacion_bsp (frmCaptura.7/.8, modTalviVo.5/.18/.26)
---   InsertaBO, InsertaBOConsolid        one row into tsr_conciliacion_backoffice (frmCaptura.9/.10, modTalviVo.*)
+--   InsertaBSP, InsertaBSPConsolid      one row into tsr_conciliacion_bsp (frmCaptura.InfoPDF2/.InfoPDF2Consolid, modTalviVo.CargaPrevioPeru/.CargaPdfCostaRica/.CargaPdfUruguay)
+--   InsertaBO, InsertaBOConsolid        one row into tsr_conciliacion_backoffice (frmCaptura.InfoBO/.InfoBOConsolid, modTalviVo.*)
 --   GeneraFacturaComisionBSP            a back-office invoice for an airline's BSP commission (frmFacturasComision)
---   SConcilTodos*, SConcilBSP*, SConcilBO*   the reconciliation listings of frmConciliacion.12, over the
+--   SConcilTodos*, SConcilBSP*, SConcilBO*   the reconciliation listings of frmConciliacion.ObtieneSConcilTodos, over the
 --                                       reconciliations the caller listed for its user in tsr_conciliacion_consulta
 
 -- InsertaBSP: one BSP line of reconciliation concil_id.
@@ -203,7 +203,7 @@ BEGIN
     RETURN 1;
 END $$;
 
--- InsertaBSPConsolid and InsertaBOConsolid (the consolidator loads, frmCaptura.8/.10) send the same parameters and
+-- InsertaBSPConsolid and InsertaBOConsolid (the consolidator loads, frmCaptura.InfoPDF2Consolid/.InfoBOConsolid) send the same parameters and
 -- write the same row: each is its twin above under the program's second name.
 DO $$
 DECLARE
@@ -250,7 +250,7 @@ BEGIN
     RETURN v_folio;
 END $$;
 
--- Readers. Common rules, the same the program applies in its own listings (frmConciliacion.10):
+-- Readers. Common rules, the same the program applies in its own listings (frmConciliacion.ObtieneConcilTodos):
 --   scope      rows of the reconciliations the caller put in tsr_conciliacion_consulta for usrid; the
 --              ...Fecha variants further keep tickets issued between fecini and fecfin;
 --   pairs      (Todos) a BSP ticket and a back-office ticket with the same number whose amounts differ:

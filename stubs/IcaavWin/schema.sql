@@ -1,6 +1,6 @@
 -- Stand-in for the IcaavWin back-office database that the program reads over the ODBC DSN "icaavcapa" (DbIW in
--- modTalviVo.vb), for PostgreSQL: only the tables and columns its statements read (frmCaptura.5.vb after an
--- ICAAV-WIN import, frmReembolsos.3/4.vb, frmListado.vb, frmBSPLink.vb, modTalviVo.27.vb), typed from how they use
+-- modTalviVo.vb), for PostgreSQL: only the tables and columns its statements read (frmCaptura.CapturaDoWork.vb after an
+-- ICAAV-WIN import, frmReembolsos.NavegacionBSPLink.vb, frmReembolsos.GuardaBSPLink.vb, frmListado.vb, frmBSPLink.vb, modTalviVo.CargaBOUruguay.vb), typed from how they use
 -- them. Owner "dba", as the statements name it; the unqualified gds_general is found through the search path.
 CREATE SCHEMA IF NOT EXISTS dba;
 

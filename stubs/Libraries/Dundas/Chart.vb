@@ -1,5 +1,5 @@
 ' Stand-in for Dundas.Charting.WinControl (Dundas Chart for Windows Forms), written from the program's use in
-' frmReportes (designer and frmReportes.2.vb) and frmReembolsos (designer): a Chart control holding ChartAreas,
+' frmReportes (designer and frmReportes.ChartIngMercado.vb) and frmReembolsos (designer): a Chart control holding ChartAreas,
 ' Series, Legends and Titles; series bound with Points.DataBindXY(reader, "xField", reader, "yField"); column
 ' charts with value labels, axis titles, label formats, interval, palette, colours and shadow.
 ' The control draws the chart itself with System.Drawing (ChartDibujo.vb), because the framework chart of Mono

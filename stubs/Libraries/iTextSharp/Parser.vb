@@ -1,5 +1,5 @@
-' Stand-in for iTextSharp.text.pdf.parser (iTextSharp 5), written from the program's calls in frmCaptura.7.vb,
-' frmCaptura.8.vb and modTalviVo.18.vb: for each page, PdfTextExtractor.GetTextFromPage(reader, page,
+' Stand-in for iTextSharp.text.pdf.parser (iTextSharp 5), written from the program's calls in frmCaptura.InfoPDF2.vb,
+' frmCaptura.InfoPDF2Consolid.vb and modTalviVo.CargaPdfCostaRica.vb: for each page, PdfTextExtractor.GetTextFromPage(reader, page,
 ' New SimpleTextExtractionStrategy()), the strategy held in a local of type ITextExtractionStrategy; the pages'
 ' texts are appended with nothing between them and then cut into lines at vbLf. The page text is laid out by
 ' the shared PdfPig reader (org.pdfbox.util.LectorRenglones): lines top to bottom, each one ended by a line

@@ -1,5 +1,5 @@
-' Stand-in for iTextSharp.text.pdf.PdfReader (iTextSharp 5), written from the program's calls in frmCaptura.7.vb,
-' frmCaptura.8.vb and modTalviVo.18.vb: New PdfReader(path), NumberOfPages, and Close() once the pages' text has
+' Stand-in for iTextSharp.text.pdf.PdfReader (iTextSharp 5), written from the program's calls in frmCaptura.InfoPDF2.vb,
+' frmCaptura.InfoPDF2Consolid.vb and modTalviVo.CargaPdfCostaRica.vb: New PdfReader(path), NumberOfPages, and Close() once the pages' text has
 ' been read through parser.PdfTextExtractor. The file is read with PdfPig.
 ' No type here may be named like a framework type the importing files use unqualified (see libs.md §18).
 Imports UglyToad.PdfPig

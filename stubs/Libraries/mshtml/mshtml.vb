@@ -1,5 +1,5 @@
 ' Stand-in for the mshtml interop interfaces (the Internet Explorer document object model), written from the
-' program's use in frmBSPLink.vb, frmBSPLink.2.vb, frmListado.vb, frmReembolsos.3.vb and frmReembolsos.4.vb:
+' program's use in frmBSPLink.vb, frmBSPLink.CargaYCaptura.vb, frmListado.vb, frmReembolsos.NavegacionBSPLink.vb and frmReembolsos.GuardaBSPLink.vb:
 ' HtmlElement.DomElement cast to IHTMLTable, For Each over .rows and .cells, cells read through HTMLTableCell /
 ' DispHTMLTableCell (cellIndex, innerHTML, innerText, outerText), and form inputs set through HTMLInputElement,
 ' IHTMLInputElement and HTMLSelectElement (value, checked, type, outerHTML, click).
