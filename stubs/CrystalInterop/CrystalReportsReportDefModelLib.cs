@@ -1,6 +1,6 @@
 // Declaration-only stand-in for Crystal's COM type library
 // CrystalReportsReportDefModelLib, which the COM runtime would back. It declares only the types
-// the interop parts 002-004 name, with only the members they use: they pass these types through
+// the Crystal interop projects name, with only the members they use: they pass these types through
 // as parameters, results and base interfaces, so the interfaces declare no members and the enums
 // no values. The GUIDs are local to this stand-in.
 namespace CrystalReportsReportDefModelLib

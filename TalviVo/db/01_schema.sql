@@ -1,4 +1,4 @@
--- Schema of database `ant` for PostgreSQL, written from the program's own SQL (001_TalviVo/src).
+-- Schema of database `ant` for PostgreSQL, written from the program's own SQL (TalviVo/src).
 -- The program talks T-SQL to the SQL Server stand-in (stubs/SqlServer), which rewrites its statements
 -- for PostgreSQL: `ant.dbo.x` -> public.x, `bsp.dbo.x` -> bsp.x, [brackets] removed, TOP n -> LIMIT n.
 -- Conventions:

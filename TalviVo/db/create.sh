@@ -3,7 +3,7 @@
 # the usual libpq environment (PGHOST, PGPORT, PGUSER, PGPASSWORD), then loads, in order,
 # stubs/SqlServer/compat.sql (the T-SQL functions of the SQL Server stand-in) when it exists, and the
 # schema, procedures and seed files of this folder.
-#   usage: 001_TalviVo/db/create.sh [database]
+#   usage: TalviVo/db/create.sh [database]
 set -eu
 DB="${1:-ant}"
 HERE="$(cd "$(dirname "$0")" && pwd)"
