@@ -480,10 +480,8 @@ Partial Public Class frmCaptura
                 Do While dtsBoletos.Read
 
                     strBoleto = dtsBoletos("boleto")
-                    ' Any exception while building this row is swallowed, and the row is dropped
-                    ' without a message. intContador has already been incremented by then, so
-                    ' conbo_id values can have gaps. Only a failure of the stored procedure itself
-                    ' ends the function.
+                    ' Any exception while building this row is shown, and the function returns
+                    ' False, as a failure of the stored procedure itself does.
                     Try
                         If dblBoletoAnt <> CDbl(dtsBoletos("boleto")) Then
                             dblBoletoAnt = dtsBoletos("boleto")
@@ -885,11 +883,20 @@ Partial Public Class frmCaptura
                             End Try
                         End If
                     Catch ex As Exception
-
+                        cnAux.Close()
+                        Select Case intIdioma
+                            Case 1
+                                MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            Case 2
+                                MessageBox.Show("An error has occurred: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            Case 3
+                                MessageBox.Show("O seguinte erro ocurriu: " & ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        End Select
+                        InfoBO = False
+                        Exit Function
                     End Try
                 Loop
-                ' Reached when every row has been read. Rows dropped by the inner handler do not
-                ' change the True result, and neither does an empty result set.
+                ' Reached when every row has been read. An empty result set also gives True.
                 dtsBoletos.Close()
 
                 cnAux.Close()

@@ -337,8 +337,8 @@ Partial Public Class frmCaptura
 
                 cm.CommandText = strSelect
                 drReaderAux = cm.ExecuteReader
-                ' Each row may raise a conversion error. The empty Catch below drops that row and
-                ' moves on, so one bad value skips one ticket instead of ending the run.
+                ' Each row may raise a conversion error. The Catch below shows it and ends the
+                ' run, as a failed insert does.
                 While drReaderAux.Read
                     strNumBol = drReaderAux("boleto")
                     Try
@@ -350,9 +350,7 @@ Partial Public Class frmCaptura
                         If dblBoleto <> CDbl(drReaderAux("boleto")) Then
                             dblBoleto = drReaderAux("boleto")
                             ' conbo_id is a running counter shared by both passes and starts at 1.
-                            ' It is advanced before the values are converted. A row that then
-                            ' fails a conversion is dropped by the empty Catch below, and conbo_id
-                            ' skips that number.
+                            ' It is advanced before the values are converted.
                             lngConBo = lngConBo + 1
                             ' The net stays 0 when none of the four fare cases below matches. That
                             ' happens when either stored fare is negative. With both fares at zero
@@ -785,7 +783,18 @@ Partial Public Class frmCaptura
                             End Try
                         End If
                     Catch ex As Exception
-
+                        cnAux.Close()
+                        cnAux1.Close()
+                        Select Case intIdioma
+                            Case 1
+                                MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            Case 2
+                                MessageBox.Show("An error has occurred: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            Case 3
+                                MessageBox.Show("O seguinte erro ocurriu: " & ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        End Select
+                        InfoBO_CONSOLID = False
+                        Exit Function
                     End Try
 
                 End While
@@ -1489,7 +1498,19 @@ Partial Public Class frmCaptura
                         End Try
                     End If
                 Catch ex As Exception
+                    cnAux.Close()
+                    cnAux1.Close()
+                    Select Case intIdioma
+                        Case 1
+                            MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        Case 2
+                            MessageBox.Show("An error has occurred: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        Case 3
+                            MessageBox.Show("O seguinte erro ocurriu: " & ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    End Select
 
+                    InfoBO_CONSOLID = False
+                    Exit Function
                 End Try
             End While
 

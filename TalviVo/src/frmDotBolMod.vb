@@ -629,8 +629,8 @@ Public Class frmDotBolMod
                         strSQL &= "dotbol_numero_inicia = @bolini AND "
                         strSQL &= "dotbol_numero_termina = @bolfin"
                         cmdSQL.Parameters.AddWithValue("@fecha", Format(dtFechaEntrega.Value, "yyyyMMdd"))
-                        cmdSQL.Parameters.AddWithValue("@iata", "" & cmbIata.SelectedValue)
-                        cmdSQL.Parameters.AddWithValue("@tipbol", "" & cmbTipBol.SelectedValue)
+                        cmdSQL.Parameters.AddWithValue("@iata", Iata)
+                        cmdSQL.Parameters.AddWithValue("@tipbol", TipBol)
                         cmdSQL.Parameters.AddWithValue("@bolini", BolIni)
                         cmdSQL.Parameters.AddWithValue("@bolfin", BolFin)
                         cmdSQL.CommandText = strSQL
@@ -656,7 +656,11 @@ Public Class frmDotBolMod
                     ' Saves the block's keys before the commit. The Catch blocks exit before this
                     ' point, so a failed save leaves the properties as they were. Once set, a
                     ' further save from this form goes to the UPDATE branch.
-                    Iata = cmbIata.SelectedValue
+                    If Not bIATAFree Then
+                        Iata = cmbIata.SelectedValue
+                    Else
+                        Iata = txtIata.Text
+                    End If
                     TipBol = cmbTipBol.SelectedValue
                     BolIni = CDbl(txtNumInicia.Text)
                     BolFin = CDbl(txtNumTermina.Text)

@@ -385,7 +385,11 @@ Public Class frmOficinasMod
             btnLogo.Tag = strFilePath
 
             streamImg = New FileStream(strFilePath, FileMode.Open, FileAccess.Read, FileShare.Read)
-            btnLogo.Image = Image.FromStream(streamImg)
+            ' The image keeps reading its stream, so it gets a copy in memory that stays open.
+            Dim MS As New MemoryStream
+            streamImg.CopyTo(MS)
+            MS.Position = 0
+            btnLogo.Image = Image.FromStream(MS)
             streamImg.Close()
 
         End If

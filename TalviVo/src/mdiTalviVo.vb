@@ -419,25 +419,27 @@ Public Class mdiTalviVo
                     Try
                         Dim intRm_mostrar As Integer = CInt(cmd.ExecuteScalar)
 
+                        ' The menu's controls belong to the window's thread, so they are
+                        ' changed there through Invoke.
                         If intRm_mostrar > 0 Then
-                            sector.Button.Visible = True
+                            Me.Invoke(Sub() sector.Button.Visible = True)
                             'Traemos el Menu
                             Dim name As String = "msOp" & sector.Tag.ToString
                             Dim obj As Object = Me.Controls.Find(name, True)
 
                             'Llamamos al Recorrido
                             For Each msp As Object In obj
-                                Invisible(sector.Tag, msp)
+                                Me.Invoke(Sub() Invisible(sector.Tag, msp))
                             Next
 
                         Else
-                            sector.Button.Visible = False
+                            Me.Invoke(Sub() sector.Button.Visible = False)
 
                         End If
 
                     Catch ex As Exception
                         objDbConn.Close()
-                        MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        Me.Invoke(Sub() MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error))
                         Exit Sub
 
                     End Try

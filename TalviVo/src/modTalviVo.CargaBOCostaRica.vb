@@ -304,11 +304,9 @@ Partial Module modTalviVo
 
                     Do While objRs.Read
 
-                        ' Any error while reading or converting a row skips that ticket without a
-                        ' message, for example CDate on an empty emission date. By then
-                        ' dblBoletoAnt and intBoletos have already advanced, so @conbo_id values
-                        ' can have gaps. Insert errors are caught by the inner Try instead, and
-                        ' they end the whole run.
+                        ' Any error while reading or converting a row, for example CDate on an
+                        ' empty emission date, is shown and ends the whole run, as insert errors
+                        ' caught by the inner Try do.
                         Try
                             strContadoTemp = objRs.Item("boleto")
                             ' A row is stored only when its ticket number differs from the row
@@ -654,10 +652,20 @@ Partial Module modTalviVo
                                 '******************************************************************************
                             End If
                         Catch ex As Exception
+                            cnPDV.Close()
+                            Select Case intIdioma
+                                Case 1 'Español
+                                    MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                Case 2 'Inglés
+                                    MessageBox.Show("An error has occurred: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                Case 3 'Portugués
+                                    MessageBox.Show("O seguinte erro ocurriu: " & ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            End Select
+
+                            InfoBONetCOS = False
+                            Exit Function
                         End Try
                     Loop
-                    ' Reaching the end returns True even if some rows were skipped by the outer
-                    ' Catch.
                     objRs.Close()
                     cnPDV.Close()
                     InfoBONetCOS = True

@@ -509,7 +509,11 @@ Partial Module modTalviVo
 
                                 ' If several BSP rows exist for the ticket in this reconciliation,
                                 ' the last row read supplies the date, cancel fee, status and memo
-                                ' flag.
+                                ' flag. A ticket with no BSP row gets no cancel fee, status or memo
+                                ' flag; its date stays the one last read, as the line has none.
+                                dblGtoCancel = 0
+                                strEstatus = ""
+                                bTieneNC = False
                                 strSql = "SELECT * "
                                 strSql = strSql & "FROM "
                                 strSql = strSql & "tsr_conciliacion_bsp "

@@ -319,10 +319,10 @@ Partial Module modTalviVo
                             paramNumero.Scale = 0
                             paramNumero.DbType = DbType.Double
                             ' This reuses intPos from the series step above, so that step must run
-                            ' first. A Documento without a hyphen leaves intPos at -1, Mid then
-                            ' gets a negative length and throws, and the function returns False.
+                            ' first. A Documento without a hyphen leaves intPos at -1, which gives
+                            ' number 0, and its whole text is the series.
                             If Not IsDBNull(drOLDB("Documento")) Then
-                                paramNumero.Value = Val(Mid(drOLDB("Documento"), 1, intPos))
+                                paramNumero.Value = Val(Mid(drOLDB("Documento"), 1, Math.Max(intPos, 0)))
                             Else
                                 paramNumero.Value = 0
                             End If

@@ -220,6 +220,7 @@ Partial Module modTalviVo
                                             strBoleto = CStr(myRecord.Item(5))
                                         End If
 
+                                        blnProv = False
                                         Try
                                             ' This conversion is a numeric check on the key. A row
                                             ' whose key does not parse as a number is neither
@@ -457,14 +458,14 @@ Partial Module modTalviVo
                                                 ' yyyyMMdd is read by SQL Server the same way
                                                 ' whatever the session's date format.
                                                 strSql &= "'" & Format(dtFecEmiss, "yyyyMMdd") & "', "
-                                                strSql &= CStr(dblSupP) & ", "
-                                                strSql &= CStr(dblLocaP) & ", "
-                                                strSql &= CStr(dblLocaS) & ", "
-                                                strSql &= CStr(dblPorcen) & ", "
-                                                strSql &= CStr(dblTK) & ", "
-                                                strSql &= CStr(dblCTx) & ", "
-                                                strSql &= CStr(dblOtro1) & ", "
-                                                strSql &= CStr(dblNeto) & ", "
+                                                strSql &= dblSupP.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                                                strSql &= dblLocaP.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                                                strSql &= dblLocaS.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                                                strSql &= dblPorcen.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                                                strSql &= dblTK.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                                                strSql &= dblCTx.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                                                strSql &= dblOtro1.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
+                                                strSql &= dblNeto.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", "
                                                 ' The card, invoice series and invoice number are
                                                 ' saved empty or 0, and conbo_domint is always
                                                 ' 'INTERNATIONAL'.

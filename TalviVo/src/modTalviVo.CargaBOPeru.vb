@@ -1060,7 +1060,7 @@ Partial Module modTalviVo
                                                 dblCredito = dblCredito
                                                 dblContado = 0
                                             ElseIf dblContado <> 0 Then
-                                                dblCredito = 0
+                                                dblCredito = dblContado
                                                 dblContado = 0
                                             Else
                                                 dblCredito = 0

@@ -527,7 +527,8 @@ Partial Module modTalviVo
                                 End If
 
                                 ' Each amount's sign is in the column right after its field.
-                                ' Character code 45 is "-". Commas turn into dots before CDbl, so
+                                ' Character code 45 is "-". Commas turn into dots, and the dot is
+                                ' read as the decimal point whatever the machine's settings, so
                                 ' "125,40" with "-" in column 42 is read as cash 125.40 negated.
                                 If Len(Trim(Mid(sAuxText, 42, 1))) > 0 Then
                                     If Asc(Trim(Mid(sAuxText, 42, 1))) = 45 Then
@@ -541,9 +542,9 @@ Partial Module modTalviVo
 
                                 If IsNumeric(Trim(Mid(sAuxText, 32, 10))) Then
                                     If blnNegativo Then
-                                        dblAuxContado = CDbl(Replace(Replace(Trim(Mid(sAuxText, 32, 10)), ",", "."), "-", "")) * -1
+                                        dblAuxContado = Double.Parse(Replace(Replace(Trim(Mid(sAuxText, 32, 10)), ",", "."), "-", ""), System.Globalization.CultureInfo.InvariantCulture) * -1
                                     Else
-                                        dblAuxContado = CDbl(Replace(Replace(Trim(Mid(sAuxText, 32, 10)), ",", "."), "-", ""))
+                                        dblAuxContado = Double.Parse(Replace(Replace(Trim(Mid(sAuxText, 32, 10)), ",", "."), "-", ""), System.Globalization.CultureInfo.InvariantCulture)
                                     End If
                                 Else
                                     dblAuxContado = 0
@@ -561,9 +562,9 @@ Partial Module modTalviVo
 
                                 If IsNumeric(Replace(Replace(Trim(Mid(sAuxText, 43, 9)), ",", "."), "-", "")) Then
                                     If blnNegativo Then
-                                        dblAuxCredito = CDbl(Replace(Replace(Trim(Mid(sAuxText, 43, 9)), ",", "."), "-", "")) * -1
+                                        dblAuxCredito = Double.Parse(Replace(Replace(Trim(Mid(sAuxText, 43, 9)), ",", "."), "-", ""), System.Globalization.CultureInfo.InvariantCulture) * -1
                                     Else
-                                        dblAuxCredito = CDbl(Replace(Replace(Trim(Mid(sAuxText, 43, 9)), ",", "."), "-", ""))
+                                        dblAuxCredito = Double.Parse(Replace(Replace(Trim(Mid(sAuxText, 43, 9)), ",", "."), "-", ""), System.Globalization.CultureInfo.InvariantCulture)
                                     End If
                                 Else
                                     dblAuxCredito = 0
@@ -581,9 +582,9 @@ Partial Module modTalviVo
 
                                 If IsNumeric(Replace(Replace(Trim(Mid(sAuxText, 53, 9)), ",", "."), "-", "")) Then
                                     If blnNegativo Then
-                                        dblAuxImpuestos = CDbl(Replace(Replace(Trim(Mid(sAuxText, 53, 9)), ",", "."), "-", "")) * -1
+                                        dblAuxImpuestos = Double.Parse(Replace(Replace(Trim(Mid(sAuxText, 53, 9)), ",", "."), "-", ""), System.Globalization.CultureInfo.InvariantCulture) * -1
                                     Else
-                                        dblAuxImpuestos = CDbl(Replace(Replace(Trim(Mid(sAuxText, 53, 9)), ",", "."), "-", ""))
+                                        dblAuxImpuestos = Double.Parse(Replace(Replace(Trim(Mid(sAuxText, 53, 9)), ",", "."), "-", ""), System.Globalization.CultureInfo.InvariantCulture)
                                     End If
                                 Else
                                     dblAuxImpuestos = 0
@@ -601,9 +602,9 @@ Partial Module modTalviVo
 
                                 If IsNumeric(Replace(Replace(Trim(Mid(sAuxText, 63, 3)), ",", "."), "-", "")) Then
                                     If blnNegativo Then
-                                        dblAuxPct_Comision = CDbl(Replace(Replace(Trim(Mid(sAuxText, 63, 3)), ",", "."), "-", "")) * -1
+                                        dblAuxPct_Comision = Double.Parse(Replace(Replace(Trim(Mid(sAuxText, 63, 3)), ",", "."), "-", ""), System.Globalization.CultureInfo.InvariantCulture) * -1
                                     Else
-                                        dblAuxPct_Comision = CDbl(Replace(Replace(Trim(Mid(sAuxText, 63, 3)), ",", "."), "-", ""))
+                                        dblAuxPct_Comision = Double.Parse(Replace(Replace(Trim(Mid(sAuxText, 63, 3)), ",", "."), "-", ""), System.Globalization.CultureInfo.InvariantCulture)
                                     End If
                                 Else
                                     dblAuxPct_Comision = 0
@@ -621,9 +622,9 @@ Partial Module modTalviVo
 
                                 If IsNumeric(Replace(Replace(Trim(Mid(sAuxText, 70, 8)), ",", "."), "-", "")) Then
                                     If blnNegativo Then
-                                        dblAuxComision = CDbl(Replace(Replace(Trim(Mid(sAuxText, 70, 8)), ",", "."), "-", "")) * -1
+                                        dblAuxComision = Double.Parse(Replace(Replace(Trim(Mid(sAuxText, 70, 8)), ",", "."), "-", ""), System.Globalization.CultureInfo.InvariantCulture) * -1
                                     Else
-                                        dblAuxComision = CDbl(Replace(Replace(Trim(Mid(sAuxText, 70, 8)), ",", "."), "-", ""))
+                                        dblAuxComision = Double.Parse(Replace(Replace(Trim(Mid(sAuxText, 70, 8)), ",", "."), "-", ""), System.Globalization.CultureInfo.InvariantCulture)
                                     End If
                                 Else
                                     dblAuxComision = 0
@@ -641,9 +642,9 @@ Partial Module modTalviVo
 
                                 If IsNumeric(Replace(Replace(Trim(Mid(sAuxText, 79, 13)), ",", "."), "-", "")) Then
                                     If blnNegativo Then
-                                        dblAuxIva = CDbl(Replace(Replace(Trim(Mid(sAuxText, 79, 13)), ",", "."), "-", "")) * -1
+                                        dblAuxIva = Double.Parse(Replace(Replace(Trim(Mid(sAuxText, 79, 13)), ",", "."), "-", ""), System.Globalization.CultureInfo.InvariantCulture) * -1
                                     Else
-                                        dblAuxIva = CDbl(Replace(Replace(Trim(Mid(sAuxText, 79, 13)), ",", "."), "-", ""))
+                                        dblAuxIva = Double.Parse(Replace(Replace(Trim(Mid(sAuxText, 79, 13)), ",", "."), "-", ""), System.Globalization.CultureInfo.InvariantCulture)
                                     End If
                                 Else
                                     dblAuxIva = 0
@@ -665,12 +666,12 @@ Partial Module modTalviVo
 
                                 If IsNumeric(Replace(Replace(Trim(Mid(sAuxText, 103, 9)), ",", "."), "-", "")) Then
                                     If blnNegativo Then
-                                        dblAuxNeto = CDbl(Replace(Replace(Trim(Mid(sAuxText, 103, 9)), ",", "."), "-", "")) * -1
+                                        dblAuxNeto = Double.Parse(Replace(Replace(Trim(Mid(sAuxText, 103, 9)), ",", "."), "-", ""), System.Globalization.CultureInfo.InvariantCulture) * -1
                                         ' dblAuxIvaComision gets the same value as the net amount.
-                                        dblAuxIvaComision = CDbl(Replace(Replace(Trim(Mid(sAuxText, 103, 9)), ",", "."), "-", "")) * -1
+                                        dblAuxIvaComision = Double.Parse(Replace(Replace(Trim(Mid(sAuxText, 103, 9)), ",", "."), "-", ""), System.Globalization.CultureInfo.InvariantCulture) * -1
                                     Else
-                                        dblAuxNeto = CDbl(Replace(Trim(Mid(sAuxText, 103, 9)), ",", "."))
-                                        dblAuxIvaComision = CDbl(Replace(Trim(Mid(sAuxText, 103, 9)), ",", "."))
+                                        dblAuxNeto = Double.Parse(Replace(Trim(Mid(sAuxText, 103, 9)), ",", "."), System.Globalization.CultureInfo.InvariantCulture)
+                                        dblAuxIvaComision = Double.Parse(Replace(Trim(Mid(sAuxText, 103, 9)), ",", "."), System.Globalization.CultureInfo.InvariantCulture)
                                     End If
                                 Else
                                     dblAuxNeto = 0

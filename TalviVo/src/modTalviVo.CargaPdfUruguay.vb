@@ -778,10 +778,10 @@ Partial Module modTalviVo
                                 dblIvaSobreComision = 0
                             End If
 
-                            ' The cancellation charge is read from the 30 characters starting at
-                            ' column 140.
-                            If IsNumeric(Trim(Mid$(strTextosTmp, 140, 30))) Or IsNumeric(Replace(Trim(Mid$(strTextosTmp, 140, 30)), ",", ".")) = True Then
-                                dblGastosAnulacion = CDbl(Trim(Mid$(strTextosTmp, 140, 30)))
+                            ' The cancellation charge is read from columns 153 to 169, after the
+                            ' sign of columns 144 to 151.
+                            If IsNumeric(Trim(Mid$(strTextosTmp, 153, 17))) Or IsNumeric(Replace(Trim(Mid$(strTextosTmp, 153, 17)), ",", ".")) = True Then
+                                dblGastosAnulacion = CDbl(Trim(Mid$(strTextosTmp, 153, 17)))
                             Else
                                 dblGastosAnulacion = 0
                             End If
