@@ -39,8 +39,8 @@ Public Class frmCartaReembolso
         'declaracion de variables para la conexion a base de datos
         Dim myConnectionInfo As ConnectionInfo = New ConnectionInfo()
         myConnectionInfo.DatabaseName = "ant"
-        myConnectionInfo.UserID = "ant"
-        myConnectionInfo.Password = "<password>"
+        myConnectionInfo.UserID = My.Settings.UsuarioBD
+        myConnectionInfo.Password = My.Settings.PasswordBD
         myConnectionInfo.ServerName = strODBC
 
         'declaracion de variables para el reporte

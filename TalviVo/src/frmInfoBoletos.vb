@@ -421,8 +421,8 @@ Public Class frmInfoBoletos
         'Se enlaza la nueva base de datos. Importante al momento de dar de alta en el SERVER de Reportes
         crConInfo = New ConnectionInfo()
         crConInfo.DatabaseName = "ant"
-        crConInfo.UserID = "ant"
-        crConInfo.Password = "<password>"
+        crConInfo.UserID = My.Settings.UsuarioBD
+        crConInfo.Password = My.Settings.PasswordBD
         crConInfo.ServerName = strODBC
 
         'ruta del Reporte

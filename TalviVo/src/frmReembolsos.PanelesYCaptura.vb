@@ -635,8 +635,8 @@ Partial Public Class frmReembolsos
     Private Sub ReporteGeneral(ByVal intTipo As Integer, ByVal strDomInt As String, ByVal strLaRep As String, ByVal strIatas As String)
         Dim crConInfo As New ConnectionInfo()
         crConInfo.DatabaseName = "ant"
-        crConInfo.UserID = "ant"
-        crConInfo.Password = "<password>"
+        crConInfo.UserID = My.Settings.UsuarioBD
+        crConInfo.Password = My.Settings.PasswordBD
         crConInfo.ServerName = strODBC
         Dim crRep As New ReportDocument()
         crRep.Load(Application.StartupPath & "\Reportes\rptReembolsos.rpt")

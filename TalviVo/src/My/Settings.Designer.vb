@@ -52,5 +52,23 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("ant")>  _
+        Public ReadOnly Property UsuarioBD() As String
+            Get
+                Return CType(Me("UsuarioBD"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("<password>")>  _
+        Public ReadOnly Property PasswordBD() As String
+            Get
+                Return CType(Me("PasswordBD"),String)
+            End Get
+        End Property
     End Class
 End Namespace
