@@ -50,8 +50,20 @@ Public Class CatalogosTests
             Llama(mdi, "tmrVentanaOficinas_Tick", Nothing, EventArgs.Empty)
             Dim aviso As frmAlertaBoletos = mdi.MdiChildren.OfType(Of frmAlertaBoletos)().Single()
             Assert.Equal("TKTT - RESTANTES: 15", CType(M(aviso, "tvAts"), TreeView).Nodes(0).Text)
+
+            ' With free IATA codes, a range opened from the list takes its new delivery date.
+            bIATAFree = True
+            AlAbrirUna(Of frmDotBolMod)(
+                Sub(f)
+                    CType(M(f, "dtFechaEntrega"), DateTimePicker).Value = New Date(2026, 1, 15)
+                    Clic(f, "tsbGuardarCerrar")
+                End Sub)
+            fg.Row = fila
+            Clic(dotaciones, "tsbEdit")
+            Assert.Equal(New Date(2026, 1, 15), CDate(Consulta("SELECT dotbol_fecha_entrega FROM tsr_dotacion_boleto WHERE iata = '9999901' AND dotbol_numero_inicia = 5000").Rows(0)(0)).Date)
             Assert.Empty(Errores)
         Finally
+            bIATAFree = False
             bMuestraVentanaOficinas = False
             Ejecuta("DELETE FROM tsr_reporte_boleto WHERE iata = '9999901'")
             Ejecuta("DELETE FROM tsr_dotacion_boleto WHERE iata = '9999901'")

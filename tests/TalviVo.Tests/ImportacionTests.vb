@@ -362,10 +362,18 @@ Public Class ImportacionTests
             Assert.Equal(8801.0, CDbl(o("conbo_numfac")))
             Assert.Equal("MEX/MAD/MEX", CStr(o("conbo_ruta")))
             Assert.Equal("EFECTIVO", CStr(o("conbo_tarjeta")))
+
+            ' A back-office line that can't be read (no commission) stops the load with its message; no period is stored.
+            Ejecuta("UPDATE documento_servicio SET docserv_comision_agencia = NULL WHERE tipdoc_id = @p0", TIPDOC)
+            Mensajes.Clear()
+            Importa(NOMBRE & " 2", strPdf, Nothing, Nothing)
+            Assert.Contains(Mensajes, Function(x) x.StartsWith("Ocurrió el siguiente error"))
+            Assert.Equal(0, Consulta("SELECT concil_id FROM tsr_conciliacion WHERE concil_nombre = @p0", NOMBRE & " 2").Rows.Count)
         Finally
             Threading.Thread.CurrentThread.CurrentCulture = cultura
             strSepDecimales = strSep
             LimpiaBackOfficeAnt()
+            Limpia(NOMBRE & " 2")
             Limpia(NOMBRE)
         End Try
     End Sub
