@@ -209,7 +209,17 @@ Public Class ImportacionTests
             Assert.Equal(338.05, CDbl(dtO.Rows(1)("conbo_neto")), 2)
             Assert.Equal("DOMESTICO", CStr(dtO.Rows(1)("conbo_domint")))
             Assert.Equal("LIM/CUZ", CStr(dtO.Rows(1)("conbo_ruta")))
+
+            ' MCK TOURS: the sheet's first ticket, paid by card (column 13) with its fare in column 3, is stored as credit.
+            Dim strMck = EscribeXls("mck.xls", "BO", Enumerable.Range(0, 16).Select(Function(c) "c" & c).ToArray(), {
+                New Object() {Nothing, "975 AEROLINEA"},
+                New Object() {"XXX1234567890", "LIM/MIA", Nothing, 1000, 50, 180, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, 1121, "VISA"}})
+            Importa(NOMBRE & " MCK", strPdf, strMck, "MCK TOURS")
+            dtO = Consulta("SELECT conbo_contado, conbo_credito FROM tsr_conciliacion_backoffice o JOIN tsr_conciliacion c ON c.concil_id = o.concil_id WHERE c.concil_nombre = @p0", NOMBRE & " MCK")
+            Assert.True(dtO.Rows.Count = 1, "messages: " & String.Join(" | ", Mensajes))
+            Assert.Equal({1000.0, 0.0}, {CDbl(dtO.Rows(0)("conbo_credito")), CDbl(dtO.Rows(0)("conbo_contado"))})
         Finally
+            Limpia(NOMBRE & " MCK")
             Limpia(NOMBRE)
         End Try
     End Sub
@@ -246,6 +256,42 @@ Public Class ImportacionTests
             Assert.Contains(Mensajes, Function(m) m.Contains("no corresponde a una clave IATA valida"))
             Assert.Equal(0, Consulta("SELECT concil_id FROM tsr_conciliacion WHERE concil_nombre = @p0", NOMBRE).Rows.Count)
         Finally
+            Limpia(NOMBRE)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ImportaJamaicaDesdeXlsConComaDecimal()
+        Const NOMBRE As String = "PRUEBA IMPORTACION JAMAICA"
+        Dim cultura = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Prepara("JAMAICA", IATA)
+            bAnt = False
+            ' A machine whose decimal separator is the comma.
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-ES")
+            Dim strPdf = EscribePdf("jamaica.pdf", {"BILLING ANALYSIS"})
+            ' After the ISSUES marker (with the file's date in column 52), a ticket row whose key (column 5) is not a
+            ' number, then a valid ticket with a fare in cents.
+            Dim renglon = Function(strClave As String) As Object()
+                              Dim r(52) As Object
+                              r(1) = "TKTT"
+                              r(5) = strClave
+                              r(13) = 100.5
+                              Return r
+                          End Function
+            Dim marca(52) As Object
+            marca(0) = "ISSUES"
+            marca(52) = "DATE04/03/2024"
+            Dim strXls = EscribeXls("jamaica.xls", "BO", Enumerable.Range(0, 53).Select(Function(c) "c" & c).ToArray(),
+                                    {marca, renglon("REF-001"), renglon("1234567890")})
+
+            Importa(NOMBRE, strPdf, strXls, "TRAMS")
+
+            Dim dtO = Consulta("SELECT conbo_boleto, conbo_contado FROM tsr_conciliacion_backoffice o JOIN tsr_conciliacion c ON c.concil_id = o.concil_id WHERE c.concil_nombre = @p0", NOMBRE)
+            Assert.True(dtO.Rows.Count = 1, "messages: " & String.Join(" | ", Mensajes))
+            Assert.Equal({1234567890.0, 100.5}, {CDbl(dtO.Rows(0)("conbo_boleto")), CDbl(dtO.Rows(0)("conbo_contado"))})
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = cultura
             Limpia(NOMBRE)
         End Try
     End Sub
