@@ -261,6 +261,32 @@ Public Class ImportacionTests
     End Sub
 
     <Fact>
+    Public Sub ImportaBoliviaDesdePdfConComaDecimal()
+        Const NOMBRE As String = "PRUEBA IMPORTACION BOLIVIA"
+        Dim cultura = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Prepara("BOLIVIA", IATA)
+            bAnt = False
+            ' A Bolivian machine: its decimal separator is the comma, the statement's is the dot.
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-BO")
+            Dim lst As New List(Of Object) From {2, CODIGO, 6, "1234567890", 17, "1", 19, "FVVV", 24, "04/03/24"}
+            lst.AddRange(Cifra(41, 125.4))
+            lst.AddRange(Cifra(61, 20))
+            lst.AddRange(Cifra(111, 145.4))
+            Dim strPdf = EscribePdf("bolivia.pdf", {Renglon(10, "BOB"), Renglon(8, "ELECTRONIC TICKETING"), Renglon(lst.ToArray()), "TOT ELECTRONIC TICKETING"})
+
+            Importa(NOMBRE, strPdf, Nothing, Nothing)
+
+            Dim dtB = Consulta("SELECT conbsp_contado, conbsp_impuestos FROM tsr_conciliacion_bsp b JOIN tsr_conciliacion c ON c.concil_id = b.concil_id WHERE c.concil_nombre = @p0", NOMBRE)
+            Assert.True(dtB.Rows.Count = 1, "messages: " & String.Join(" | ", Mensajes))
+            Assert.Equal({125.4, 20.0}, {CDbl(dtB.Rows(0)("conbsp_contado")), CDbl(dtB.Rows(0)("conbsp_impuestos"))})
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = cultura
+            Limpia(NOMBRE)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ImportaJamaicaDesdeXlsConComaDecimal()
         Const NOMBRE As String = "PRUEBA IMPORTACION JAMAICA"
         Dim cultura = Threading.Thread.CurrentThread.CurrentCulture
