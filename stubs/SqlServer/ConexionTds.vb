@@ -222,17 +222,43 @@ Partial Friend Class ConexionTds
         n = partes(partes.Length - 1).ToLowerInvariant()
         Dim sb As New StringBuilder("SELECT * FROM " & n & "(")
         Dim valores As New List(Of ParametroRpc)
+        Dim enteros As HashSet(Of String) = Nothing
         For i As Integer = 0 To pars.Count - 1
             Dim arg As String = pars(i).Nombre.TrimStart("@"c).ToLowerInvariant()
             If arg = "" Then arg = "p" & i
             Dim marca As String = "@tds_p" & i
             If i > 0 Then sb.Append(", ")
             sb.Append(arg).Append(" => ").Append(marca)
-            valores.Add(New ParametroRpc With {.Nombre = marca, .Valor = pars(i).Valor})
+            Dim valor As Object = pars(i).Valor
+            ' SQL Server lee una cadena vacía como 0 en un argumento entero; PostgreSQL la rechaza.
+            If TypeOf valor Is String AndAlso CStr(valor).Trim() = "" Then
+                If enteros Is Nothing Then enteros = ArgumentosEnteros(n)
+                If enteros.Contains(arg) Then valor = 0
+            End If
+            valores.Add(New ParametroRpc With {.Nombre = marca, .Valor = valor})
         Next
         sb.Append(")")
         EjecutarPg(sb.ToString(), valores, salida, Nothing, nombre)
     End Sub
+
+    ''' <summary>Los argumentos enteros de la función del procedimiento.</summary>
+    Private Function ArgumentosEnteros(nombre As String) As HashSet(Of String)
+        Dim r As New HashSet(Of String)
+        Dim enTran As Boolean
+        Dim ses As NpgsqlConnection = SesionActual(enTran)
+        SyncLock ses
+            Using cmd As New NpgsqlCommand("SELECT x.nombre FROM pg_proc p, unnest(p.proargnames, COALESCE(p.proallargtypes, p.proargtypes::oid[])) AS x(nombre, tipo) " &
+                                           "WHERE p.proname = @n AND x.tipo IN ('int2'::regtype, 'int4'::regtype, 'int8'::regtype)", ses)
+                cmd.Parameters.AddWithValue("n", nombre)
+                Using rd = cmd.ExecuteReader()
+                    While rd.Read()
+                        r.Add(rd.GetString(0))
+                    End While
+                End Using
+            End Using
+        End SyncLock
+        Return r
+    End Function
 
     ' ---------------------------------------------------------------- Transaction manager
 

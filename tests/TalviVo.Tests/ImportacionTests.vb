@@ -287,6 +287,31 @@ Public Class ImportacionTests
     End Sub
 
     <Fact>
+    Public Sub ImportaUruguayConOtroImporteSinGastosDeAnulacion()
+        Const NOMBRE As String = "PRUEBA IMPORTACION URUGUAY"
+        Try
+            Prepara("URUGUAY", IATA)
+            bAnt = False
+            Ejecuta("INSERT INTO tsr_codigo_bsp (codbsp_codigo, codbsp_clave_la, codbsp_descripcion, codbsp_predeterminado) VALUES ('9750', 'ZZ', 'PRUEBA IMPORTACION', 0)")
+            ' A ticket whose only charge besides the fare is the other amount of columns 144-151.
+            Dim lst As New List(Of Object) From {1, "0975000001", 12, "1234567890", 23, "1", 27, "I", 30, "FVVV", 36, "04MAR24"}
+            lst.AddRange(Cifra(58, 100))
+            lst.AddRange(Cifra(151, 10))
+            lst.AddRange(Cifra(179, 110))
+            Dim strPdf = EscribePdf("uruguay.pdf", {"ELECTRONIC TICKETING", Renglon(lst.ToArray())})
+
+            Importa(NOMBRE, strPdf, Nothing, Nothing)
+
+            Dim dtB = Consulta("SELECT conbsp_gto_anulacion, conbsp_neto FROM tsr_conciliacion_bsp b JOIN tsr_conciliacion c ON c.concil_id = b.concil_id WHERE c.concil_nombre = @p0", NOMBRE)
+            Assert.True(dtB.Rows.Count = 1, "messages: " & String.Join(" | ", Mensajes))
+            Assert.Equal({0.0, 110.0}, {CDbl(dtB.Rows(0)("conbsp_gto_anulacion")), CDbl(dtB.Rows(0)("conbsp_neto"))})
+        Finally
+            Ejecuta("DELETE FROM tsr_codigo_bsp WHERE codbsp_codigo = '9750' AND codbsp_descripcion = 'PRUEBA IMPORTACION'")
+            Limpia(NOMBRE)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ImportaJamaicaDesdeXlsConComaDecimal()
         Const NOMBRE As String = "PRUEBA IMPORTACION JAMAICA"
         Dim cultura = Threading.Thread.CurrentThread.CurrentCulture
