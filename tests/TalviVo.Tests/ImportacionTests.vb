@@ -474,6 +474,27 @@ Public Class ImportacionTests
             Limpia(NOMBRE)
         End Try
     End Sub
+    <Fact>
+    Public Sub ImportaCostaRicaConBackOfficeIlegibleNoGuardaElPeriodo()
+        Const NOMBRE As String = "PRUEBA IMPORTACION COSTA RICA"
+        Try
+            Prepara("COSTA RICA", IATA)
+            bAnt = False
+            SiembraBackOfficeAnt()
+            ' A back-office line with no commission can't be read: the load stops with its message.
+            Ejecuta("UPDATE documento_servicio SET docserv_comision_agencia = NULL WHERE tipdoc_id = @p0", TIPDOC)
+            Dim strPdf = EscribePdf("costarica.pdf", {"BILLING ANALYSIS"})
+
+            Importa(NOMBRE, strPdf, IO.Path.Combine(strDir, "ant.mdb"), "ANT")
+
+            Assert.Contains(Mensajes, Function(x) x.StartsWith("Ocurrió el siguiente error"))
+            Assert.Equal(0, Consulta("SELECT concil_id FROM tsr_conciliacion WHERE concil_nombre = @p0", NOMBRE).Rows.Count)
+        Finally
+            LimpiaBackOfficeAnt()
+            Limpia(NOMBRE)
+        End Try
+    End Sub
+
     ''' <summary>Runs a statement on the IcaavWin back office (ODBC DSN icaavcapa), with the values as ? parameters.</summary>
     Private Shared Sub EjecutaIW(ByVal sql As String, ByVal ParamArray valores() As Object)
         Using cn As New Odbc.OdbcConnection("Dsn=icaavcapa")
