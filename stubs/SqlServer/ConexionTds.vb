@@ -241,9 +241,13 @@ Partial Friend Class ConexionTds
         EjecutarPg(sb.ToString(), valores, salida, Nothing, nombre)
     End Sub
 
-    ''' <summary>Los argumentos enteros de la función del procedimiento.</summary>
+    Private ReadOnly argumentosEnterosPorProc As New Dictionary(Of String, HashSet(Of String))
+
+    ''' <summary>Los argumentos enteros de la función del procedimiento, leídos del catálogo una vez por conexión.</summary>
     Private Function ArgumentosEnteros(nombre As String) As HashSet(Of String)
-        Dim r As New HashSet(Of String)
+        Dim r As HashSet(Of String) = Nothing
+        If argumentosEnterosPorProc.TryGetValue(nombre, r) Then Return r
+        r = New HashSet(Of String)
         Dim enTran As Boolean
         Dim ses As NpgsqlConnection = SesionActual(enTran)
         SyncLock ses
@@ -257,6 +261,7 @@ Partial Friend Class ConexionTds
                 End Using
             End Using
         End SyncLock
+        argumentosEnterosPorProc(nombre) = r
         Return r
     End Function
 
